@@ -1,0 +1,2367 @@
+using Microsoft.VisualBasic;
+using System;
+using System.Linq;
+using System.Collections;
+using System.Collections.Generic;
+using System.Windows.Forms;
+using System.IO;
+using System.Security.Cryptography;
+using System.Text;
+using System.Runtime.CompilerServices;
+using System.Xml;
+using System.Xml.Serialization;
+using System.Data;
+using Microsoft.VisualBasic.CompilerServices;
+using AdvancedDataGridView;
+using NCalc;
+using System.Text.RegularExpressions;
+using System.Diagnostics;
+using DataGridViewNewColumn;
+using System.ComponentModel;
+using System.Management;
+
+namespace WelteTor
+{
+    public class ShareSub
+    {
+        public ShareSub()
+        {
+        }
+
+        public string MyFormat(double Nameric, short i = 2, bool No0 = true, bool geshihua = true)
+        {
+            string MyFormat;
+            try
+            {
+                if (geshihua)
+                {
+                    if (No0)
+                    {
+                        if (Math.Abs(Nameric % 1.0) > 0.009)
+                        {
+                            MyFormat = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
+                        }
+                        else
+                        {
+                            MyFormat = Strings.FormatNumber(Nameric, 0, TriState.True, TriState.False, TriState.UseDefault);
+                        }
+                    }
+                    else
+                    {
+                        MyFormat = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
+                    }
+                }
+                else
+                {
+                    if (No0)
+                    {
+                        MyFormat = Conversions.ToString(Math.Round(Nameric, (int)i));
+                    }
+                    else
+                    {
+                        MyFormat = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.False).Replace(",", "");
+                    }
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                MyFormat = Conversions.ToString(0);
+                ProjectData.ClearProjectError();
+            }
+            return MyFormat;
+        }
+
+        public void SetTreeGridColumns(TreeGridView treeGrid, string[] strColHeaders, int[] intColWidth = null, int intMarginRight = 3, bool blnIsSort = false, int[] intColIsReadonly = null, byte[] byteColType = null, byte[] byteColAlig = null)
+        {
+
+            int intColCount = strColHeaders.Count() - 1;
+            DataGridViewColumn newDataGridColumn;
+            TreeGridColumn oneTreeGridColumn;
+            int num;
+            if (byteColType == null)
+            {
+                oneTreeGridColumn = new TreeGridColumn();
+                oneTreeGridColumn.Name = "n0";
+                oneTreeGridColumn.HeaderText = strColHeaders[0];
+                treeGrid.Columns.Add(oneTreeGridColumn);
+                int i = intColCount;
+                num = 1;
+                while (num <= i)
+                {
+                    newDataGridColumn = new DataGridViewTextBoxColumn();
+                    newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                    newDataGridColumn.HeaderText = strColHeaders[num];
+                    treeGrid.Columns.Add(newDataGridColumn);
+                    num = checked(num + 1);
+                }
+            }
+            else
+            {
+                oneTreeGridColumn = new TreeGridColumn();
+                oneTreeGridColumn.Name = "n0";
+                oneTreeGridColumn.HeaderText = strColHeaders[0];
+                treeGrid.Columns.Add(oneTreeGridColumn);
+                int j = intColCount;
+                for (num = 1; num <= j; num++)
+                {
+                    switch ((int)byteColType[num])
+                    {
+                        case 0:
+                            newDataGridColumn = new DataGridViewTextBoxColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                        case 1:
+                            newDataGridColumn = new DataGridViewNewColumn.DataGridViewPrassBar.DataGridViewProgressBarColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                        case 2:
+                            newDataGridColumn = new DataGridViewCheckBoxColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                        case 3:
+                            newDataGridColumn = new DataGridViewComboBoxColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                        case 4:
+                            newDataGridColumn = new DataGridViewLinkColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                        case 5:
+                            newDataGridColumn = new DataGridViewButtonColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                        case 6:
+                            newDataGridColumn = new DataGridViewImageColumn();
+                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.HeaderText = strColHeaders[num];
+                            treeGrid.Columns.Add(newDataGridColumn);
+                            break;
+                    }
+                }
+            }
+            treeGrid.RowHeadersWidth = 20;
+            int totalWidth = 0;
+            if (intColWidth == null)
+            {
+                intColWidth = new int[checked(intColCount + 1)];
+                int k = intColCount;
+                for (num = 0; num <= k; num++)
+                {
+                    intColWidth[num] = 150;
+                }
+            }
+            int l = intColCount;
+            for (num = 0; num <= l; num++)
+            {
+                totalWidth = checked(totalWidth + intColWidth[num]);
+            }
+            double rate = (double)(checked((treeGrid.Width - treeGrid.RowHeadersWidth - intMarginRight) - 15)) / (double)totalWidth;
+            int m = intColCount;
+            for (num = 0; num <= m; num++)
+            {
+                if (rate * (double)intColWidth[num] > 5.0)
+                {
+                    treeGrid.Columns[num].Width = checked((int)Math.Round(Math.Round(rate * (double)intColWidth[num])));
+                    treeGrid.Columns[num].Visible = true;
+                }
+                else
+                {
+                    treeGrid.Columns[num].Visible = false;
+                }
+            }
+            if (!blnIsSort)
+            {
+                int j = intColCount;
+                for (num = 0; num <= j; num++)
+                {
+                    treeGrid.Columns[num].SortMode = DataGridViewColumnSortMode.NotSortable;
+                }
+            }
+            int endindex;
+            if (intColIsReadonly != null)
+            {
+                endindex = checked(intColIsReadonly.Count() - 1);
+                for (num = 0; num <= endindex; num++)
+                {
+                    treeGrid.Columns[intColIsReadonly[num]].ReadOnly = true;
+                }
+
+            }
+            if (byteColAlig != null)
+            {
+                endindex = checked(byteColAlig.Count() - 1);
+                for (num = 0; num <= endindex; num++)
+                {
+                    switch ((int)byteColAlig[num])
+                    {
+                        case 0:
+                            treeGrid.Columns[num].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
+                            break;
+                        case 1:
+                            treeGrid.Columns[num].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
+                            break;
+                        default:
+                            treeGrid.Columns[num].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
+                            break;
+                    }
+                }
+            }
+        }
+
+        public void SetGridColumnsWidth(DataGridView dgvGrid, int intMarginRight = 3, int[] intColsWidth = null)
+        {
+            int i;
+            int totalWidth = 0;
+            int visibleRows = 0;
+            try
+            {
+                if (dgvGrid.Width < 1)
+                {
+                    return;
+                }
+                double rate;
+                if (intColsWidth != null && intColsWidth.Count() == dgvGrid.Columns.Count)
+                {
+                    int endindex = checked(intColsWidth.Count() - 1);
+                    for (i = 0; i <= endindex; i++)
+                    {
+                        dgvGrid.Columns[i].Visible = true;
+                        if (intColsWidth[i] > 5)
+                        {
+                            dgvGrid.Columns[i].Width = intColsWidth[i];
+                        }
+                        else
+                        {
+                            dgvGrid.Columns[i].Visible = false;
+                        }
+                    }
+                }
+                int colEnd = checked(dgvGrid.Columns.Count - 1);
+                for (i = 0; i <= colEnd; i++)
+                {
+                    if (dgvGrid.Columns[i].Visible)
+                    {
+                        totalWidth = checked(totalWidth + dgvGrid.Columns[i].Width);
+                    }
+                }
+                totalWidth = checked(totalWidth + 2);
+                int rowEnd = checked(dgvGrid.Rows.Count - 1);
+                for (i = 0; i <= rowEnd; i++)
+                {
+                    if (dgvGrid.Rows[i].Visible)
+                    {
+                        visibleRows = checked(visibleRows + 1);
+                    }
+                }
+                if (dgvGrid.RowHeadersVisible)
+                {
+                    if (dgvGrid.DisplayedRowCount(false) < visibleRows)
+                    {
+                        rate = (double)checked(dgvGrid.Width - dgvGrid.RowHeadersWidth - SystemInformation.VerticalScrollBarWidth - intMarginRight) / (double)totalWidth;
+                    }
+                    else
+                    {
+                        rate = (double)checked(dgvGrid.Width - dgvGrid.RowHeadersWidth - intMarginRight) / (double)totalWidth;
+                    }
+                }
+                else
+                {
+                    if (dgvGrid.DisplayedRowCount(false) < visibleRows)
+                    {
+                        rate = (double)checked(dgvGrid.Width - SystemInformation.VerticalScrollBarWidth - intMarginRight) / (double)totalWidth;
+                    }
+                    else
+                    {
+                        rate = (double)checked(dgvGrid.Width - intMarginRight) / (double)totalWidth;
+                    }
+                }
+                for (i = 0; i <= colEnd; i++)
+                {
+                    if (dgvGrid.Columns[i].Visible)
+                    {
+                        dgvGrid.Columns[i].Width = checked((int)Math.Round(dgvGrid.Columns[i].Width * rate));
+                    }
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public void SetGridColumns(DataGridView dgvGrid, string[] strColHeaders, int[] intColWidth = null, int intMarginRight = 3, bool blnIsSort = false, int[] intColIsReadonly = null, byte[] byteColType = null, byte[] byteColAlig = null, int intRowHeight = 32, int intRowHeadersWidth = 20)
+        {
+            int intColCount = strColHeaders.Length - 1;
+            int totalWidth = 0;
+            int i;
+            if (byteColType == null)
+            {
+                dgvGrid.ColumnCount = intColCount + 1;
+                int endindex = intColCount;
+                i = 0;
+                while (i <= endindex)
+                {
+                    dgvGrid.Columns[i].HeaderText = strColHeaders[i];
+                    i++;
+                }
+            }
+            else
+            {
+                int j = intColCount;
+                for (i = 0; i <= j; i++)
+                {
+                    switch ((int)byteColType[i])
+                    {
+                        case 0:
+                            {
+                                DataGridViewColumn get3 = new DataGridViewTextBoxColumn();
+                                get3.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get3);
+                                break;
+                            }
+                        case 1:
+                            {
+                                DataGridViewColumn get4 = new DataGridViewNewColumn.DataGridViewPrassBar.DataGridViewProgressBarColumn();
+                                get4.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get4);
+                                break;
+                            }
+                        case 2:
+                            {
+                                DataGridViewColumn get5 = new DataGridViewCheckBoxColumn();
+                                get5.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get5);
+                                break;
+                            }
+                        case 3:
+                            {
+                                DataGridViewColumn get6 = new DataGridViewComboBoxColumn();
+                                get6.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get6);
+                                break;
+                            }
+                        case 4:
+                            {
+                                DataGridViewColumn get7 = new DataGridViewLinkColumn();
+                                get7.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get7);
+                                break;
+                            }
+                        case 5:
+                            {
+                                DataGridViewColumn get8 = new DataGridViewButtonColumn();
+                                get8.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get8);
+                                break;
+                            }
+                        case 6:
+                            {
+                                DataGridViewColumn get9 = new DataGridViewImageColumn();
+                                get9.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(get9);
+                                break;
+                            }
+                    }
+                }
+            }
+            dgvGrid.RowHeadersWidth = intRowHeadersWidth;
+            if (intColWidth == null)
+            {
+                intColWidth = new int[checked(intColCount + 1)];
+                int k = intColCount;
+                for (i = 0; i <= k; i++)
+                {
+                    intColWidth[i] = 150;
+                }
+            }
+            int m = Math.Min(intColCount, intColWidth.Count() - 1);
+            for (i = 0; i <= m; i++)
+            {
+                totalWidth += intColWidth[i];
+            }
+
+            double rate = (double)(dgvGrid.Width - dgvGrid.RowHeadersWidth - intMarginRight) / (double)totalWidth;
+            int n = Math.Min(intColCount, intColWidth.Count() - 1);
+            for (i = 0; i <= n; i++)
+            {
+                if (rate * (double)intColWidth[i] > 5.0)
+                {
+                    dgvGrid.Columns[i].Width = (int)Math.Round(Math.Round(rate * (double)intColWidth[i]));
+                    dgvGrid.Columns[i].Visible = true;
+                }
+                else
+                {
+                    dgvGrid.Columns[i].Visible = false;
+                }
+            }
+            if (!blnIsSort)
+            {
+                int q = intColCount;
+                for (i = 0; i <= q; i++)
+                {
+                    dgvGrid.Columns[i].SortMode = DataGridViewColumnSortMode.NotSortable;
+                }
+            }
+            if (intColIsReadonly != null)
+            {
+                int endIndex = intColIsReadonly.Count() - 1;
+
+                for (i = 0; i <= endIndex; i++)
+                {
+                    dgvGrid.Columns[intColIsReadonly[i]].ReadOnly = true;
+                }
+            }
+            if (byteColAlig != null)
+            {
+                int s = Math.Min(intColCount, byteColAlig.Count() - 1);
+                for (i = 0; i <= s; i++)
+                {
+                    switch ((int)byteColAlig[i])
+                    {
+                        case 0:
+                            dgvGrid.Columns[i].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
+                            break;
+                        case 1:
+                            dgvGrid.Columns[i].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
+                            break;
+                        default:
+                            dgvGrid.Columns[i].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
+                            break;
+                    }
+                }
+            }
+            dgvGrid.RowTemplate.Height = intRowHeight;
+        }
+
+        // 此方法转换treeview
+        public DataTable TreeToDt(TreeView tree, ref DataTable dt, short layer = 2, short pID = 3)
+        {
+            DataTable TreeToDt;
+            try
+            {
+                DataRow dr = dt.Rows.Add(new object[0]);
+                IEnumerator enumerator = tree.Nodes.GetEnumerator();
+                while (enumerator.MoveNext())
+                {
+                    TreeNode tn = (TreeNode)enumerator.Current;
+                    ListTreeNode(tn, dr, layer, pID);
+                    dr = dt.Rows.Add(new object[0]);
+                }
+                dt.Rows.Remove(dr);
+                TreeToDt = dt;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                TreeToDt = null;
+                ProjectData.ClearProjectError();
+            }
+            return TreeToDt;
+        }
+
+        private void ListTreeNode(TreeNode nod, DataRow dr, short layer = 2, short pID = 3)
+        {
+            try
+            {
+                dr[0] = Conversions.ToInteger(Strings.Mid(nod.Name, 2));
+                dr[1] = nod.Text;
+                if (nod.Level > 0)
+                {
+                    dr[(int)layer] = nod.Level;
+                    dr[(int)pID] = Conversions.ToInteger(Strings.Mid(nod.Parent.Name, 2));
+                }
+                else
+                {
+                    dr[(int)layer] = 0;
+                    dr[(int)pID] = -1;
+                }
+                int endindex = nod.Nodes.Count - 1;
+                for (int i = 0; i <= endindex; i++)
+                {
+                    if (nod.Nodes[i].Nodes.Count > 0)
+                    {
+                        DataRow tmpRow = dr.Table.Rows.Add(new object[0]);
+                        ListTreeNode(nod.Nodes[i], tmpRow, layer, pID);
+                    }
+                    else
+                    {
+                        DataRow tmpRow = dr.Table.Rows.Add(new object[0]);
+                        tmpRow[0] = Conversions.ToInteger(Strings.Mid(nod.Nodes[i].Name, 2));
+                        tmpRow[1] = nod.Nodes[i].Text;
+                        tmpRow[(int)layer] = nod.Nodes[i].Level;
+                        tmpRow[(int)pID] = Conversions.ToInteger(Strings.Mid(nod.Name, 2));
+                    }
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public TreeNode FindNode(TreeView iTree, string NodName)
+        {
+            TreeNode findNode;
+            try
+            {
+                TreeNode rtnNode = null;
+                bool blnFind = false;
+                IEnumerator enumerator = iTree.Nodes.GetEnumerator();
+                while (enumerator.MoveNext())
+                {
+                    TreeNode tnNode = (TreeNode)enumerator.Current;
+                    rtnNode = NodesFindNode(tnNode, NodName);
+                    if (rtnNode != null)
+                    {
+                        blnFind = true;
+                        break;
+                    }
+                }
+                if (blnFind)
+                {
+                    findNode = rtnNode;
+                }
+                else
+                {
+                    findNode = null;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                findNode = null;
+                ProjectData.ClearProjectError();
+            }
+            return findNode;
+        }
+
+        public TreeNode NodesFindNode(TreeNode tnParent, string strValue)
+        {
+            TreeNode NodesFindNode;
+            try
+            {
+                if (tnParent == null)
+                {
+                    NodesFindNode = null;
+                }
+                else if (Operators.CompareString(tnParent.Name, strValue, false) == 0)
+                {
+                    NodesFindNode = tnParent;
+                }
+                else
+                {
+                    TreeNode tnRet = null;
+                    IEnumerator enumerator = tnParent.Nodes.GetEnumerator();
+                    while (enumerator.MoveNext())
+                    {
+                        TreeNode tn = (TreeNode)enumerator.Current;
+                        tnRet = this.NodesFindNode(tn, strValue);
+                        if (tnRet != null)
+                        {
+                            break;
+                        }
+                    }
+                    NodesFindNode = tnRet;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                NodesFindNode = null;
+                ProjectData.ClearProjectError();
+            }
+            return NodesFindNode;
+        }
+
+        public void GetAllChildNode(TreeNode nod, ref TreeNode[] NodeList)
+        {
+            try
+            {
+                IEnumerator enumerator = nod.Nodes.GetEnumerator();
+
+                while (enumerator.MoveNext())
+                {
+                    TreeNode nd = (TreeNode)enumerator.Current;
+                    if (NodeList == null)
+                        NodeList = new TreeNode[1];
+                    else
+                        NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(NodeList, 1) + 1) + 1]);
+                    NodeList[Microsoft.VisualBasic.Information.UBound(NodeList, 1)] = nd;
+                    if (nd.Nodes.Count != 0)
+                        GetAllChildNode(nd, ref NodeList);
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
+                ProjectData.ClearProjectError();
+            }
+        }
+
+
+        public string GetTreeCheckNodeKey(TreeView treeX)
+        {
+            string GetTreeCheckNodeKey;
+            try
+            {
+                TreeNode[] myChildNodes = null;
+                TreeNode SNode = null;
+                string strRet = "(";
+                int endindex = treeX.Nodes.Count - 1;
+                for (int nd = 0; nd <= endindex; nd++)
+                {
+                    SNode = treeX.Nodes[nd];
+                    if (SNode.Checked)
+                    {
+                        strRet = strRet + Strings.Mid(SNode.Name, 2) + ",";
+                    }
+                    GetAllChildNode(SNode, ref myChildNodes);
+                    if (myChildNodes != null)
+                    {
+                        int num1 = Information.UBound(myChildNodes, 1);
+                        for (int nodv = 0; nodv <= num1; nodv++)
+                        {
+                            if (myChildNodes[nodv].Checked)
+                            {
+                                strRet = strRet + Strings.Mid(myChildNodes[nodv].Name, 2) + ",";
+                            }
+                        }
+                    }
+                    myChildNodes = null;
+                }
+                if (Strings.Len(strRet) > 1)
+                    strRet = Strings.Left(strRet, checked(Strings.Len(strRet) - 1)) + ")";
+                else
+                    strRet = "";
+                GetTreeCheckNodeKey = strRet;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetTreeCheckNodeKey = "";
+                ProjectData.ClearProjectError();
+            }
+            return GetTreeCheckNodeKey;
+        }
+
+        public string GetTreeNodeKey(TreeView treeX)
+        {
+            string GetTreeNodeKey;
+            try
+            {
+                TreeNode[] myChildNodes = null;
+                TreeNode SNode = null;
+                string strRet = "(";
+                int endindex = treeX.Nodes.Count - 1;
+                for (int mynode = 0; mynode <= endindex; mynode++)
+                {
+                    SNode = treeX.Nodes[mynode];
+                    strRet = strRet + Strings.Mid(SNode.Name, 2) + ",";
+                    GetAllChildNode(SNode, ref myChildNodes);
+                    if (myChildNodes != null)
+                    {
+                        int num = Information.UBound(myChildNodes, 1);
+                        for (int i = 0; i <= num; i++)
+                        {
+                            strRet = strRet + Strings.Mid(myChildNodes[i].Name, 2) + ",";
+                        }
+                    }
+                    myChildNodes = null;
+                }
+                if (Strings.Len(strRet) > 1)
+                    strRet = Strings.Mid(strRet, 1, checked(Strings.Len(strRet) - 1)) + ")";
+                else
+                    strRet = "";
+                GetTreeNodeKey = strRet;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetTreeNodeKey = "";
+                ProjectData.ClearProjectError();
+            }
+            return GetTreeNodeKey;
+        }
+
+        public TreeNode[] GetTreeNode(TreeView treeX)
+        {
+            TreeNode[] GetTreeNode;
+            try
+            {
+                TreeNode[] myChildNodes = null;
+                TreeNode SNode = null;
+                TreeNode[] _NodeList = new TreeNode[1];
+                int endindex = treeX.Nodes.Count - 1;
+                for (int nd = 0; nd <= endindex; nd++)
+                {
+                    _NodeList[Information.UBound(_NodeList, 1)] = treeX.Nodes[nd];
+                    GetAllChildNode(SNode, ref myChildNodes);
+                    if (myChildNodes != null)
+                    {
+                        int num = Information.UBound(myChildNodes, 1);
+                        for (int i = 0; i <= num; i++)
+                        {
+                            _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) + 1) + 1]);
+                            _NodeList[Microsoft.VisualBasic.Information.UBound(_NodeList, 1)] = myChildNodes[i];
+                        }
+                    }
+                    myChildNodes = null;
+                }
+                if (Information.UBound(myChildNodes, 1) > 0)
+                {
+                    _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) - 1) + 1]);
+                    GetTreeNode = _NodeList;
+                }
+                else
+                {
+                    GetTreeNode = null;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetTreeNode = null;
+                ProjectData.ClearProjectError();
+            }
+            return GetTreeNode;
+        }
+
+        public string GetMD5(string fileFullName)
+        {
+            string GetMD5;
+            try
+            {
+                FileStream get = new FileStream(fileFullName, FileMode.Open);
+                MD5 md5 = new MD5CryptoServiceProvider();
+                byte[] retVal = md5.ComputeHash(get);
+                get.Close();
+                StringBuilder sb = new StringBuilder();
+                int endindex = retVal.Length - 1;
+                for (int i = 0; i <= endindex; i++)
+                {
+                    sb.Append(retVal[i].ToString("x2"));
+                }
+                GetMD5 = sb.ToString();
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetMD5 = "";
+                ProjectData.ClearProjectError();
+            }
+            return GetMD5;
+        }
+
+        public string ConvertArrayToStr(string[] strArray, string splitChar = ",")
+        {
+            string ConvertArrayToStr = "";
+            if ((strArray != null) && (strArray.Count() > 0))
+            {
+                ConvertArrayToStr = Convert.ToString(strArray[0]);
+                int endindex = strArray.Count() - 1;
+                for (int i = 1; i <= endindex; i++)
+                {
+                    ConvertArrayToStr = ConvertArrayToStr + splitChar + Convert.ToString(strArray[i]);
+                }
+            }
+            return ConvertArrayToStr;
+        }
+
+        public string MD5psw(string Str)
+        {
+            string MD5psw;
+            try
+            {
+                MD5 md5 = (MD5)CryptoConfig.CreateFromName("MD5");
+                UnicodeEncoding oUtf8Encoding = new UnicodeEncoding();
+                byte[] arrayBytes = oUtf8Encoding.GetBytes(Strings.Trim(Str));
+                byte[] hashValue = md5.ComputeHash(arrayBytes);
+                MD5psw = BitConverter.ToString(hashValue);
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                MD5psw = "";
+                ProjectData.ClearProjectError();
+            }
+            return MD5psw;
+        }
+
+        public string onlyEnAndNum(string Str)
+        {
+            string onlyEnAndNum;
+            string ret = "";
+            string keyWords = "0123456789_QWERTYUIOPASDFGHJKLZXCVBNMqwertyuiopasdfghjklzxcvbnm.";
+            try
+            {
+                int i;
+                int endindex = Strings.Len(Str);
+                for (i = 1; i <= endindex; i++)
+                {
+                    if (Strings.InStr(1, keyWords, Strings.Mid(Str, i, 1), CompareMethod.Binary) > 0)
+                    {
+                        ret += Strings.Mid(Str, i, 1);
+                    }
+                }
+                onlyEnAndNum = ret;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                onlyEnAndNum = "";
+                ProjectData.ClearProjectError();
+            }
+            return onlyEnAndNum;
+        }
+
+        public string onlyNum(string Str)
+        {
+            string onlyNum;
+            string ret = "";
+            string keyWords = "0123456789";
+            try
+            {
+                int i;
+                int endindex = Strings.Len(Str);
+                for (i = 1; i <= endindex; i++)
+                {
+                    if (Strings.InStr(1, keyWords, Strings.Mid(Str, i, 1), CompareMethod.Binary) != 0)
+                    {
+                        ret += Strings.Mid(Str, i, 1);
+                    }
+                }
+                onlyNum = ret;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                onlyNum = "";
+                ProjectData.ClearProjectError();
+            }
+            return onlyNum;
+        }
+
+        public bool SaveRichboxToWord(RichTextBox RichBox, string wordPath)
+        {
+            bool SaveRichboxToWord;
+            try
+            {
+                RichBox.LoadFile(wordPath);
+                SaveRichboxToWord = true;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                SaveRichboxToWord = false;
+                ProjectData.ClearProjectError();
+            }
+            return SaveRichboxToWord;
+        }
+
+        public bool ReadWordToRichbox(RichTextBox RichBox, string wordPath)
+        {
+            bool ReadWordToRichbox;
+            try
+            {
+                StreamWriter sr = new StreamWriter(wordPath, true);
+                sr.Write(RichBox.Rtf);
+                sr.Close();
+                ReadWordToRichbox = true;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                ReadWordToRichbox = false;
+                ProjectData.ClearProjectError();
+            }
+            return ReadWordToRichbox;
+        }
+
+        public int FindComboxIndex(ComboBox Combox, string findStr, bool byAll = true)
+        {
+            int FindComboxIndex;
+            try
+            {
+                if (byAll)
+                {
+                    int ret = -1;
+                    ushort endindex = checked((ushort)(Combox.Items.Count - 1));
+                    ushort nd = 0;
+                    while ((uint)nd <= (uint)endindex)
+                    {
+                        string k = Conversions.ToString(Strings.InStr(Conversions.ToString(Combox.Items[(int)nd]), findStr, CompareMethod.Binary));
+                        if (Conversions.ToDouble(k) > 0.0)
+                        {
+                            ret = (int)nd;
+                            break;
+                        }
+                        nd = checked((ushort)unchecked((long)nd + 1L));
+                    }
+                    FindComboxIndex = ret;
+                }
+                else
+                {
+                    int ret = -1;
+                    ushort endindex = checked((ushort)(Combox.Items.Count - 1));
+                    ushort nd = 0;
+                    while ((uint)nd <= (uint)endindex)
+                    {
+                        if (Operators.ConditionalCompareObjectEqual(Combox.Items[(int)nd], findStr, false))
+                        {
+                            ret = (int)nd;
+                            break;
+                        }
+                        nd = checked((ushort)unchecked((long)nd + 1L));
+                    }
+                    FindComboxIndex = ret;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                FindComboxIndex = -1;
+                ProjectData.ClearProjectError();
+            }
+            return FindComboxIndex;
+        }
+
+        public object GetExcelApp(bool isNewObject = false)
+        {
+            object GetExcelApp;
+            if (isNewObject)
+            {
+                try
+                {
+                    return RuntimeHelpers.GetObjectValue(Interaction.CreateObject("excel.application", ""));
+                }
+                catch (Exception localException)
+                {
+                    ProjectData.SetProjectError(localException);
+                    Exception ex = localException;
+                    Debug.Print(ex.ToString());
+                    ProjectData.ClearProjectError();
+                }
+                try
+                {
+                    GetExcelApp = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("excel.application", ""));
+                }
+                catch (Exception localException2)
+                {
+                    ProjectData.SetProjectError(localException2);
+                    Exception ex2 = localException2;
+                    GetExcelApp = null;
+                    ProjectData.ClearProjectError();
+                }
+            }
+            else
+            {
+                try
+                {
+                    return RuntimeHelpers.GetObjectValue(Interaction.GetObject(null, "excel.application"));
+                }
+                catch (Exception localException3)
+                {
+                    ProjectData.SetProjectError(localException3);
+                    Exception ex3 = localException3;
+                    Debug.Print(ex3.ToString());
+                    ProjectData.ClearProjectError();
+                }
+
+                try
+                {
+                    GetExcelApp = RuntimeHelpers.GetObjectValue(Interaction.GetObject(null, "ET.Application"));
+                }
+                catch (Exception localException4)
+                {
+                    ProjectData.SetProjectError(localException4);
+                    Exception ex4 = localException4;
+                    GetExcelApp = null;
+                    ProjectData.ClearProjectError();
+                }
+            }
+            return GetExcelApp;
+        }
+
+        public void DelGridRows(DataGridView grid)
+        {
+            try
+            {
+                if (grid.SelectionMode != DataGridViewSelectionMode.FullRowSelect)
+                {
+                    if (grid.SelectedCells != null)
+                    {
+                        List<DataGridViewRow> rows = new List<DataGridViewRow>();
+                        IEnumerator enumerator = grid.SelectedCells.GetEnumerator();
+                        while (enumerator.MoveNext())
+                        {
+                            DataGridViewCell cell = (DataGridViewCell)enumerator.Current;
+                            bool blnAdd = true;
+                            int endindex = rows.Count - 1;
+                            for (int i = 0; i <= endindex; i++)
+                            {
+                                if (rows[i].Index == cell.RowIndex)
+                                {
+                                    blnAdd = false;
+                                    break;
+                                }
+                            }
+                            if (blnAdd)
+                            {
+                                rows.Add(grid.Rows[cell.RowIndex]);
+                            }
+                        }
+
+                        using (List<DataGridViewRow>.Enumerator enumerator2 = rows.GetEnumerator())
+                        {
+                            while (enumerator2.MoveNext())
+                            {
+                                DataGridViewRow row = enumerator2.Current;
+                                grid.Rows.Remove(row);
+                            }
+                        }
+                    }
+                }
+                else if (grid.SelectedRows != null)
+                {
+                    IEnumerator enumerator3 = grid.SelectedRows.GetEnumerator();
+                    while (enumerator3.MoveNext())
+                    {
+                        DataGridViewRow row2 = (DataGridViewRow)enumerator3.Current;
+                        if (!row2.IsNewRow)
+                        {
+                            grid.Rows.Remove(row2);
+                        }
+                    }
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public void InsertGridRows(DataGridView grid)
+        {
+            try
+            {
+                if (grid.Rows.Count > 0)
+                {
+                    if (grid.SelectionMode != DataGridViewSelectionMode.FullRowSelect)
+                    {
+                        if (grid.SelectedCells != null)
+                        {
+                            List<DataGridViewRow> rows = new List<DataGridViewRow>();
+                            IEnumerator enumerator = grid.SelectedCells.GetEnumerator();
+                            while (enumerator.MoveNext())
+                            {
+                                DataGridViewCell cell = (DataGridViewCell)enumerator.Current;
+                                bool blnAdd = true;
+                                int endIndex = rows.Count - 1;
+                                for (int k = 0; k <= endIndex; k++)
+                                {
+                                    if (rows[k].Index == cell.RowIndex)
+                                    {
+                                        blnAdd = false;
+                                        break;
+                                    }
+                                }
+                                if (blnAdd)
+                                {
+                                    rows.Add(grid.Rows[cell.RowIndex]);
+                                }
+                            }
+                            int rowIndex = 100000000;
+                            int num = checked(rows.Count - 1);
+                            int i;
+                            for (i = 0; i <= num; i++)
+                            {
+                                if (rows[i].Index < rowIndex)
+                                {
+                                    rowIndex = rows[i].Index;
+                                }
+                            }
+                            grid.Rows.Insert(rowIndex, rows.Count);
+                            int loopTo = rowIndex;
+                            int num2 = checked(rowIndex + rows.Count);
+                            for (i = loopTo; i <= num2; i = checked(i + 1))
+                            {
+                                grid.Rows[i].Height = grid.Rows[checked(rowIndex + rows.Count + 1)].Height;
+                                grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + rows.Count + 1)].DefaultCellStyle;
+                            }
+                        }
+                    }
+                    else if (grid.SelectedRows != null)
+                    {
+                        int rowIndex = 1000000000;
+                        IEnumerator enumerator2 = grid.SelectedRows.GetEnumerator();
+                        while (enumerator2.MoveNext())
+                        {
+                            DataGridViewRow row = (DataGridViewRow)enumerator2.Current;
+                            if (row.Index < rowIndex)
+                            {
+                                rowIndex = row.Index;
+                            }
+                        }
+                        grid.Rows.Insert(rowIndex, grid.SelectedRows.Count);
+                        int loopTo = rowIndex;
+                        int num2 = checked(rowIndex + grid.SelectedRows.Count);
+                        for (int i = loopTo; i <= num2; i = checked(i + 1))
+                        {
+                            grid.Rows[i].Height = grid.Rows[checked(rowIndex + grid.SelectedRows.Count + 1)].Height;
+                            grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + grid.SelectedRows.Count + 1)].DefaultCellStyle;
+                        }
+                    }
+                }
+                else
+                {
+                    grid.Rows.Add();
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public object GGs(string calString)
+        {
+            object expResult;
+            try
+            {
+                calString = calString.Replace(",", "").Replace("，", "").Replace("（", "(").Replace("）", ")").Replace("。", ".");
+                if (InChinese(calString))
+                {
+                    expResult = null;
+                }
+                else
+                {
+                    Expression expression = new Expression(calString);
+                    expResult = expression.Evaluate();
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                expResult = null;
+                ProjectData.ClearProjectError();
+            }
+            return expResult;
+        }
+
+        public object GGsByNorm(string calString)
+        {
+            object expResult;
+            try
+            {
+                calString = calString.Replace("\r\n", "+").Replace("＋", "+").Replace("×", "*").Replace("÷", "/").Replace("－", "-").Replace(",", "").Replace("++", "+").Replace("（", "(").Replace("）", ")").Replace("。", ".").Replace("，", "");
+                if (InChinese(calString))
+                {
+                    expResult = null;
+                }
+                else
+                {
+                    Expression expression = new Expression(calString);
+                    expResult = expression.Evaluate();
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                expResult = null;
+                ProjectData.ClearProjectError();
+            }
+            return expResult;
+        }
+
+        public bool InChinese(string calString)
+        {
+            bool InChinese;
+            try
+            {
+                if (Strings.InStr(calString, "..", CompareMethod.Binary) > 0)
+                {
+                    InChinese = true;
+                }
+                else
+                {
+                    Regex rule = new Regex(@"[\u003a-\ufffd]");
+                    if (rule.IsMatch(calString))
+                    {
+                        InChinese = true;
+                    }
+                    else
+                    {
+                        InChinese = false;
+                    }
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                InChinese = false;
+                ProjectData.ClearProjectError();
+            }
+            return InChinese;
+        }
+
+        // 获得文件的长度
+        public ulong GetfileLength(string filePath)
+        {
+            ulong GetfileLength;
+            try
+            {
+                FileInfo o_Info = new FileInfo(filePath);
+                GetfileLength = checked((ulong)o_Info.Length);
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetfileLength = 0L;
+                ProjectData.ClearProjectError();
+            }
+            return GetfileLength;
+        }
+
+        // 得到grid各列的宽度
+        public double[] GetGridColWidths(DataGridView grid, bool UnVisible = true)
+        {
+            double[] GetGridColWidths;
+            try
+            {
+                int size = grid.Columns.Count;
+                List<double> _GridColWidths = new List<double>();
+                if (UnVisible)
+                {
+                    int endIndex = checked(size - 1);
+                    for (int i = 0; i <= endIndex; i++)
+                    {
+                        if (grid.Columns[i].Visible)
+                        {
+                            _GridColWidths.Add(grid.Columns[i].Width);
+                        }
+                    }
+                }
+                else
+                {
+                    int endIndex = checked(size - 1);
+                    for (int i = 0; i <= endIndex; i++)
+                    {
+                        _GridColWidths.Add(grid.Columns[i].Width);
+                    }
+                }
+                GetGridColWidths = _GridColWidths.ToArray();
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetGridColWidths = null;
+                ProjectData.ClearProjectError();
+            }
+            return GetGridColWidths;
+        }
+
+        public double SumCellVall(DataGridView Grid)
+        {
+            double SumCellVall;
+            try
+            {
+                double dblReturn = 0.0;
+                IEnumerator enumerator = Grid.SelectedCells.GetEnumerator();
+                while (enumerator.MoveNext())
+                {
+                    DataGridViewCell dc = (DataGridViewCell)enumerator.Current;
+                    if (Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(dc.Value)))
+                    {
+                        dblReturn += Conversions.ToDouble(dc.Value);
+                    }
+                }
+                SumCellVall = dblReturn;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                SumCellVall = 0.0;
+                ProjectData.ClearProjectError();
+            }
+            return SumCellVall;
+        }
+
+        public void AddItemToCombox(string s, object xBox)
+        {
+            try
+            {
+                object items = NewLateBinding.LateGet(xBox, null, "Items", new object[0], null, null, null);
+                int endindex = checked(Conversions.ToInteger(NewLateBinding.LateGet(items, null, "Count", new object[0], null, null, null)) - 1);
+                for (int index = 0; index <= endindex; index = checked(index + 1))
+                {
+                    if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(xBox, null, "Items", new object[] { index }, null, null, null), s, false))
+                    {
+                        return;
+                    }
+                }
+                NewLateBinding.LateCall(NewLateBinding.LateGet(xBox, null, "Items", new object[0], null, null, null), null, "Add", new object[] { s }, null, null, null, true);
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public string ExecuteCmd(string cmd, string exePath)
+        {
+            ProcessStartInfo startInfo = new ProcessStartInfo(exePath);
+            startInfo.Arguments = "/C " + cmd;
+            startInfo.RedirectStandardError = true;
+            startInfo.RedirectStandardOutput = true;
+            startInfo.UseShellExecute = false;
+            startInfo.CreateNoWindow = true;
+            Process Proc = Process.Start(startInfo);
+            string s = Proc.StandardOutput.ReadToEnd();
+            string msg = Proc.StandardError.ReadToEnd();
+            Proc.WaitForExit();
+            if (s.Length != 0)
+            {
+                return s;
+            }
+            else if (msg.Length != 0)
+            {
+                return msg;
+            }
+            else
+            {
+                return "";
+            }
+        }
+
+        public void Execute(string exePath)
+        {
+            Process process = Process.Start(exePath);
+        }
+
+        public void ShowDtToGrid(DataTable dt, DataGridView grid)
+        {
+            try
+            {
+                int outCol;
+
+                if (grid.Columns.Count > 0)
+                {
+                    outCol = checked(Math.Min(dt.Columns.Count - 1, grid.Columns.Count - 1));
+                }
+                else
+                {
+                    outCol = checked(dt.Columns.Count - 1);
+                }
+
+                int i;
+                int endindex = outCol;
+                for (i = 0; i <= endindex; i = checked(i + 1))
+                {
+                    grid.Columns.Add(dt.Columns[i].ColumnName, dt.Columns[i].ColumnName);
+                }
+
+                int endIndex2 = checked(dt.Rows.Count - 1);
+                for (int j = 0; j <= endIndex2; j = checked(j + 1))
+                {
+                    int index = grid.Rows.Add();
+                    int num = outCol;
+                    for (i = 0; i <= num; i = checked(i + 1))
+                    {
+                        grid.Rows[index].Cells[i].Value = RuntimeHelpers.GetObjectValue(dt.Rows[j][i]);
+                    }
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public string DxNumber(double number)
+        {
+            if (Math.Abs(number) <= 0.005)
+                return "零元整";
+            string head;
+            if (number < -0.005)
+            {
+                head = "负";
+                number = Math.Abs(number);
+            }
+           else
+            {
+                head = "";
+            }
+            string[] cls = new string[10];
+            string[] unit = new string[14];
+            string[] cent = new string[3];
+            cls[0] = "零";
+            cls[1] = "壹";
+            cls[2] = "贰";
+            cls[3] = "叁";
+            cls[4] = "肆";
+            cls[5] = "伍";
+            cls[6] = "陆";
+            cls[7] = "柒";
+            cls[8] = "捌";
+            cls[9] = "玖";
+            unit[0] = "元";
+            unit[1] = "拾";
+            unit[2] = "佰";
+            unit[3] = "仟";
+            unit[4] = "万";
+            unit[5] = "拾";
+            unit[6] = "佰";
+            unit[7] = "仟";
+            unit[8] = "亿";
+            unit[9] = "拾";
+            unit[10] = "佰";
+            unit[11] = "仟";
+            unit[12] = "万";
+            cent[0] = "元";
+            cent[1] = "角";
+            cent[2] = "分";
+            string s = null;
+            string d = null;
+            string zero = "整";
+            s = "";
+            d = "";
+            string calString = number.ToString();
+            int pos = calString.IndexOf(".");
+            if (pos == -1)
+            {
+                d = cent[0] + zero;
+            }
+            else
+            {
+                string str = Strings.Trim(calString.Substring(checked(pos + 1)));
+                int num = 1;
+                string text = str;
+                for (int i = 0; i < text.Length; i = checked(i + 1))
+                {
+                    string ch = Conversions.ToString(text[i]);
+                    d = d + cls[Conversions.ToInteger(ch)] + cent[num];
+                    num = checked(num + 1);
+                }
+                d = d.Replace("零分", "整");
+                d = d.Replace("零角", "零");
+                d = d.Replace("零零", "");
+                d = d.Replace("零整", "整");
+                if (d.Length == 0 | d.Length == 2)
+                {
+                    d += "整";
+                }
+            }
+            string str2 = Strings.Trim(calString).Substring(0, Conversions.ToInteger(Interaction.IIf(pos == -1, calString.Length, pos)));
+            if (str2.Length > 13)
+            {
+                return "数字太大，本程序无法转换" + calString;
+            }
+            int num2 = checked(str2.Length - 1);
+            string text2 = str2;
+            for (int j = 0; j < text2.Length; j = checked(j + 1))
+            {
+                string ch = Conversions.ToString(text2[j]);
+                s = s + cls[Conversions.ToInteger(ch)] + unit[num2];
+                num2 = checked(num2 - 1);
+            }
+            s = s.Replace("零拾", "零");
+            s = s.Replace("零佰", "零");
+            s = s.Replace("零仟", "零");
+            string str3 = s + d;
+            bool flag = false;
+            d = "";
+            string ch2 = "";
+            string text3 = str3;
+            for (int k = 0; k < text3.Length; k = checked(k + 1))
+            {
+                str2 = Conversions.ToString(text3[k]);
+                if (Operators.CompareString(str2, "零", false) == 0)
+                {
+                    flag = true;
+                    ch2 = "";
+                }
+                else
+                {
+                    if (flag)
+                    {
+                        ch2 = "零" + str2;
+                        flag = false;
+                    }
+                    else
+                    {
+                        ch2 = str2;
+                    }
+                }
+                d += ch2;
+            }
+            d = d.Replace("零万", "万");
+            d = d.Replace("零亿", "亿");
+            d = d.Replace("零元", "元");
+            d = d.Replace("元元", "元");
+            str3 = d;
+            return head + str3;
+        }
+
+        public int[] GetSelectedRows(DataGridView g)
+        {
+            int[] GetSelectedRows;
+            try
+            {
+                DataGridViewCell dc = g.CurrentCell;
+                if (dc == null)
+                {
+                    GetSelectedRows = null;
+                }
+                else
+                {
+                    List<int> rows = new List<int>();
+                    IEnumerator enumerator = g.SelectedCells.GetEnumerator();
+                    while (enumerator.MoveNext())
+                    {
+                        dc = (DataGridViewCell)enumerator.Current;
+                        bool blnAdd = true;
+                        int endindex = rows.Count - 1;
+                        for (int i = 0; i <= endindex; i++)
+                        {
+                            if (dc.RowIndex == rows[i])
+                            {
+                                blnAdd = false;
+                                break;
+                            }
+                        }
+                        if (blnAdd)
+                        {
+                            rows.Add(dc.RowIndex);
+                        }
+                    }
+                    GetSelectedRows = rows.ToArray();
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetSelectedRows = null;
+                ProjectData.ClearProjectError();
+            }
+            return GetSelectedRows;
+        }
+
+        public void ExcelToGrid(object xlSheet, DataGridView grid, int starRow = 1, int endRow = 0, string ExcelColList = "")
+        {
+            try
+            {
+                int dgvTmpCol = grid.Columns.Count;
+                bool blnAllCol = Operators.CompareString(ExcelColList, "", false) == 0;
+                int[] ExclClos;
+                int cloCount;
+                if (blnAllCol)
+                {
+                    cloCount = dgvTmpCol;
+                    ExclClos = new int[checked((cloCount - 1) + 1)];
+                    int endIndex1 = checked(dgvTmpCol - 1);
+                    int j = 0;
+                    while (j <= endIndex1)
+                    {
+                        ExclClos[j] = checked(j + 1);
+                        j = checked(j + 1);
+                    }
+                }
+                else
+                {
+                    string[] arrCols = ExcelColList.Split(new char[]
+                    {
+                        ','
+                    });
+                    cloCount = Math.Min(arrCols.Count<string>(), grid.Columns.Count);
+                    ExclClos = new int[checked((cloCount - 1) + 1)];
+                    int j = checked(cloCount - 1);
+                    for (int i = 0; i <= j; i = checked(i + 1))
+                    {
+                        ExclClos[i] = Conversions.ToInteger(arrCols[i]);
+                    }
+                }
+                DataGridView dgvTmp = grid;
+                if (endRow <= 0)
+                {
+                    object lastCell = NewLateBinding.LateGet(NewLateBinding.LateGet(xlSheet, null, "Cells", new object[0], null, null, null), null, "Find", new object[] { 1, -4123, 2, "*" }, new string[] { "SearchOrder", "LookIn", "SearchDirection" }, null, null);
+                    endRow = Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(lastCell, null, "EntireRow", new object[0], null, null, null), null, "Row", new object[0], null, null, null));
+                }
+                int endIndex = endRow;
+                for (int num = starRow; num <= endIndex; num = checked(num + 1))
+                {
+                    int rowIndex = dgvTmp.Rows.Add();
+                    int num2 = checked(cloCount - 1);
+                    int j = 0;
+                    while (j <= num2)
+                    {
+                        DataGridViewCell cell = dgvTmp.Rows[rowIndex].Cells[j];
+                        object[] array = new object[] { num, ExclClos[j] };
+                        bool[] copyBack = new bool[]
+						{
+							true,
+							true
+						};
+                        object obj = NewLateBinding.LateGet(xlSheet, null, "cells", array, null, null, copyBack);
+                        if (copyBack[0])
+                        {
+                            num = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(array[0]));
+                        }
+                        if (copyBack[1])
+                        {
+                            ExclClos[j] = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(array[1]));
+                        }
+                        cell.Value = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(obj, null, "value", new object[0], null, null, null));
+                        j = checked(j + 1);
+                    }
+                }
+                dgvTmp = null;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public string SerializeDataTableXml(DataTable dt)
+        {
+            string SerializeDataTableXml;
+            try
+            {
+                StringBuilder sb = new StringBuilder();
+                XmlWriter writer = XmlWriter.Create(sb);
+                XmlSerializer xmlSerializer = new XmlSerializer(typeof(DataTable));
+                xmlSerializer.Serialize(writer, dt);
+                writer.Close();
+                SerializeDataTableXml = sb.ToString();
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                SerializeDataTableXml = "";
+                ProjectData.ClearProjectError();
+            }
+            return SerializeDataTableXml;
+        }
+
+        public DataTable DeserializeDataTable(string _Xml)
+        {
+            DataTable DeserializeDataTable;
+            try
+            {
+                if (Operators.CompareString(_Xml, "", false) == 0)
+                {
+                    DeserializeDataTable = null;
+                }
+                else
+                {
+                    StringReader sr = new StringReader(_Xml);
+                    XmlReader writer = XmlReader.Create(sr);
+                    XmlSerializer xmlSerializer = new XmlSerializer(typeof(DataTable));
+                    DataTable _dt = (DataTable)xmlSerializer.Deserialize(writer);
+                    DeserializeDataTable = _dt;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                DeserializeDataTable = null;
+                ProjectData.ClearProjectError();
+            }
+            return DeserializeDataTable;
+        }
+
+        // 去重stringArr
+        public string[] DeleteStrRpeat(string[] Strs)
+        {
+            List<string> getList = new List<string>();
+            foreach (string x in Strs)
+            {
+                if (!getList.Contains(x))
+                    getList.Add(x);
+            }
+            return getList.ToArray();
+        }
+
+        // 去重IntArr
+        public int[] DeleteIntRpeat(int[] Ints)
+        {
+            List<int> getList = new List<int>();
+            foreach (int x in Ints)
+            {
+                if (!getList.Contains(x))
+                    getList.Add(x);
+            }
+            return getList.ToArray().Distinct<int>().ToArray<int>();
+        }
+
+        // 按照字符长度添加回车字符
+        public string CharAddCrlf(string Str, int Strlen, string AddStr)
+        {
+            string CharAddCrlf;
+            try
+            {
+                string RetStr = "";
+                int cnt = 1;
+                int endindex = Strings.Len(Str);
+                for (int i = 1; i <= endindex; i++)
+                {
+                    string chr = Strings.Mid(Str, i, 1);
+                    if (cnt == Strlen)
+                    {
+                        RetStr = RetStr + chr + AddStr;
+                        cnt = 1;
+                        continue;
+                    }
+                    RetStr += chr;
+                    if ((Strings.AscW(chr) > -40870 & Strings.AscW(chr) < -19967) | (Strings.AscW(chr) < 40870 & Strings.AscW(chr) > 19967))
+                        cnt = checked(cnt + 2);
+                    else
+                        cnt = checked(cnt + 1);
+                }
+                CharAddCrlf = RetStr;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                CharAddCrlf = "";
+                ProjectData.ClearProjectError();
+            }
+            return CharAddCrlf;
+        }
+
+        public void SetDtCols(ref DataTable dt, string colNames)
+        {
+            string[] cols = colNames.Replace(" ", "").Replace("，", ",").Split(new char[]
+	   {
+		    ','
+	   });
+            int num = checked(cols.Count<string>() - 1);
+            for (int i = 0; i <= num; i = checked(i + 1))
+            {
+                dt.Columns.Add(cols[i]);
+            }
+        }
+
+        public double GetZZSshuilv(double 含税总额, double 税额)
+        {
+            double GetZZSshuilv;
+            try
+            {
+                if (Math.Abs(含税总额) > 0.0001)
+                {
+                    GetZZSshuilv = (税额 / (含税总额 - 税额));
+                }
+                else
+                    GetZZSshuilv = 100.0;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetZZSshuilv = 100.0;
+                ProjectData.ClearProjectError();
+            }
+            return GetZZSshuilv;
+        }
+
+        public double getZZS(double 含税总额, double 税率 = 0.09)
+        {
+            double getZZS;
+            try
+            {
+                getZZS = 含税总额 / (1.0 + 税率) * 税率;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                getZZS = 0.0;
+                ProjectData.ClearProjectError();
+            }
+            return getZZS;
+        }
+
+        public double[] GetGridWidths(DataGridView grid, bool UnVisible = true)
+        {
+            double[] GetGridWidths;
+            try
+            {
+                int fieldCount = grid.Columns.Count;
+                double[] _GridWidths = null;
+                int j = 0;
+                if (UnVisible)
+                {
+                    int num = checked(fieldCount - 1);
+                    for (int i = 0; i <= num; i++)
+                    {
+                        if (grid.Columns[i].Visible)
+                        {
+                            _GridWidths = (double[])Utils.CopyArray(_GridWidths, new double[checked(j + 1)]);
+                            _GridWidths[j] = grid.Columns[i].Width;
+                            j = checked(j + 1);
+                        }
+                    }
+                }
+                else
+                {
+                    int num = checked(fieldCount - 1);
+                    for (int i = 0; i <= num; i++)
+                    {
+                        _GridWidths = (double[])Utils.CopyArray(_GridWidths, new double[checked(j + 1)]);
+                        _GridWidths[j] = grid.Columns[i].Width;
+                        j = checked(j + 1);
+                    }
+                }
+                GetGridWidths = _GridWidths;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetGridWidths = null;
+                ProjectData.ClearProjectError();
+            }
+            return GetGridWidths;
+        }
+
+        public byte[] getCellAlignment(DataGridView grid, bool UnVisible = true)
+        {
+            byte[] getCellAlignment;
+            try
+            {
+                int fieldCount = grid.Columns.Count;
+                byte[] _Alignment = null;
+                int j = 0;
+                if (UnVisible)
+                {
+                    int num = checked(fieldCount - 1);
+                    for (int i = 0; i <= num; i++)
+                    {
+                        if (grid.Columns[i].Visible)
+                        {
+                            _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[checked(j + 1)]);
+                            _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, RuntimeHelpers.GetObjectValue(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0))));
+                            j = checked(j + 1);
+                        }
+                    }
+                }
+                else
+                {
+                    int num = checked(fieldCount - 1);
+                    for (int i = 0; i <= num; i++)
+                    {
+                        _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[checked(j + 1)]);
+                        _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, RuntimeHelpers.GetObjectValue(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0))));
+                        j = checked(j + 1);
+                    }
+                }
+                getCellAlignment = _Alignment;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                getCellAlignment = null;
+                ProjectData.ClearProjectError();
+            }
+            return getCellAlignment;
+        }
+
+        public bool IntInArr(int[] Arr, int targetValue)
+        {
+            if (Arr != null)
+            {
+                int[] array = Arr;
+                for (int i = 0; i < array.Length; i = checked(i + 1))
+                {
+                    string n = Conversions.ToString(array[i]);
+                    if (Conversions.ToDouble(n) == (double)((long)targetValue))
+                    {
+                        return true;
+                    }
+                }
+            }
+            return false;
+        }
+
+        public DataTable SetGridToDataTable(object g, bool UnVisible = true, bool suojin = false, int[] usedCols = null, int[] NumberCols = null, bool No0 = true, bool geshihua = true, int MaxRow = 0)
+        {
+            DataTable SetGridToDataTable;
+            try
+            {
+                int fieldCount = Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Columns", new object[0], null, null, null), null, "Count", new object[0], null, null, null));
+                bool TmpByte;
+                int rowCount;
+                if (MaxRow == 0)
+                {
+                    rowCount = Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Rows", new object[0], null, null, null), null, "Count", new object[0], null, null, null));
+                }
+                else
+                {
+                    rowCount = Math.Min(Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Rows", new object[0], null, null, null), null, "Count", new object[0], null, null, null)), checked(MaxRow + 1));
+                }
+                if (fieldCount > 0)
+                {
+                    DataTable _DataTable = new DataTable();
+                    int j;
+                    DataRow _DataRow;
+                    if (usedCols == null)
+                    {
+                        if (UnVisible)
+                        {
+                            int endindex = checked(fieldCount - 1);
+                            for (int i = 0; i <= endindex; i = checked(i + 1))
+                            {
+                                if (this.GridItemVisible(g, "Columns", i))
+                                {
+                                    this.AddGridHeaderToTable(g, _DataTable, i);
+                                }
+                            }
+                            int endIndex2 = checked(rowCount - 1);
+                            for (int i = 0; i <= endIndex2; i = checked(i + 1))
+                            {
+                                if (this.GridItemVisible(g, "Rows", i))
+                                {
+                                    _DataRow = _DataTable.Rows.Add(new object[0]);
+                                    j = 0;
+                                    int cnt = checked(fieldCount - 1);
+                                    for (int num = 0; num <= cnt; num = checked(num + 1))
+                                    {
+                                        TmpByte = this.IntInArr(NumberCols, num);
+                                        if (this.GridItemVisible(g, "Columns", num))
+                                        {
+                                            _DataRow[j] = this.GetGridCellValue(g, i, num, TmpByte, No0, geshihua);
+                                            j = checked(j + 1);
+                                        }
+                                    }
+                                    if (suojin)
+                                    {
+                                        this.IndentTreeRow(g, _DataRow, i);
+                                    }
+                                }
+                            }
+                        }
+                        else
+                        {
+                            int endindex = checked(fieldCount - 1);
+                            for (int i = 0; i <= endindex; i = checked(i + 1))
+                            {
+                                this.AddGridHeaderToTable(g, _DataTable, i);
+                            }
+                            int endIndex3 = checked(rowCount - 1);
+                            for (int i = 0; i <= endIndex3; i = checked(i + 1))
+                            {
+                                _DataRow = _DataTable.Rows.Add(new object[0]);
+                                j = 0;
+                                int cnt = checked(fieldCount - 1);
+                                for (int num = 0; num <= cnt; num = checked(num + 1))
+                                {
+                                    TmpByte = this.IntInArr(NumberCols, num);
+                                    _DataRow[j] = this.GetGridCellValue(g, i, num, TmpByte, No0, geshihua);
+                                    j = checked(j + 1);
+                                }
+                                if (suojin)
+                                {
+                                    this.IndentTreeRow(g, _DataRow, i);
+                                }
+                            }
+                        }
+                    }
+                    else
+                    {
+                        int endIndex = checked(usedCols.Count() - 1);
+                        for (int i = 0; i <= endIndex; i = checked(i + 1))
+                        {
+                            this.AddGridHeaderToTable(g, _DataTable, usedCols[i]);
+                        }
+                        int endIndex4 = checked(rowCount - 1);
+                        for (int i = 0; i <= endIndex4; i = checked(i + 1))
+                        {
+                            if (UnVisible && !this.GridItemVisible(g, "Rows", i))
+                            {
+                                continue;
+                            }
+                            _DataRow = _DataTable.Rows.Add(new object[0]);
+                            int endIndex5 = checked(usedCols.Count() - 1);
+                            for (int num = 0; num <= endIndex5; num = checked(num + 1))
+                            {
+                                TmpByte = this.IntInArr(NumberCols, num);
+                                _DataRow[num] = this.GetGridCellValue(g, i, usedCols[num], TmpByte, No0, geshihua);
+                            }
+                            if (suojin)
+                            {
+                                this.IndentTreeRow(g, _DataRow, i);
+                            }
+                        }
+                    }
+                    SetGridToDataTable = _DataTable;
+                }
+                else
+                {
+                    SetGridToDataTable = null;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
+                SetGridToDataTable = null;
+                ProjectData.ClearProjectError();
+            }
+            return SetGridToDataTable;
+        }
+
+        private bool GridItemVisible(object g, string collectionName, int index)
+        {
+            return Conversions.ToBoolean(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, collectionName, new object[] { index }, null, null, null), null, "Visible", new object[0], null, null, null));
+        }
+
+        private void AddGridHeaderToTable(object g, DataTable table, int colIndex)
+        {
+            string header = Conversions.ToString(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Columns", new object[] { colIndex }, null, null, null), null, "HeaderText", new object[0], null, null, null));
+            table.Columns.Add(header.Replace(" ", ""));
+        }
+
+        private object GetGridCellValue(object g, int rowIndex, int colIndex, bool isNumber, bool No0, bool geshihua)
+        {
+            object column = NewLateBinding.LateGet(g, null, "Columns", new object[] { colIndex }, null, null, null);
+            string typeName = column.GetType().Name;
+            object cell = NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Rows", new object[] { rowIndex }, null, null, null), null, "Cells", new object[] { colIndex }, null, null, null);
+            switch (typeName)
+            {
+                case "DataGridViewTextBoxColumn":
+                case "DataGridViewComboBoxColumn":
+                case "DataGridViewLinkColumn":
+                    if (isNumber)
+                    {
+                        return this.MyFormat(Conversions.ToDouble(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null)), 2, No0, geshihua);
+                    }
+                    return RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null));
+                case "DataGridViewProgressBarColumn":
+                    return Operators.ConcatenateObject(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null), "%");
+                case "DataGridViewCheckBoxColumn":
+                    if (Conversions.ToBoolean(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null)))
+                    {
+                        return "√";
+                    }
+                    return "×";
+                case "DataGridViewImageColumn":
+                    return "";
+                default:
+                    return RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null));
+            }
+        }
+
+        private void IndentTreeRow(object g, DataRow dataRow, int rowIndex)
+        {
+            object node = NewLateBinding.LateGet(g, null, "GetNodeForRow", new object[] { rowIndex }, null, null, null);
+            dataRow[0] = Operators.ConcatenateObject(Strings.Space(Conversions.ToInteger(Operators.SubtractObject(Operators.MultiplyObject(4, NewLateBinding.LateGet(node, null, "Level", new object[0], null, null, null)), 3))), dataRow[0]);
+        }
+
+        // 判断文件是否已关闭
+        public bool FileIsReady(string filepath)
+        {
+            bool FileIsReady;
+            try
+            {
+                File.Open(filepath, FileMode.Open).Close();
+                FileIsReady = true;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                FileIsReady = false;
+                ProjectData.ClearProjectError();
+            }
+            return FileIsReady;
+        }
+
+        // 长度不够给 字符串添加字符 chr
+        public string MyStringLen(string s, int strLen = 10, char chr = '0')
+        {
+            string MyStringLen;
+            try
+            {
+                if (Strings.Len(s) >= strLen)
+                {
+                    MyStringLen = s;
+                }
+                else
+                {
+                    MyStringLen = Strings.Right(new string(chr, strLen) + s, strLen);
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                MyStringLen = "";
+                ProjectData.ClearProjectError();
+            }
+            return MyStringLen;
+        }
+
+        //　将任何字符串计算成长度为32位的md5串
+        public string GetStrMD5(string str)
+        {
+            MD5 md5 = (MD5)CryptoConfig.CreateFromName("MD5");
+            UnicodeEncoding oUtf8Encoding = new UnicodeEncoding();
+            byte[] arrayBytes = oUtf8Encoding.GetBytes(Strings.Trim(str));
+            byte[] hashValue = md5.ComputeHash(arrayBytes);
+            return BitConverter.ToString(hashValue).Replace("-", "");
+        }
+
+        // 返回应用程序路径
+        public string AppPath(bool youHouZhui = true)
+        {
+            string GetAppPath;
+            try
+            {
+                if (youHouZhui)
+                {
+                    GetAppPath = AppDomain.CurrentDomain.SetupInformation.ApplicationBase;
+                }
+                else
+                {
+                    GetAppPath = Application.StartupPath;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetAppPath = "";
+                ProjectData.ClearProjectError();
+            }
+            return GetAppPath;
+        }
+
+        // 格式化前面n个字符
+        public string MyFormatStr(string s, int lLen = 4)
+        {
+            string MyFormatStr;
+            try
+            {
+                int getLen = Strings.Len(s);
+                if (getLen < lLen)
+                {
+                    MyFormatStr = s + Strings.Space(checked(lLen - getLen));
+                }
+                else
+                {
+                    MyFormatStr = Strings.Left(s, lLen);
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                MyFormatStr = Strings.Space(lLen);
+                ProjectData.ClearProjectError();
+            }
+            return MyFormatStr;
+        }
+
+        // 记录错误
+        public bool MsgErrorlog(string s, bool IsOnlyShow = false)
+        {
+            bool MsgErrorlog;
+            try
+            {
+                if (IsOnlyShow)
+                {
+                    Interaction.MsgBox(s, MsgBoxStyle.OkOnly, "温馨提示");
+                }
+                else
+                {
+                    string fileName = this.GetAppPath(true) + "\\bin\\Errorlog.txt";
+                    if (!WelteTor.My.MyProject.Computer.FileSystem.FileExists(fileName))
+                    {
+                        WelteTor.My.MyProject.Computer.FileSystem.WriteAllText(fileName, string.Empty, false);
+                    }
+                    WelteTor.My.MyProject.Computer.FileSystem.WriteAllText(fileName, s, true);
+                }
+                MsgErrorlog = true;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                MsgErrorlog = false;
+                ProjectData.ClearProjectError();
+            }
+            return MsgErrorlog;
+        }
+
+        // 返回应用程序路径
+        public string GetAppPath(bool youHouZhui = true)
+        {
+            string GetAppPath;
+            try
+            {
+                if (youHouZhui)
+                {
+                    GetAppPath = AppDomain.CurrentDomain.SetupInformation.ApplicationBase;
+                }
+                else
+                {
+                    GetAppPath = Application.StartupPath;
+                }
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetAppPath = "";
+                ProjectData.ClearProjectError();
+            }
+            return GetAppPath;
+        }
+
+        public DataTable FindTables(ref List<DataTable> tables, string dtName)
+        {
+            DataTable FindTables = null;
+            int endindex = checked(tables.Count - 1);
+            for (int x = 0; x <= endindex; x = checked(x + 1))
+            {
+                if (Operators.CompareString(tables[x].TableName, dtName, false) == 0)
+                {
+                    FindTables = tables[x];
+                    break;
+                }
+            }
+            return FindTables;
+        }
+
+        public double SumGrid(DataGridView g, int[] cols = null)
+        {
+            double SumGrid;
+            try
+            {
+                int colCount = checked(cols.Count() - 1);
+                double dblRet = 0.0;
+                int endindex = checked(g.Rows.Count - 1);
+                for (int nd = 0; nd <= endindex; nd = checked(nd + 1))
+                {
+                    int num = colCount;
+                    for (int i = 0; i <= num; i = checked(i + 1))
+                    {
+                        if (Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(g.Rows[nd].Cells[cols[i]].Value)))
+                            dblRet += Conversions.ToDouble(g.Rows[nd].Cells[cols[i]].Value);
+                    }
+                }
+                SumGrid = dblRet;
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                SumGrid = 0.0;
+                ProjectData.ClearProjectError();
+            }
+            return SumGrid;
+        }
+
+        public int GetOSBit()
+        {
+            int GetOSBit;
+            try
+            {
+                string val = string.Empty;
+                ConnectionOptions connOption = new ConnectionOptions();
+                ManagementScope mscope = new ManagementScope("\\\\localhost", connOption);
+                ObjectQuery oQuery = new ObjectQuery("select AddressWidth from Win32_Processor");
+                ManagementObjectSearcher mos = new ManagementObjectSearcher(mscope, oQuery);
+                IEnumerator enumerator = mos.Get().GetEnumerator();
+                while (enumerator.MoveNext())
+                {
+                    ManagementObject mo = (ManagementObject)enumerator.Current;
+                    val = mo["AddressWidth"].ToString();
+                }
+                GetOSBit = int.Parse(val);
+            }
+            catch (Exception localException)
+            {
+                ProjectData.SetProjectError(localException);
+                Exception ex = localException;
+                GetOSBit = 32;
+                ProjectData.ClearProjectError();
+            }
+            return GetOSBit;
+        }
+
+        public void SetCellValue(DataGridView g, int idColIndex, int idvalue, int valueColIndex, int SetValue)
+        {
+            DataGridView objDGV = g;
+            int endIndex = checked(objDGV.Rows.Count - 1);
+            for (int row = 0; row <= endIndex; row = checked(row + 1))
+            {
+                if (Operators.ConditionalCompareObjectEqual(g.Rows[row].Cells[idColIndex].Value, idvalue, false))
+                {
+                    g.Rows[row].Cells[valueColIndex].Value = SetValue;
+                    break;
+                }
+            }
+            objDGV = null;
+        }
+    }
+}
