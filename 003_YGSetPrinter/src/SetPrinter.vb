@@ -4,11 +4,11 @@ Imports YGPrintSettings
 ''' </summary>
 ''' <remarks></remarks>
 Public Class SetPrinter
-    Public Property P241sx As PrintSettings
-    Public Property PA4hx As PrintSettings
-    Public Property PA4sx As PrintSettings
-    Public Property PA3hx As PrintSettings
-    Public Property PA3sx As PrintSettings
+    Public Property P241sx As New PrintSettings
+    Public Property PA4hx As New PrintSettings
+    Public Property PA4sx As New PrintSettings
+    Public Property PA3hx As New PrintSettings
+    Public Property PA3sx As New PrintSettings
 
     ''' <summary>
     ''' 加载默认打印机的默认纸张

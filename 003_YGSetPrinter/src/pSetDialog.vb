@@ -146,7 +146,8 @@ Public Class pSetDialog
         printer.PrinterName = pPrinters.Text
 
         Dim pkSize(printer.PaperSizes.Count - 1) As PaperSize
-        printer.PaperSizes.CopyTo(pkSize, 0)
+        ' Mono 只实现了 ICollection 的 CopyTo
+        CType(printer.PaperSizes, ICollection).CopyTo(pkSize, 0)
 
         Dim dt As New DataTable
         dt.Columns.Add("id")
