@@ -20,6 +20,10 @@ Partial Class ygslgjMain
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
         Me.tsbOpen = New System.Windows.Forms.ToolStripButton()
         Me.tsbPageSet = New System.Windows.Forms.ToolStripButton()
+        Me.tsbPrint = New System.Windows.Forms.ToolStripButton()
+        Me.tsbExcel = New System.Windows.Forms.ToolStripButton()
+        Me.tsbText = New System.Windows.Forms.ToolStripButton()
+        Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.DataGridView1 = New System.Windows.Forms.DataGridView()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.ToolStrip1.SuspendLayout()
@@ -28,7 +32,7 @@ Partial Class ygslgjMain
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbOpen, Me.tsbPageSet})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbOpen, Me.tsbPageSet, Me.tsbPrint, Me.tsbExcel, Me.tsbText})
         Me.ToolStrip1.Name = "ToolStrip1"
         '
         'tsbOpen
@@ -42,6 +46,28 @@ Partial Class ygslgjMain
         Me.tsbPageSet.Image = Global.MeldelixAddProject.My.Resources.tools
         Me.tsbPageSet.Name = "tsbPageSet"
         Me.tsbPageSet.Text = "页面设置"
+        '
+        'tsbPrint
+        '
+        Me.tsbPrint.Image = Global.MeldelixAddProject.My.Resources.Image53
+        Me.tsbPrint.Name = "tsbPrint"
+        Me.tsbPrint.Text = "打印"
+        '
+        'tsbExcel
+        '
+        Me.tsbExcel.Image = Global.MeldelixAddProject.My.Resources.曲面
+        Me.tsbExcel.Name = "tsbExcel"
+        Me.tsbExcel.Text = "导出Excel"
+        '
+        'tsbText
+        '
+        Me.tsbText.Image = Global.MeldelixAddProject.My.Resources.拾取对象2
+        Me.tsbText.Name = "tsbText"
+        Me.tsbText.Text = "导出文本"
+        '
+        'SaveFileDialog1
+        '
+        Me.SaveFileDialog1.Filter = "文本文件|*.txt"
         '
         'DataGridView1
         '
@@ -70,5 +96,9 @@ Partial Class ygslgjMain
     Friend WithEvents tsbOpen As System.Windows.Forms.ToolStripButton
     Friend WithEvents tsbPageSet As System.Windows.Forms.ToolStripButton
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents tsbPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbExcel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbText As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
 End Class

@@ -64,6 +64,9 @@ Public Class MyPrinter
 
     Public Sub LoadDoc(ByRef PrintDoc As System.Drawing.Printing.PrintDocument)
         _PrintDoc = PrintDoc
+        ' 页码列表随每次排版重建,一页一项
+        AddHandler PrintDoc.BeginPrint, Sub() Tsb3.Items.Clear()
+        AddHandler PrintDoc.PrintPage, Sub() Tsb3.Items.Add(Tsb3.Items.Count + 1)
         PrintPreviewControl1.Document = PrintDoc
         ToolStripButton2.ToolTipText = "当前打印机：" & _ptSet.PrintName
     End Sub

@@ -1,0 +1,38 @@
+Imports FenbeVex
+Imports ZXing
+
+Public Class SMprintTests
+
+    <Test>
+    Public Sub DxNumberWritesAmountsInCapitals()
+        Assert.That(SMprint.DxNumber(0.004), [Is].EqualTo("零元整"))
+        Assert.That(SMprint.DxNumber(105), [Is].EqualTo("壹佰零伍元整"))
+        Assert.That(SMprint.DxNumber(-12.5), [Is].EqualTo("负壹拾贰元伍角整"))
+        Assert.That(SMprint.DxNumber(1000.38), [Is].EqualTo("壹仟元叁角捌分"))
+        Assert.That(SMprint.DxNumber(10000000000000), Does.StartWith("数字太大"))
+    End Sub
+
+    <Test>
+    Public Sub MyFormatDropsTinyFractions()
+        Assert.That(SMprint.MyFormat(12.004), [Is].EqualTo("12"))
+        Assert.That(SMprint.MyFormat(12.5), [Is].EqualTo("12.50"))
+        Assert.That(SMprint.MyFormat(12.004, 2, False), [Is].EqualTo("12.00"))
+    End Sub
+
+    <Test>
+    Public Sub CharAddCrlfBreaksByDisplayWidth()
+        Assert.That(SMprint.CharAddCrlf("abcdef", 3, "|"), [Is].EqualTo("abc|def|"))
+        Assert.That(SMprint.CharAddCrlf("工程款ab", 3, "|"), [Is].EqualTo("工程|款a|b"))
+        Assert.That(SMprint.CharAddCrlf("", 3, "|"), [Is].EqualTo(""))
+    End Sub
+
+    <Test>
+    Public Sub BarcodeReadsBackToItsText()
+        Dim img As Image = Nothing
+        Dim data = SMprint.GetBarCode(300, 80, CType(28, BarcodeLib.TYPE), "FK.12.34", img)
+        Assert.That(data.Length, [Is].GreaterThan(0))
+        Dim result = New BarcodeReader().Decode(DirectCast(img, Bitmap))
+        Assert.That(result.Text, [Is].EqualTo("FK.12.34"))
+        Assert.That(result.BarcodeFormat, [Is].EqualTo(BarcodeFormat.CODE_128))
+    End Sub
+End Class
