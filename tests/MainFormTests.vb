@@ -10,9 +10,12 @@ Public Class MainFormTests
             Dim g = f.DataGridView1
             Assert.That(g.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText),
                         [Is].EqualTo({"文字1", "文字2", "楼层", "部位", "编号", "名称", "规格", "单位", "公式", "系数", "数量", "预留量", "合计"}))
-            g.Rows.Add(2)
-            g.Rows(0).Cells("公式").Value = "2*3[长]"
-            g.Rows(1).Cells("公式").Value = "2*(3"
+            For Each typed In {"2*3[长]", "2*(3"}.Select(Function(text, i) (text, i))
+                g.CurrentCell = g.Rows(g.NewRowIndex).Cells("公式")
+                g.BeginEdit(True)
+                g.EditingControl.Text = typed.text
+                g.EndEdit()
+            Next
             Assert.That(g.Rows(0).Cells("数量").Value, [Is].EqualTo("6"))
             Assert.That(g.Rows(1).Cells("数量").Value, [Is].EqualTo("(公式错误)"))
         End Using

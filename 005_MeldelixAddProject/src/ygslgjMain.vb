@@ -24,7 +24,8 @@ Public Class ygslgjMain
     Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
         If e.RowIndex < 0 OrElse DataGridView1.Columns(e.ColumnIndex).Name <> "公式" Then Return
         Dim row = DataGridView1.Rows(e.RowIndex)
-        row.Cells("数量").Value = GsZhi(DeleteBeiZhu(row.Cells("公式").Value))
+        ' 正在编辑的新行其值尚未写入Value,故取编辑后的文字
+        row.Cells("数量").Value = GsZhi(DeleteBeiZhu(row.Cells("公式").EditedFormattedValue))
     End Sub
 
     Private Sub TsbOpen_Click(sender As Object, e As EventArgs) Handles tsbOpen.Click
