@@ -100,6 +100,7 @@ namespace LocalCacheDateVersion
         /// </summary>
         public void SaveLocalCacheDate(int TableID, DataTable CacheDate)
         {
+            My.MyProject.Computer.FileSystem.CreateDirectory(_AppPath + @"bin\LocalCacheDate");
             CacheDate.WriteXml(_AppPath + @"bin\LocalCacheDate\n" + Conversions.ToString(TableID) + ".xml", XmlWriteMode.WriteSchema, true);
         }
     }

@@ -720,7 +720,8 @@ namespace WelteTor
                 int endindex = treeX.Nodes.Count - 1;
                 for (int nd = 0; nd <= endindex; nd++)
                 {
-                    _NodeList[Information.UBound(_NodeList, 1)] = treeX.Nodes[nd];
+                    SNode = treeX.Nodes[nd];
+                    _NodeList[Information.UBound(_NodeList, 1)] = SNode;
                     GetAllChildNode(SNode, ref myChildNodes);
                     if (myChildNodes != null)
                     {
@@ -731,9 +732,11 @@ namespace WelteTor
                             _NodeList[Microsoft.VisualBasic.Information.UBound(_NodeList, 1)] = myChildNodes[i];
                         }
                     }
+                    // 留一个空位给下一个根节点,循环后去掉
+                    _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) + 1) + 1]);
                     myChildNodes = null;
                 }
-                if (Information.UBound(myChildNodes, 1) > 0)
+                if (Information.UBound(_NodeList, 1) > 0)
                 {
                     _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) - 1) + 1]);
                     GetTreeNode = _NodeList;
@@ -877,7 +880,9 @@ namespace WelteTor
             bool SaveRichboxToWord;
             try
             {
-                RichBox.LoadFile(wordPath);
+                StreamWriter sr = new StreamWriter(wordPath, true);
+                sr.Write(RichBox.Rtf);
+                sr.Close();
                 SaveRichboxToWord = true;
             }
             catch (Exception localException)
@@ -895,9 +900,7 @@ namespace WelteTor
             bool ReadWordToRichbox;
             try
             {
-                StreamWriter sr = new StreamWriter(wordPath, true);
-                sr.Write(RichBox.Rtf);
-                sr.Close();
+                RichBox.LoadFile(wordPath);
                 ReadWordToRichbox = true;
             }
             catch (Exception localException)
@@ -1121,8 +1124,8 @@ namespace WelteTor
                             int num2 = checked(rowIndex + rows.Count);
                             for (i = loopTo; i <= num2; i = checked(i + 1))
                             {
-                                grid.Rows[i].Height = grid.Rows[checked(rowIndex + rows.Count + 1)].Height;
-                                grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + rows.Count + 1)].DefaultCellStyle;
+                                grid.Rows[i].Height = grid.Rows[checked(rowIndex + rows.Count)].Height;
+                                grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + rows.Count)].DefaultCellStyle;
                             }
                         }
                     }
@@ -1143,8 +1146,8 @@ namespace WelteTor
                         int num2 = checked(rowIndex + grid.SelectedRows.Count);
                         for (int i = loopTo; i <= num2; i = checked(i + 1))
                         {
-                            grid.Rows[i].Height = grid.Rows[checked(rowIndex + grid.SelectedRows.Count + 1)].Height;
-                            grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + grid.SelectedRows.Count + 1)].DefaultCellStyle;
+                            grid.Rows[i].Height = grid.Rows[checked(rowIndex + grid.SelectedRows.Count)].Height;
+                            grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + grid.SelectedRows.Count)].DefaultCellStyle;
                         }
                     }
                 }
@@ -1475,7 +1478,7 @@ namespace WelteTor
             string zero = "整";
             s = "";
             d = "";
-            string calString = number.ToString();
+            string calString = Math.Round(number, 2, MidpointRounding.AwayFromZero).ToString();
             int pos = calString.IndexOf(".");
             if (pos == -1)
             {
