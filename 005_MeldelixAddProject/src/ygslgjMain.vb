@@ -1,11 +1,25 @@
 Imports System.Drawing.Printing
 Imports FenbeVex
+Imports YGAppSettingClass
+Imports YGCoUserClass
 
 Public Class ygslgjMain
     ''' <summary>要打印的列(从1起)</summary>
     Private printColumns As List(Of Integer) = Enumerable.Range(1, 13).ToList()
+    ''' <summary>程序的设置与登录的用户,启动时建立一次</summary>
+    Friend gApp As YGAppSetting
+    Friend gUser As YGCoUser
+
+    ''' <summary>由 app.config 建立程序的设置</summary>
+    Friend Shared Function AppSetting() As YGAppSetting
+        Dim con = ConfigurationManager.ConnectionStrings("YG")
+        Return New YGAppSetting With {.GCon = con.ConnectionString, .GProvider = con.ProviderName, .AppPath = GetAppPath(True),
+            .GFileStore = IO.Path.Combine(GetAppPath(True), ConfigurationManager.AppSettings("FileStore"))}
+    End Function
 
     Private Sub YgslgjMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        gApp = AppSetting()
+        gUser = SignInUser(gApp, CInt(ConfigurationManager.AppSettings("UserID")))
         ' 表格的列即打印对话框所列的列
         Using dlg As New Dialog1(New List(Of Integer))
             For Each item As String In dlg.CheckedListBox2.Items

@@ -290,6 +290,8 @@ Public Class YGSub
                 iDt = Nothing
             Else
                 iDt = sqlData.GetSqlDataByQuick(sql)
+                ' 缓存文件以TableID为表名,读回时才对得上
+                iDt.TableName = TableID
                 iLocalCache.SaveLocalCacheDateVersionValue(TableID, intS)
                 iLocalCache.SaveLocalCacheDate(TableID, iDt)
             End If
