@@ -2,7 +2,7 @@
 -- Flags that the SQL compares with 1 are integers. Names are unquoted, as in the program's SQL.
 drop table if exists project, work, userx, UserLevel, userPW, pw, ServerDateVersion, fiels, fielsData, danweiku,
     Contract, jiesuanlist, wkjindu, 工程款批款, 零星扣款单, 签证申报, sp审批, sp流程类型, sp流程明细, weixiumulu, weixiu,
-    weixiuZhifu, 售后维修, yusuanList, wkToubiao, 工程立项, 工程验收, work保修管理记录 cascade;
+    weixiuZhifu, 售后维修, yusuanList, wkToubiao, 工程立项, 工程验收, work保修管理记录, 审批人, 签名 cascade;
 
 create table project (id serial primary key, pid int not null default 0, coid int not null default 0, name varchar(200) not null default '',
     isclear int not null default 0, imgid int not null default 0, Darea numeric(18,2) not null default 0, Jarea numeric(18,2) not null default 0,
@@ -77,3 +77,8 @@ create table 工程验收 (id serial primary key, wkid int not null default 0, c
     是竣工 int not null default 0, name varchar(200) not null default '', text text not null default '', isOK int not null default 0);
 create table work保修管理记录 (id serial primary key, wkid int not null default 0, userid int not null default 0,
     crdate timestamp not null default localtimestamp, tag text not null default '');
+-- The approvers of each form type, in order, and the signatures given on a record (tbid: the record's table).
+create table 审批人 (id serial primary key, coid int not null default 0, type int not null default 0, 次序 int not null default 0,
+    userid int not null default 0);
+create table 签名 (id serial primary key, tbid int not null default 0, fid int not null default 0, userid int not null default 0,
+    crdate timestamp not null default localtimestamp, 意见 text not null default '', 同意 int not null default 0);

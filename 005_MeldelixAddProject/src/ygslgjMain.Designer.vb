@@ -23,6 +23,7 @@ Partial Class ygslgjMain
         Me.tsbPrint = New System.Windows.Forms.ToolStripButton()
         Me.tsbExcel = New System.Windows.Forms.ToolStripButton()
         Me.tsbText = New System.Windows.Forms.ToolStripButton()
+        Me.tsbForms = New System.Windows.Forms.ToolStripDropDownButton()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.DataGridView1 = New System.Windows.Forms.DataGridView()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
@@ -32,7 +33,7 @@ Partial Class ygslgjMain
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbOpen, Me.tsbPageSet, Me.tsbPrint, Me.tsbExcel, Me.tsbText})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbOpen, Me.tsbPageSet, Me.tsbPrint, Me.tsbExcel, Me.tsbText, Me.tsbForms})
         Me.ToolStrip1.Name = "ToolStrip1"
         '
         'tsbOpen
@@ -64,6 +65,12 @@ Partial Class ygslgjMain
         Me.tsbText.Image = Global.MeldelixAddProject.My.Resources.拾取对象2
         Me.tsbText.Name = "tsbText"
         Me.tsbText.Text = "导出文本"
+        '
+        'tsbForms
+        '
+        Me.tsbForms.Image = Global.MeldelixAddProject.My.Resources.刷新
+        Me.tsbForms.Name = "tsbForms"
+        Me.tsbForms.Text = "打印表单"
         '
         'SaveFileDialog1
         '
@@ -99,6 +106,7 @@ Partial Class ygslgjMain
     Friend WithEvents tsbPrint As System.Windows.Forms.ToolStripButton
     Friend WithEvents tsbExcel As System.Windows.Forms.ToolStripButton
     Friend WithEvents tsbText As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbForms As System.Windows.Forms.ToolStripDropDownButton
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
 End Class

@@ -2,6 +2,10 @@ Imports System.Drawing.Printing
 Imports FenbeVex
 Imports YGAppSettingClass
 Imports YGCoUserClass
+Imports YGData
+Imports YGPrintter
+Imports YGPrintter.YGPrint
+Imports YGSubs
 
 Public Class ygslgjMain
     ''' <summary>要打印的列(从1起)</summary>
@@ -33,6 +37,7 @@ Public Class ygslgjMain
         End If
         LoadPaper()
         ptSets = pA4hx
+        AddPrintForms()
     End Sub
 
     Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
@@ -122,4 +127,66 @@ Public Class ygslgjMain
     Private Sub TsbText_Click(sender As Object, e As EventArgs) Handles tsbText.Click
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then Call New PrintToSheet().GridToExcelNoFormat(DataGridView1, SaveFileDialog1.FileName)
     End Sub
+
+    ''' <summary>
+    ''' 打印表单菜单,一项一种表单:问记录的id,以程序的 gApp、gUser 建立其打印类,设好它所用的页面后画出并预览
+    ''' </summary>
+    Private Sub AddPrintForms()
+        Dim byId As New List(Of (Text As String, Print As Action(Of Integer))) From {
+            ("立项申请", Sub(id) Layout(New YGPrintLixiangClass(gApp, gUser)).PrintLixiiangShenqing(id)),
+            ("保修合格证明", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintBaoxiuHegeshu(id)),
+            ("保修管理报告", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintBaoxiuGuanliBaogao(id)),
+            ("竣工质量验收", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintZhiliangHegeZhengming(id)),
+            ("质量验收", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintZhiliangYanshou(id)),
+            ("结算审批表", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanShenpibiao(id, 0)),
+            ("结算审批表(内容)", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanShenpibiao(id, 1)),
+            ("结算审批表(简表)", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanShenpibiao(id, 2)),
+            ("结算书", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanXieyi(id)),
+            ("进度款申请表", Sub(id) Layout(New YGPrintJindu(gApp, gUser, pA4hx)).PrintShenqingbiao(id)),
+            ("工程款支付审批表", Sub(id) Layout(New YGPrintJindu(gApp, gUser, pA4hx)).PrintShenpibiao(id)),
+            ("资金计划", Sub(id) Call New YGPrintJindu(gApp, gUser, pA4hx).PrintZijinjihua(WorkChart(id))),
+            ("扣款通知单", Sub(id) Layout(New YGPrintKoukuan(gApp, gUser)).PrintKoukuandan(id)),
+            ("签证申请单", Sub(id) Layout(New YGPrintQianzhengdan(gApp, gUser)).PrintQianzhengShenqing(id)),
+            ("签证审批单", Sub(id) Layout(New YGPrintQianzhengdan(gApp, gUser)).PrintQianzhengDan(id)),
+            ("流程审批单", Sub(id) Layout(New YGPrintShenpiliucheng(gApp, gUser, Now)).PrintShenpiBaogao(id)),
+            ("维修申请表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintWeixiuShenqingbiao(id)),
+            ("维修支付申请表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintWeixiuZhifuShenqingbiao(id)),
+            ("保修申请表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintToushuDan(id)),
+            ("投诉处置表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintToushuChuzhiDan(id)),
+            ("预算书封面", Sub(id) Layout(New YGPrintYusuan(gApp, gUser)).PrintYusuanFengmian(id, True)),
+            ("报价书封面", Sub(id) Layout(New YGPrintYusuan(gApp, gUser)).PrintYusuanFengmian(id, False))}
+        For Each form In byId
+            tsbForms.DropDownItems.Add(form.Text, Nothing,
+                Sub()
+                    Dim id = New YGSub(gApp, gUser).InputText("", form.Text & ":记录的id")
+                    If IsNumeric(id) Then form.Print(CInt(id))
+                End Sub)
+        Next
+        tsbForms.DropDownItems.Add("开工令", Nothing,
+            Sub()
+                Dim ask = New YGSub(gApp, gUser)
+                Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintPrintKaiGongLing(ask.InputText("", "乙方"), ask.InputText("", "开工令内容"), ask.InputText("", "编号"), ask.InputText("", "甲方"))
+            End Sub)
+        tsbForms.DropDownItems.Add("自定义工程款支付审批表", Nothing, Sub() Call New YGzidingyishenpikuang(p241sx, gUser, gApp).DayinZidingyiShenpikuan(Nothing))
+    End Sub
+
+    ''' <summary>表单按A4竖向的页面设置画出</summary>
+    Private Shared Function Layout(printer As Object) As Object
+        printer.PrintSet = pA4sx
+        Return printer
+    End Function
+
+    ''' <summary>工程 wkid 各项金额的柱状图</summary>
+    Friend Function WorkChart(wkid As Integer) As DataVisualization.Charting.Chart
+        Dim chart As New DataVisualization.Charting.Chart With {.Size = New Size(800, 480)}
+        chart.ChartAreas.Add(New DataVisualization.Charting.ChartArea)
+        Dim series = chart.Series.Add("金额")
+        Dim dt = New MyData(gApp).GetSqlDataByQuick("select 合同总额, 完工产值, 应付进度款, 批款金额, 付款总额 from work where id = @p0", wkid)
+        If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
+            For Each col As DataColumn In dt.Columns
+                series.Points.AddXY(col.ColumnName, dt.Rows(0)(col))
+            Next
+        End If
+        Return chart
+    End Function
 End Class

@@ -1,5 +1,11 @@
 Imports BarcodeLib
-Module SMprint
+Imports YGAppSettingClass
+Imports YGCoUserClass
+Public Module SMprint
+ ''' <summary>
+ ''' 金额打印时是否按千位分组,取自 YGCoUser.GeShiHua
+ ''' </summary>
+ Public Geshihua As Boolean = True
  Public Const gLogo = "by: Sample Author Email:author@example.com;QQ:10000000"
 
  ''' <summary>
@@ -304,6 +310,21 @@ Public Function DxNumber(ByVal number As Double) As String
    strM = Jico
 
    Return (strNew & strM)
+End Function
+
+''' <summary>
+''' 某类表单的审批人姓名,按次序;不足 count 个的以空文字补足
+''' </summary>
+''' <param name="type">表单类型</param>
+''' <param name="count">至少返回的个数</param>
+Public Function 读取审批人(type As Integer, count As Integer, gApp As YGAppSetting, gUser As YGCoUser) As String()
+   Dim names As New List(Of String)
+   Dim dt = New YGData.MyData(gApp).GetSqlDataByQuick("select userx.text from 审批人 left join userx on 审批人.userid = userx.id where 审批人.type = @p0 and 审批人.coid = @p1 order by 审批人.次序", type, gUser.GCoID)
+   If dt IsNot Nothing Then names.AddRange(dt.Rows.Cast(Of DataRow).Select(Function(r) If(IsDBNull(r(0)), "", CStr(r(0)))))
+   Do While names.Count < count
+      names.Add("")
+   Loop
+   Return names.ToArray()
 End Function
 
 End Module

@@ -20,12 +20,18 @@ Namespace Global.YGData
             Return conn
         End Function
 
-        ''' <summary>执行查询,出错时返回 Nothing</summary>
-        Public Function GetSqlDataByQuick(sql As String) As DataTable
+        ''' <summary>执行查询,values 依次为参数 @p0, @p1 …;出错时返回 Nothing</summary>
+        Public Function GetSqlDataByQuick(sql As String, ParamArray values() As Object) As DataTable
             Try
                 Using conn = Connection(), da = factory.CreateDataAdapter()
                     da.SelectCommand = conn.CreateCommand()
                     da.SelectCommand.CommandText = sql
+                    For i = 0 To values.Length - 1
+                        Dim p = da.SelectCommand.CreateParameter()
+                        p.ParameterName = "@p" & i
+                        p.Value = values(i)
+                        da.SelectCommand.Parameters.Add(p)
+                    Next
                     Dim dt As New DataTable
                     da.Fill(dt)
                     Return dt

@@ -1343,4 +1343,12 @@ Public Class YGSub
             Return Nothing
         End Try
     End Function
+
+    ''' <summary>
+    ''' 一条记录上的签名:列1签名人,列2日期,列3意见,列4是否同意。tbType为表字典的枚举,onlyAgreed时只取同意的
+    ''' </summary>
+    Public Shared Function QianMingRead(fID As Integer, tbType As Integer, gApp As YGAppSetting, onlyAgreed As Boolean) As DataTable
+        Return New YGData.MyData(gApp).GetSqlDataByQuick("select 签名.id, userx.text, 签名.crdate, 签名.意见, 签名.同意 from 签名 left join userx on 签名.userid = userx.id" &
+            " where 签名.tbid = @p0 and 签名.fid = @p1 and (签名.同意 = 1 or @p2 = 0) order by 签名.crdate, 签名.id", tbType, fID, If(onlyAgreed, 1, 0))
+    End Function
 End Class

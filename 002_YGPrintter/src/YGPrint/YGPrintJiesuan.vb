@@ -135,7 +135,7 @@ Public Class YGPrintJiesuan
             If type = 0 Then
                 ' Only type 0 loads dlgwk, because only its handler reads amounts from dlgwk's
                 ' text boxes. A Nothing result ends the method before a handler is added.
-                dlgwk = SMprint.GetWorkInf(dt.Rows(0)(0), 0, 0, gApp, True)
+                dlgwk = GetWorkInf(dt.Rows(0)(0), 0, 0, gApp, True)
                 If dlgwk Is Nothing Then Exit Sub
                 ' Each call adds one more handler to PrintDoc. Only assigning PrintSet again
                 ' starts from a document with none.

@@ -1,6 +1,6 @@
 Imports System.Drawing.Printing
 Imports YGData
-Imports YGSetPrinter.SPrint
+Imports FenbeVex.SMprint
 Imports YGSubs
 Imports YGCoUserClass
 Imports YGAppSettingClass
