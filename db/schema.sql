@@ -62,8 +62,8 @@ create table weixiuZhifu (id serial primary key, wxid int not null default 0, cr
 create table 售后维修 (id serial primary key, userid int not null default 0, crdate timestamp not null default localtimestamp,
     手机号 varchar(20) not null default '', 姓名 varchar(50) not null default '', 地址 varchar(200) not null default '',
     规格型号 varchar(100) not null default '', 投诉问题 text not null default '', 已受理 int not null default 0, 受理日期 timestamp,
-    已核实 int not null default 0, 核实结果 text not null default '', 核实日期 timestamp, 处置方式 varchar(100) not null default '',
-    处置方法 text not null default '', 维修进度 text not null default '', 维修日期 timestamp, 完结 int not null default 0, 完结日期 timestamp,
+    已核实 int not null default 0, 核实结果 text not null default '', 核实日期 timestamp, 处置方式 int not null default 0,
+    处置方法 text not null default '', 维修进度 numeric(5,1) not null default 0, 维修日期 timestamp, 完结 int not null default 0, 完结日期 timestamp,
     隐藏 int not null default 0, 撤诉 int not null default 0, 撤诉日期 timestamp);
 create table yusuanList (id serial primary key, pjid int not null default 0, text varchar(200) not null default '',
     jine numeric(18,2) not null default 0, tag text not null default '');

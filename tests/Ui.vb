@@ -4,14 +4,21 @@ Imports System.Reflection
 
 ''' <summary>
 ''' 测试用:在 action 运行时答复它打开的窗口。消息框被关闭并记下其文字,其他新窗口交给 answer。
+''' 嵌套时只由最内层答复;answer 不在 Tick 中运行,它再弹出的窗口也能答复。
 ''' </summary>
 Module Ui
+    Private depth As Integer
+
     Function Answering(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
+        Dim failure As Exception = Nothing
         Dim seen = Application.OpenForms.Cast(Of Form).ToList()
+        depth += 1
+        Dim level = depth
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick,
                 Sub()
+                    If level <> depth Then Return
                     For Each f In Application.OpenForms.Cast(Of Form).ToList()
                         If seen.Contains(f) OrElse Not f.Visible Then Continue For
                         seen.Add(f)
@@ -20,13 +27,26 @@ Module Ui
                             texts.Add(text.GetValue(f))
                             f.Close()
                         ElseIf answer IsNot Nothing Then
-                            answer(f)
+                            f.BeginInvoke(New Action(
+                                Sub()
+                                    Try
+                                        answer(f)
+                                    Catch ex As Exception
+                                        failure = ex
+                                        f.Close()
+                                    End Try
+                                End Sub))
                         End If
                     Next
                 End Sub
             t.Start()
-            action()
+            Try
+                action()
+            Finally
+                depth -= 1
+            End Try
         End Using
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Return texts
     End Function
 

@@ -31,9 +31,9 @@ Friend Class 工程款支付审批表Dialog10
             tbxLeijiYingfuKuan.Focus()
             Exit Sub
         End If
-        If Not IsNumeric(tbxLeijiYingfuKuan.Text) Then
-            MsgBox("应付金额必须为数值")
-            tbxLeijiYingfuKuan.Focus()
+        If Not IsNumeric(tbxLeijiYifukuan.Text) Then
+            MsgBox("已付款金额必须为数值")
+            tbxLeijiYifukuan.Focus()
             Exit Sub
         End If
         If Not IsNumeric(tbxLeijiPiKuan.Text) Then

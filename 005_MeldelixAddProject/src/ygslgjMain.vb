@@ -132,29 +132,30 @@ Public Class ygslgjMain
     ''' 打印表单菜单,一项一种表单:问记录的id,以程序的 gApp、gUser 建立其打印类,设好它所用的页面后画出并预览
     ''' </summary>
     Private Sub AddPrintForms()
+        ' 表单都按A4竖向的页面设置画出
         Dim byId As New List(Of (Text As String, Print As Action(Of Integer))) From {
-            ("立项申请", Sub(id) Layout(New YGPrintLixiangClass(gApp, gUser)).PrintLixiiangShenqing(id)),
-            ("保修合格证明", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintBaoxiuHegeshu(id)),
-            ("保修管理报告", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintBaoxiuGuanliBaogao(id)),
-            ("竣工质量验收", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintZhiliangHegeZhengming(id)),
-            ("质量验收", Sub(id) Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintZhiliangYanshou(id)),
-            ("结算审批表", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanShenpibiao(id, 0)),
-            ("结算审批表(内容)", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanShenpibiao(id, 1)),
-            ("结算审批表(简表)", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanShenpibiao(id, 2)),
-            ("结算书", Sub(id) Layout(New YGPrintJiesuan(gApp, gUser)).PrintJiesuanXieyi(id)),
-            ("进度款申请表", Sub(id) Layout(New YGPrintJindu(gApp, gUser, pA4hx)).PrintShenqingbiao(id)),
-            ("工程款支付审批表", Sub(id) Layout(New YGPrintJindu(gApp, gUser, pA4hx)).PrintShenpibiao(id)),
+            ("立项申请", Sub(id) Call New YGPrintLixiangClass(gApp, gUser) With {.PrintSet = pA4sx}.PrintLixiiangShenqing(id)),
+            ("保修合格证明", Sub(id) Call New YGPrintBaoxiuqi(gApp, gUser) With {.PrintSet = pA4sx}.PrintBaoxiuHegeshu(id)),
+            ("保修管理报告", Sub(id) Call New YGPrintBaoxiuqi(gApp, gUser) With {.PrintSet = pA4sx}.PrintBaoxiuGuanliBaogao(id)),
+            ("竣工质量验收", Sub(id) Call New YGPrintBaoxiuqi(gApp, gUser) With {.PrintSet = pA4sx}.PrintZhiliangHegeZhengming(id)),
+            ("质量验收", Sub(id) Call New YGPrintBaoxiuqi(gApp, gUser) With {.PrintSet = pA4sx}.PrintZhiliangYanshou(id)),
+            ("结算审批表", Sub(id) Call New YGPrintJiesuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintJiesuanShenpibiao(id, 0)),
+            ("结算审批表(内容)", Sub(id) Call New YGPrintJiesuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintJiesuanShenpibiao(id, 1)),
+            ("结算审批表(简表)", Sub(id) Call New YGPrintJiesuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintJiesuanShenpibiao(id, 2)),
+            ("结算书", Sub(id) Call New YGPrintJiesuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintJiesuanXieyi(id)),
+            ("进度款申请表", Sub(id) Call New YGPrintJindu(gApp, gUser, pA4hx) With {.PrintSet = pA4sx}.PrintShenqingbiao(id)),
+            ("工程款支付审批表", Sub(id) Call New YGPrintJindu(gApp, gUser, pA4hx) With {.PrintSet = pA4sx}.PrintShenpibiao(id)),
             ("资金计划", Sub(id) Call New YGPrintJindu(gApp, gUser, pA4hx).PrintZijinjihua(WorkChart(id))),
-            ("扣款通知单", Sub(id) Layout(New YGPrintKoukuan(gApp, gUser)).PrintKoukuandan(id)),
-            ("签证申请单", Sub(id) Layout(New YGPrintQianzhengdan(gApp, gUser)).PrintQianzhengShenqing(id)),
-            ("签证审批单", Sub(id) Layout(New YGPrintQianzhengdan(gApp, gUser)).PrintQianzhengDan(id)),
-            ("流程审批单", Sub(id) Layout(New YGPrintShenpiliucheng(gApp, gUser, Now)).PrintShenpiBaogao(id)),
-            ("维修申请表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintWeixiuShenqingbiao(id)),
-            ("维修支付申请表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintWeixiuZhifuShenqingbiao(id)),
-            ("保修申请表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintToushuDan(id)),
-            ("投诉处置表", Sub(id) Layout(New YGPrintWeixiu(gApp, gUser)).PrintToushuChuzhiDan(id)),
-            ("预算书封面", Sub(id) Layout(New YGPrintYusuan(gApp, gUser)).PrintYusuanFengmian(id, True)),
-            ("报价书封面", Sub(id) Layout(New YGPrintYusuan(gApp, gUser)).PrintYusuanFengmian(id, False))}
+            ("扣款通知单", Sub(id) Call New YGPrintKoukuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintKoukuandan(id)),
+            ("签证申请单", Sub(id) Call New YGPrintQianzhengdan(gApp, gUser) With {.PrintSet = pA4sx}.PrintQianzhengShenqing(id)),
+            ("签证审批单", Sub(id) Call New YGPrintQianzhengdan(gApp, gUser) With {.PrintSet = pA4sx}.PrintQianzhengDan(id)),
+            ("流程审批单", Sub(id) Call New YGPrintShenpiliucheng(gApp, gUser, Now) With {.PrintSet = pA4sx}.PrintShenpiBaogao(id)),
+            ("维修申请表", Sub(id) Call New YGPrintWeixiu(gApp, gUser) With {.PrintSet = pA4sx}.PrintWeixiuShenqingbiao(id)),
+            ("维修支付申请表", Sub(id) Call New YGPrintWeixiu(gApp, gUser) With {.PrintSet = pA4sx}.PrintWeixiuZhifuShenqingbiao(id)),
+            ("保修申请表", Sub(id) Call New YGPrintWeixiu(gApp, gUser) With {.PrintSet = pA4sx}.PrintToushuDan(id)),
+            ("投诉处置表", Sub(id) Call New YGPrintWeixiu(gApp, gUser) With {.PrintSet = pA4sx}.PrintToushuChuzhiDan(id)),
+            ("预算书封面", Sub(id) Call New YGPrintYusuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintYusuanFengmian(id, True)),
+            ("报价书封面", Sub(id) Call New YGPrintYusuan(gApp, gUser) With {.PrintSet = pA4sx}.PrintYusuanFengmian(id, False))}
         For Each form In byId
             tsbForms.DropDownItems.Add(form.Text, Nothing,
                 Sub()
@@ -165,16 +166,10 @@ Public Class ygslgjMain
         tsbForms.DropDownItems.Add("开工令", Nothing,
             Sub()
                 Dim ask = New YGSub(gApp, gUser)
-                Layout(New YGPrintBaoxiuqi(gApp, gUser)).PrintPrintKaiGongLing(ask.InputText("", "乙方"), ask.InputText("", "开工令内容"), ask.InputText("", "编号"), ask.InputText("", "甲方"))
+                Call New YGPrintBaoxiuqi(gApp, gUser) With {.PrintSet = pA4sx}.PrintPrintKaiGongLing(ask.InputText("", "乙方"), ask.InputText("", "开工令内容"), ask.InputText("", "编号"), ask.InputText("", "甲方"))
             End Sub)
         tsbForms.DropDownItems.Add("自定义工程款支付审批表", Nothing, Sub() Call New YGzidingyishenpikuang(p241sx, gUser, gApp).DayinZidingyiShenpikuan(Nothing))
     End Sub
-
-    ''' <summary>表单按A4竖向的页面设置画出</summary>
-    Private Shared Function Layout(printer As Object) As Object
-        printer.PrintSet = pA4sx
-        Return printer
-    End Function
 
     ''' <summary>工程 wkid 各项金额的柱状图</summary>
     Friend Function WorkChart(wkid As Integer) As DataVisualization.Charting.Chart

@@ -65,7 +65,7 @@ Public Class YGPrintJiesuan
             Dim pz As PaperSize
             '' 设置纸张
             Dim pps(pst.PaperSizes.Count - 1) As PaperSize
-            pst.PaperSizes.CopyTo(pps, 0)
+            CType(pst.PaperSizes, ICollection).CopyTo(pps, 0)
             With pst
                 For i As Integer = 0 To pps.Count - 1
                     pz = pps(i)
@@ -1287,6 +1287,8 @@ Public Class YGPrintJiesuan
                 ' settlement. The else branch then lists every row on that one page.
                 If dtHetong.Rows.Count > 5 Then
                     ev.HasMorePages = True
+                Else
+                    pageNum = 1
                 End If
 
 
@@ -1832,7 +1834,7 @@ Public Class YGPrintJiesuan
                 ' The agreement text is tag2 of the same settlement, read in its own query.
                 dttxt = (New YGData.MyData(gApp)).GetSqlDataByQuick("select tag2 from jiesuanList where id = " & dtjiesuan.Rows(0)!id)
                 If dttxt.Rows.Count <= 0 Then
-                    dr = dtwk.Rows.Add
+                    dr = dttxt.Rows.Add
                     dr(0) = ""
                 End If
                 ev.Graphics.DrawString(dttxt.Rows(0)(0), New Font("宋体", 12, FontStyle.Regular), Brushes.Black, rectt, sf)

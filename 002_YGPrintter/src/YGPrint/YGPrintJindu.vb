@@ -103,7 +103,7 @@ Public Class YGPrintJindu
             Dim indx As Integer = 0
             Dim pazize As System.Drawing.Printing.PaperSize
             Dim pzs(ppts.PaperSizes.Count - 1) As Drawing.Printing.PaperSize
-            ppts.PaperSizes.CopyTo(pzs, 0)
+            CType(ppts.PaperSizes, ICollection).CopyTo(pzs, 0)
             With ppts
                 For i As Integer = 0 To pzs.Count - 1
                     pazize = pzs(i)
@@ -119,7 +119,7 @@ Public Class YGPrintJindu
                     ' If the printer has no paper with the configured name, a custom size is
                     ' created. PaperSize takes hundredths of an inch, so CInch must yield that
                     ' unit for PWidth and PHeight.
-                    pgss.PaperSize = New Drawing.Printing.PaperSize(_PrintSet.PName, SMprint.CInch(_PrintSet.PWidth), SMprint.CInch(_PrintSet.PHeight))
+                    pgss.PaperSize = New Drawing.Printing.PaperSize(_PrintSet.PName, SMprint.CInch(_PrintSet.PWidth, False), SMprint.CInch(_PrintSet.PHeight, False))
                 End If
 
                 .Copies = _PrintSet.Copys
@@ -300,11 +300,11 @@ Public Class YGPrintJindu
             If _PrintSet.PXY Then
                 ' In landscape, the configured paper height becomes the drawing width and the
                 ' configured width becomes the drawing height.
-                Pwidth = SMprint.CInch(_PrintSet.PHeight)
-                Pheigh = SMprint.CInch(_PrintSet.PWidth)
+                Pwidth = SMprint.CInch(_PrintSet.PHeight, False)
+                Pheigh = SMprint.CInch(_PrintSet.PWidth, False)
             Else
-                Pwidth = SMprint.CInch(_PrintSet.PWidth)
-                Pheigh = SMprint.CInch(_PrintSet.PHeight)
+                Pwidth = SMprint.CInch(_PrintSet.PWidth, False)
+                Pheigh = SMprint.CInch(_PrintSet.PHeight, False)
             End If
 
 
@@ -314,19 +314,19 @@ Public Class YGPrintJindu
                 ' margin is the larger of two values: the configured one, and the printer's
                 ' printable-area offset plus the 10-unit page margin. This keeps drawing out of
                 ' the strip the printer cannot reach.
-                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft + _PrintSet.PLeftRight), pgss.PrintableArea.Left + pgss.Margins.Left)
-                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop), pgss.PrintableArea.Top + pgss.Margins.Top)
+                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft + _PrintSet.PLeftRight, False), pgss.PrintableArea.Left + pgss.Margins.Left)
+                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop, False), pgss.PrintableArea.Top + pgss.Margins.Top)
                 ' The right margin is measured from the paper's right edge. Pwidth minus
                 ' PrintableArea.Right is the unprintable strip, and the page margin is added to
                 ' it. Example: Pwidth 827 and PrintableArea.Right 809 give 18 + 10 = 28, so any
                 ' configured right margin below 28 is raised to 28.
-                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight + _PrintSet.PLeftRight), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
-                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
+                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight + _PrintSet.PLeftRight, False), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
+                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom, False), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
             Else
-                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft), pgss.PrintableArea.Left + pgss.Margins.Left)
-                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop), pgss.PrintableArea.Top + pgss.Margins.Top)
-                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
-                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
+                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft, False), pgss.PrintableArea.Left + pgss.Margins.Left)
+                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop, False), pgss.PrintableArea.Top + pgss.Margins.Top)
+                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight, False), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
+                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom, False), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
             End If
 
             Dim frmPreview As New MyPrinter With {.AutoSizeMode = AutoSizeMode.GrowOnly, .WindowState = FormWindowState.Maximized, .ptSet = _PrintSet}
@@ -1377,24 +1377,24 @@ Public Class YGPrintJindu
             Dim pgss As PageSettings = PrintDoc.DefaultPageSettings
 
             If _PrintSet.PXY Then
-                Pwidth = SMprint.CInch(_PrintSet.PHeight)
-                Pheigh = SMprint.CInch(_PrintSet.PWidth)
+                Pwidth = SMprint.CInch(_PrintSet.PHeight, False)
+                Pheigh = SMprint.CInch(_PrintSet.PWidth, False)
             Else
-                Pwidth = SMprint.CInch(_PrintSet.PWidth)
-                Pheigh = SMprint.CInch(_PrintSet.PHeight)
+                Pwidth = SMprint.CInch(_PrintSet.PWidth, False)
+                Pheigh = SMprint.CInch(_PrintSet.PHeight, False)
             End If
 
 
             If _PrintSet.PIsCut Then
-                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft + _PrintSet.PLeftRight), pgss.PrintableArea.Left + pgss.Margins.Left)
-                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop), pgss.PrintableArea.Top + pgss.Margins.Top)
-                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight + _PrintSet.PLeftRight), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
-                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
+                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft + _PrintSet.PLeftRight, False), pgss.PrintableArea.Left + pgss.Margins.Left)
+                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop, False), pgss.PrintableArea.Top + pgss.Margins.Top)
+                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight + _PrintSet.PLeftRight, False), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
+                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom, False), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
             Else
-                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft), pgss.PrintableArea.Left + pgss.Margins.Left)
-                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop), pgss.PrintableArea.Top + pgss.Margins.Top)
-                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
-                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
+                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft, False), pgss.PrintableArea.Left + pgss.Margins.Left)
+                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop, False), pgss.PrintableArea.Top + pgss.Margins.Top)
+                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight, False), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
+                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom, False), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
             End If
 
             Dim frmPreview As New MyPrinter With {.AutoSizeMode = AutoSizeMode.GrowOnly, .WindowState = FormWindowState.Maximized, .ptSet = _PrintSet}
@@ -1744,7 +1744,7 @@ Public Class YGPrintJindu
         Dim indx As Integer = 0
         Dim pazize As System.Drawing.Printing.PaperSize
         Dim pzs(ppts.PaperSizes.Count - 1) As Drawing.Printing.PaperSize
-        ppts.PaperSizes.CopyTo(pzs, 0)
+        CType(ppts.PaperSizes, ICollection).CopyTo(pzs, 0)
         With ppts
             For i As Integer = 0 To pzs.Count - 1
                 pazize = pzs(i)
@@ -1757,7 +1757,7 @@ Public Class YGPrintJindu
             If isExist Then
                 pgss.PaperSize = ppts.PaperSizes(indx)
             Else
-                pgss.PaperSize = New Drawing.Printing.PaperSize(pA4hx.PName, SMprint.CInch(pA4hx.PWidth), SMprint.CInch(pA4hx.PHeight))
+                pgss.PaperSize = New Drawing.Printing.PaperSize(pA4hx.PName, SMprint.CInch(pA4hx.PWidth, False), SMprint.CInch(pA4hx.PHeight, False))
             End If
 
             .Copies = pA4hx.Copys
@@ -1778,25 +1778,25 @@ Public Class YGPrintJindu
 
         Dim pages As PageSettings = PrintDoc2.DefaultPageSettings
         If pA4hx.PXY Then
-            Pwidth = SMprint.CInch(pA4hx.PHeight)
-            Pheigh = SMprint.CInch(pA4hx.PWidth)
+            Pwidth = SMprint.CInch(pA4hx.PHeight, False)
+            Pheigh = SMprint.CInch(pA4hx.PWidth, False)
 
             ' In landscape the printable-area bounds are read on the portrait axes. The left
             ' margin comes from Top, the top from the right-side strip, the right from the bottom
             ' strip, and the bottom from Left. PIsCut and PLeftRight play no part in this chart
             ' report.
-            Pleft = Math.Max(SMprint.CInch(pA4hx.PLeft), pages.PrintableArea.Top + pages.Margins.Top)
+            Pleft = Math.Max(SMprint.CInch(pA4hx.PLeft, False), pages.PrintableArea.Top + pages.Margins.Top)
 
-            Ptop = Math.Max(SMprint.CInch(pA4hx.PTop), Pheigh - pages.PrintableArea.Right + pages.Margins.Right)
-            Pright = Math.Max(SMprint.CInch(pA4hx.PRight), Pwidth - pages.PrintableArea.Bottom + pages.Margins.Bottom)
-            Pbottom = Math.Max(SMprint.CInch(pA4hx.PBottom), pages.PrintableArea.Left + pages.Margins.Left)
+            Ptop = Math.Max(SMprint.CInch(pA4hx.PTop, False), Pheigh - pages.PrintableArea.Right + pages.Margins.Right)
+            Pright = Math.Max(SMprint.CInch(pA4hx.PRight, False), Pwidth - pages.PrintableArea.Bottom + pages.Margins.Bottom)
+            Pbottom = Math.Max(SMprint.CInch(pA4hx.PBottom, False), pages.PrintableArea.Left + pages.Margins.Left)
         Else
-            Pwidth = SMprint.CInch(pA4hx.PWidth)
-            Pheigh = SMprint.CInch(pA4hx.PHeight)
-            Pleft = Math.Max(SMprint.CInch(pA4hx.PLeft), pages.PrintableArea.Left + pages.Margins.Left)
-            Ptop = Math.Max(SMprint.CInch(pA4hx.PTop), pages.PrintableArea.Top + pages.Margins.Top)
-            Pright = Math.Max(SMprint.CInch(pA4hx.PRight), Pwidth - pages.PrintableArea.Right + pages.Margins.Right)
-            Pbottom = Math.Max(SMprint.CInch(pA4hx.PBottom), Pheigh - pages.PrintableArea.Bottom + pages.Margins.Bottom)
+            Pwidth = SMprint.CInch(pA4hx.PWidth, False)
+            Pheigh = SMprint.CInch(pA4hx.PHeight, False)
+            Pleft = Math.Max(SMprint.CInch(pA4hx.PLeft, False), pages.PrintableArea.Left + pages.Margins.Left)
+            Ptop = Math.Max(SMprint.CInch(pA4hx.PTop, False), pages.PrintableArea.Top + pages.Margins.Top)
+            Pright = Math.Max(SMprint.CInch(pA4hx.PRight, False), Pwidth - pages.PrintableArea.Right + pages.Margins.Right)
+            Pbottom = Math.Max(SMprint.CInch(pA4hx.PBottom, False), Pheigh - pages.PrintableArea.Bottom + pages.Margins.Bottom)
         End If
 
 
@@ -1893,24 +1893,24 @@ Public Class YGPrintJindu
             Dim pgss As PageSettings = PrintDoc.DefaultPageSettings
 
             If _PrintSet.PXY Then
-                Pwidth = SMprint.CInch(_PrintSet.PHeight)
-                Pheigh = SMprint.CInch(_PrintSet.PWidth)
+                Pwidth = SMprint.CInch(_PrintSet.PHeight, False)
+                Pheigh = SMprint.CInch(_PrintSet.PWidth, False)
             Else
-                Pwidth = SMprint.CInch(_PrintSet.PWidth)
-                Pheigh = SMprint.CInch(_PrintSet.PHeight)
+                Pwidth = SMprint.CInch(_PrintSet.PWidth, False)
+                Pheigh = SMprint.CInch(_PrintSet.PHeight, False)
             End If
 
 
             If _PrintSet.PIsCut Then
-                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft + _PrintSet.PLeftRight), pgss.PrintableArea.Left + pgss.Margins.Left)
-                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop), pgss.PrintableArea.Top + pgss.Margins.Top)
-                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight + _PrintSet.PLeftRight), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
-                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
+                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft + _PrintSet.PLeftRight, False), pgss.PrintableArea.Left + pgss.Margins.Left)
+                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop, False), pgss.PrintableArea.Top + pgss.Margins.Top)
+                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight + _PrintSet.PLeftRight, False), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
+                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom, False), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
             Else
-                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft), pgss.PrintableArea.Left + pgss.Margins.Left)
-                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop), pgss.PrintableArea.Top + pgss.Margins.Top)
-                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
-                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
+                Pleft = Math.Max(SMprint.CInch(_PrintSet.PLeft, False), pgss.PrintableArea.Left + pgss.Margins.Left)
+                Ptop = Math.Max(SMprint.CInch(_PrintSet.PTop, False), pgss.PrintableArea.Top + pgss.Margins.Top)
+                Pright = Math.Max(SMprint.CInch(_PrintSet.PRight, False), Pwidth - pgss.PrintableArea.Right + pgss.Margins.Right)
+                Pbottom = Math.Max(SMprint.CInch(_PrintSet.PBottom, False), Pheigh - pgss.PrintableArea.Bottom + pgss.Margins.Bottom)
             End If
 
             Dim frmPreview As New MyPrinter With {.AutoSizeMode = AutoSizeMode.GrowOnly, .WindowState = FormWindowState.Maximized, .ptSet = _PrintSet}

@@ -80,7 +80,7 @@ Public Class YGPrintWeixiu
             ' The sizes are copied to an array only for the search. findindex is then used on
             ' ps.PaperSizes, which works because the array keeps the collection's order.
             Dim sizes(ps.PaperSizes.Count - 1) As System.Drawing.Printing.PaperSize
-            ps.PaperSizes.CopyTo(sizes, 0)
+            CType(ps.PaperSizes, ICollection).CopyTo(sizes, 0)
             With ps
                 For i As Integer = 0 To sizes.Count - 1                 ' 所有的纸
                     aSize = sizes(i)
@@ -1424,12 +1424,12 @@ Public Class YGPrintWeixiu
             ev.Graphics.DrawString("处置过程", New Font("宋体", 12, System.Drawing.FontStyle.Regular), Brushes.Black, rect, myStringFormat)
 
             Dim sb As String = ""
-            If dt.Rows(0)("已受理") Then
+            If Not CBool(dt.Rows(0)("已受理")) Then
                 sb = sb & "已受理:否" & vbCrLf & vbCrLf
             Else
                 sb = sb & "已受理:是" & ", 受理日期:" & dt.Rows(0)("受理日期") & vbCrLf & vbCrLf
             End If
-            If dt.Rows(0)("已核实") Then
+            If Not CBool(dt.Rows(0)("已核实")) Then
                 sb = sb & "已核实:否" & vbCrLf & vbCrLf
             Else
                 sb = sb & "已核实:是" & ", 核实日期:" & dt.Rows(0)("核实日期") & vbCrLf & "核实内容:" & dt.Rows(0)("核实结果") & vbCrLf & vbCrLf
@@ -1449,7 +1449,7 @@ Public Class YGPrintWeixiu
             Else
                 sb = sb & "处置方式:客户自修" & vbCrLf & vbCrLf
             End If
-            If dt.Rows(0)("完结") Then
+            If Not CBool(dt.Rows(0)("完结")) Then
                 sb = sb & "已办结:否" & vbCrLf & vbCrLf
             Else
                 sb = sb & "已办结:是" & ", 办结日期:" & dt.Rows(0)("完结日期") & vbCrLf & vbCrLf
