@@ -13,16 +13,13 @@ Public Class PrintFormTests
     Private ids As New Dictionary(Of String, Integer)
 
     Private Function Insert(key As String, table As String, fields As String, ParamArray values() As Object) As Integer
-        ids(key) = data.DataToSQLForID(values.Select(Function(v) CStr(v)).ToArray(), fields.Split(","c), table)
+        ids(key) = Ui.Insert(data, table, fields, values)
         Return ids(key)
     End Function
 
     <OneTimeSetUp>
     Public Sub Records()
-        data = New MyData(ygslgjMain.AppSetting())
-        For Each script In {"stubs/SqlServerFunctions/sqlserver.sql", "db/schema.sql"}
-            data.RunSQL(File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & script))
-        Next
+        data = FreshDatabase()
         Insert("level", "UserLevel", "text", "经理")
         Insert("user", "userx", "text,Lid,coid,cotext,coids", "张三", ids("level"), 7, "一公司", "7")
         Insert("jia", "danweiku", "coID,type,name,text,tel", 7, 1, "甲方地产", "赵六", "13700000000")

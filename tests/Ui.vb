@@ -50,6 +50,20 @@ Module Ui
         Return texts
     End Function
 
+    ''' <summary>经程序的设置连到数据库,载入 SQL Server 的替代函数与表结构(表全部清空)</summary>
+    Function FreshDatabase() As YGData.MyData
+        Dim data As New YGData.MyData(MeldelixAddProject.ygslgjMain.AppSetting())
+        For Each script In {"stubs/SqlServerFunctions/sqlserver.sql", "db/schema.sql"}
+            data.RunSQL(File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & script))
+        Next
+        Return data
+    End Function
+
+    ''' <summary>经程序的 DataToSQLForID 插入一行,返回其 id</summary>
+    Function Insert(data As YGData.MyData, table As String, fields As String, ParamArray values() As Object) As Integer
+        Return data.DataToSQLForID(values.Select(Function(v) CStr(v)).ToArray(), fields.Split(","c), table)
+    End Function
+
     ''' <summary>程序目录下的页面设置库</summary>
     Function PrintSetXml() As String
         Return AppDomain.CurrentDomain.BaseDirectory & "bin/PrintSet.xml"

@@ -15,16 +15,13 @@ Public Class YGSubTests
     Private pjA, pjB, pjC, pjD As Integer
 
     Private Function Insert(table As String, fields As String, ParamArray values() As Object) As Integer
-        Return data.DataToSQLForID(values.Select(Function(v) CStr(v)).ToArray(), fields.Split(","c), table)
+        Return Ui.Insert(data, table, fields, values)
     End Function
 
     <OneTimeSetUp>
     Public Sub LoadSchemaAndRows()
         gApp = ygslgjMain.AppSetting()
-        data = New MyData(gApp)
-        For Each script In {"stubs/SqlServerFunctions/sqlserver.sql", "db/schema.sql"}
-            data.RunSQL(File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & script))
-        Next
+        data = FreshDatabase()
         pjA = Insert("project", "pid,coid,name,imgid,展开节点,Layer,No,指定部门,Darea,Jarea", 0, 7, "一标段", 1, 1, 1, 1, "3", 120, 80)
         pjB = Insert("project", "pid,coid,name,isclear,是工程,移交物业,Layer,No,指定部门", pjA, 7, "一号楼", 1, 1, 1, 2, 1, "3")
         pjC = Insert("project", "pid,coid,name,imgid,群共享,是工程,Layer,No", 0, 8, "二公司项目", 4, 1, 1, 1, 2)
