@@ -125,4 +125,27 @@ Public Class PrintExportTests
         Assert.That(lines(1).Split(vbTab).Take(11), [Is].EqualTo({"甲1", "a b", "一层", "柱", "Z1", "混凝土", "C30", "m3", "2*1", " ", "2"}))
         Assert.That(lines(2).Split(vbTab)(0), [Is].EqualTo("甲2"))
     End Sub
+
+    <Test>
+    Public Sub DraggingThePreviewScrollsIt()
+        Using f As New ygslgjMain
+            SheetWithRows(f, 2)
+            Dim mp As New MyPrinter With {.ptSet = PrintModule.ptSets}
+            mp.LoadDoc(f.SheetDocument({1, 2}.ToList(), 8))
+            mp.Show()
+            Dim preview = mp.PrintPreviewControl1
+            preview.Zoom = 4
+            Application.DoEvents()
+            Dim bar = Function(name As String) DirectCast(GetType(PrintPreviewControl).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(preview), ScrollBar)
+            bar("hbar").Value = 100
+            bar("vbar").Value = 50
+            Dim mouse = Sub(name As String, x As Integer, y As Integer) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(preview, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+            mouse("OnMouseDown", 300, 200)
+            mouse("OnMouseMove", 260, 170)
+            mouse("OnMouseUp", 260, 170)
+            Assert.That(bar("hbar").Value, [Is].EqualTo(140))
+            Assert.That(bar("vbar").Value, [Is].EqualTo(80))
+            mp.Close()
+        End Using
+    End Sub
 End Class

@@ -45,8 +45,8 @@ Public Class MyPrinter
         '获取字段“position”，该字段用于存放PrintPreviewControl的当前位置
         Dim previewControlType As Type = GetType(PrintPreviewControl)
         ' Looks up the preview control's private scroll position by name. GetField and GetMethod
-        ' return Nothing when no such member exists, and the drag handlers below use both without
-        ' checking.
+        ' return Nothing when no such member exists, as on Mono; the drag handlers then move the
+        ' control's scroll bars instead (PreviewPosition).
         m_Position = previewControlType.GetField("position", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.ExactBinding)
         m_SetPositionMethod = previewControlType.GetMethod("SetPositionNoInvalidate", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.ExactBinding)
 
@@ -180,7 +180,7 @@ Public Class MyPrinter
         startPosition1 = New Point(e.X, e.Y)
         ' The start position is captured once, and every move is measured from it, not from the
         ' previous move.
-        curPos = m_Position.GetValue(PrintPreviewControl1)
+        curPos = PreviewPosition()
     End Sub
 
     Private Sub PrintPreviewControl1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
@@ -189,13 +189,13 @@ Public Class MyPrinter
         ' The new position is the start position plus how far the mouse moved, reversed, so the
         ' page follows the mouse. Example: position (100,50) with the mouse moving from (300,200)
         ' to (260,170) gives (140,80).
-        m_SetPositionMethod.Invoke(PrintPreviewControl1, New Object() {New Point(curPos.X + (startPosition1.X - endPosition.X), curPos.Y + (startPosition1.Y - endPosition.Y))})
+        SetPreviewPosition(New Point(curPos.X + (startPosition1.X - endPosition.X), curPos.Y + (startPosition1.Y - endPosition.Y)))
     End Sub
 
     Private Sub PrintPreviewControl1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
         If (isMouseDown) Then
             endPosition = New Point(e.X, e.Y)
-            m_SetPositionMethod.Invoke(PrintPreviewControl1, New Object() {New Point(curPos.X + (startPosition1.X - endPosition.X), curPos.Y + (startPosition1.Y - endPosition.Y))})
+            SetPreviewPosition(New Point(curPos.X + (startPosition1.X - endPosition.X), curPos.Y + (startPosition1.Y - endPosition.Y)))
         End If
     End Sub
 
@@ -242,4 +242,26 @@ Public Class MyPrinter
     Private Sub MyPrinter_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         PrintPreviewControl1.Refresh()
     End Sub
+
+    ''' <summary>
+    ''' 预览的滚动位置。Mono 的预览控件没有 position 与 SetPositionNoInvalidate,位置就是它的两个滚动条
+    ''' </summary>
+    Private Function PreviewPosition() As Point
+        If m_Position IsNot Nothing Then Return m_Position.GetValue(PrintPreviewControl1)
+        Return New Point(PreviewScrollBar("hbar").Value, PreviewScrollBar("vbar").Value)
+    End Function
+
+    Private Sub SetPreviewPosition(p As Point)
+        If m_SetPositionMethod IsNot Nothing Then
+            m_SetPositionMethod.Invoke(PrintPreviewControl1, New Object() {p})
+            Return
+        End If
+        For Each bar In {(PreviewScrollBar("hbar"), p.X), (PreviewScrollBar("vbar"), p.Y)}
+            bar.Item1.Value = Math.Max(bar.Item1.Minimum, Math.Min(bar.Item1.Maximum - bar.Item1.LargeChange + 1, bar.Item2))
+        Next
+    End Sub
+
+    Private Function PreviewScrollBar(name As String) As ScrollBar
+        Return GetType(PrintPreviewControl).GetField(name, System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).GetValue(PrintPreviewControl1)
+    End Function
 End Class
