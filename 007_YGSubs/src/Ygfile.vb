@@ -9,11 +9,10 @@ Namespace Global.YGFiles
     ''' </summary>
     Public Class Ygfile
         Private ReadOnly gApp As YGAppSetting
-        Private ReadOnly gUser As YGCoUser
 
+        ''' <summary>_gUser 为调用者所给,存放文件用不到它</summary>
         Public Sub New(_gApp As YGAppSetting, _gUser As YGCoUser)
             gApp = _gApp
-            gUser = _gUser
         End Sub
 
         ''' <summary>复制文件,进度显示于 pgb;失败返回 False</summary>
