@@ -2,15 +2,16 @@ Imports System.Reflection
 Imports HarmonyLib
 
 ''' <summary>
-''' 测试用:记下 Graphics.DrawString 画出的每段文字及其上缘,以便断言打印文档画了什么、画在哪里
+''' 测试用:记下 Graphics.DrawString 画出的每段文字及其位置(画在一点的,宽高为0),以便断言打印文档画了什么、画在哪里
 ''' </summary>
 Module Drawn
-    Public ReadOnly Texts As New List(Of (Text As String, Top As Single))
+    Public ReadOnly Texts As New List(Of (Text As String, Box As RectangleF))
     Private patched As Boolean
 
     Private Sub Record(__args As Object())
-        Dim top = __args.Skip(3).Select(Function(a) If(TypeOf a Is RectangleF, DirectCast(a, RectangleF).Y, If(TypeOf a Is PointF, DirectCast(a, PointF).Y, If(TypeOf a Is Single, DirectCast(__args(4), Single), Single.NaN)))).FirstOrDefault()
-        Texts.Add((CStr(__args(0)), top))
+        Dim at = __args(3)
+        Texts.Add((CStr(__args(0)), If(TypeOf at Is RectangleF, DirectCast(at, RectangleF),
+            If(TypeOf at Is PointF, New RectangleF(DirectCast(at, PointF), SizeF.Empty), New RectangleF(CSng(at), CSng(__args(4)), 0, 0)))))
     End Sub
 
     Sub Watch()

@@ -32,7 +32,6 @@ Public Class PrintExportTests
     Public Sub PrintButtonShowsCheckedColumnsInPreview()
         Using f As New ygslgjMain
             SheetWithRows(f, 2)
-            PrintModule.ptSets.PXY = False ' Mono's preview pages are always upright
             Dim texts = Answering(Sub() f.tsbPrint.PerformClick(),
                 Sub(d)
                     Dim dlg = DirectCast(d, Dialog1)
@@ -51,8 +50,11 @@ Public Class PrintExportTests
             doc.PrintController = preview
             doc.Print()
             Assert.That(preview.GetPreviewPageInfo().Length, [Is].EqualTo(1))
-            Assert.That(CellBorders(preview.GetPreviewPageInfo()(0)), [Is].EqualTo(3), "two columns")
+            Dim page = preview.GetPreviewPageInfo()(0)
+            Assert.That(page.PhysicalSize.Width, [Is].GreaterThan(page.PhysicalSize.Height), "the landscape default")
+            Assert.That(CellBorders(page), [Is].EqualTo(3), "two columns")
             Assert.That(mp.Tsb3.Items.Cast(Of Object), [Is].EqualTo({1}))
+            Assert.That(mp.Tsb3.Text, [Is].EqualTo("1"))
             mp.Close()
         End Using
     End Sub
@@ -75,12 +77,15 @@ Public Class PrintExportTests
             SheetWithRows(f, 2)
             Dim mp As New MyPrinter With {.ptSet = PrintModule.ptSets}
             Dim doc = f.SheetDocument({1, 2}.ToList(), 8)
-            Dim printed = 0
-            AddHandler doc.EndPrint, Sub() printed += 1
+            Dim previews As New List(Of Boolean)
+            AddHandler doc.PrintPage, Sub() previews.Add(doc.PrintController.IsPreview)
             mp.LoadDoc(doc)
             mp.Show()
+            mp.PrintPreviewControl1.Refresh()
+            Assert.That(previews, [Is].EqualTo({True}), "the preview is drawn")
             Assert.That(Answering(Sub() mp.ToolStripButton2.PerformClick()), [Is].Empty)
-            Assert.That(printed, [Is].GreaterThan(0))
+            Assert.That(previews, [Is].EqualTo({True, False}), "开始打印 prints, not previews again")
+            mp.PrintPreviewControl1.Refresh()
             mp.Close()
         End Using
     End Sub

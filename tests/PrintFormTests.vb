@@ -50,6 +50,7 @@ Public Class PrintFormTests
         Insert("yusuan", "yusuanList", "pjid,text,jine,tag", ids("pj"), "预算名称申", 123456, "预算说明酉")
         Insert("tb", "wkToubiao", "name,jine,招标人,CoName", "投标项目戌", 654321, "招标单位亥", "投标公司")
         Drawn.Watch()
+        File.Delete(PrintSetXml()) ' 程序首次启动时的页面设置
         main = New ygslgjMain
         main.Show()
     End Sub
@@ -59,8 +60,8 @@ Public Class PrintFormTests
         main.Dispose()
     End Sub
 
-    ''' <summary>点菜单项,输入id;所开的预览关闭后再画一次,返回页数、画出的文字与弹出的消息</summary>
-    Private Function PrintThroughMenu(item As String, id As Integer) As (Pages As Integer, Texts As List(Of (Text As String, Top As Single)), Messages As List(Of String))
+    ''' <summary>点菜单项,输入id;所开的预览关闭后再画一次,返回预览的各页、画出的文字与弹出的消息</summary>
+    Private Function PrintThroughMenu(item As String, id As Integer) As (Pages As PreviewPageInfo(), Texts As List(Of (Text As String, Box As RectangleF)), Messages As List(Of String))
         Dim doc As PrintDocument = Nothing
         Dim menu = main.tsbForms.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = item)
         Dim messages = Answering(Sub() menu.PerformClick(),
@@ -75,12 +76,12 @@ Public Class PrintFormTests
                     DirectCast(d, YGPrintter.工程款支付审批表Dialog10).OK_Button.PerformClick()
                 End If
             End Sub)
-        If doc Is Nothing Then Return (0, New List(Of (Text As String, Top As Single)), messages)
+        If doc Is Nothing Then Return ({}, New List(Of (Text As String, Box As RectangleF)), messages)
         Dim preview As New PreviewPrintController
         doc.PrintController = preview
         Drawn.Texts.Clear()
         messages.AddRange(Answering(Sub() doc.Print()))
-        Return (preview.GetPreviewPageInfo().Length, Drawn.Texts.ToList(), messages)
+        Return (preview.GetPreviewPageInfo(), Drawn.Texts.ToList(), messages)
     End Function
 
     <TestCase("立项申请", "lx", "立项名称甲", "立项说明乙", "￥500,000.00元", "伍拾万元整", "480,000.00", "指标内容丙")>
@@ -94,6 +95,7 @@ Public Class PrintFormTests
     <TestCase("结算书", "js", "建 设 工 程 结 算 书", "￥980,000", "补充条款己", "主合同")>
     <TestCase("进度款申请表", "jd", "(进度款)支付申请表", "￥200,000", "贰拾万元整", "进度说明庚", "占完工产值(87.5%)")>
     <TestCase("工程款支付审批表", "pk", "工程款支付审批表", "￥150,000元", "壹拾伍万元整", "乙方建筑")>
+    <TestCase("资金计划", "wk", "资金计划报表", "1,000,000", "合同总额", "800,000", "完工产值", "600,000", "应付进度款", "500,000", "批款金额", "450,000", "付款总额")>
     <TestCase("扣款通知单", "kk", "KK-001", "1,234.50", "壹仟贰佰叁拾肆元伍角整", "扣款说明壬", "乙方建筑")>
     <TestCase("签证申请单", "qz", "工程签证申请单", "签证名称癸", "￥8,800.00元", "设计变更", "施工图纸", "HT-01   主合同")>
     <TestCase("签证审批单", "qz", "工程签证审批单", "签证名称癸", "设计变更")>
@@ -107,17 +109,13 @@ Public Class PrintFormTests
     Public Sub MenuItemDrawsTheRecord(item As String, key As String, ParamArray expected() As String)
         Dim r = PrintThroughMenu(item, ids(key))
         Assert.That(r.Messages, [Is].Empty)
-        Assert.That(r.Pages, [Is].EqualTo(1))
+        Assert.That(r.Pages.Length, [Is].EqualTo(1))
+        Dim page As New RectangleF(PointF.Empty, r.Pages(0).PhysicalSize)
         For Each want In expected
-            Assert.That(r.Texts.Any(Function(t) t.Text.Contains(want)), [Is].True, want)
+            Dim drawn = r.Texts.Where(Function(t) t.Text.Contains(want)).ToList()
+            Assert.That(drawn, [Is].Not.Empty, want)
+            Assert.That(drawn.Any(Function(t) page.Contains(t.Box.Location) AndAlso t.Box.Width >= 0), [Is].True, $"{want} inside the page {page.Size}")
         Next
-    End Sub
-
-    <Test>
-    Public Sub ProgressFormIsLaidOutInMillimetres()
-        Dim r = PrintThroughMenu("进度款申请表", ids("jd"))
-        Dim footer = r.Texts.First(Function(t) t.Text.StartsWith("by:"))
-        Assert.That(footer.Top, [Is].LessThan(1169), "inside an A4 page, in hundredths of an inch")
     End Sub
 
     <Test>
@@ -127,10 +125,10 @@ Public Class PrintFormTests
             Insert("ht" & i, "Contract", "jsID,type,code,name", js, 1, "HT-6" & i, "合同" & i)
         Next
         Dim r = PrintThroughMenu("结算审批表(简表)", js)
-        Assert.That(r.Pages, [Is].EqualTo(2))
+        Assert.That(r.Pages.Length, [Is].EqualTo(2))
         Assert.That(r.Texts.Select(Function(t) t.Text), Has.Some.Contains("HT-66"))
         Dim missing = PrintThroughMenu("结算审批表", -1)
-        Assert.That(missing.Pages, [Is].EqualTo(0), "no such settlement: no preview and no message")
+        Assert.That(missing.Pages, [Is].Empty, "no such settlement: no preview and no message")
         Assert.That(missing.Messages, [Is].Empty)
     End Sub
 

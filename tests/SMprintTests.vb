@@ -34,5 +34,8 @@ Public Class SMprintTests
         Dim result = New BarcodeReader().Decode(DirectCast(img, Bitmap))
         Assert.That(result.Text, [Is].EqualTo("FK.12.34"))
         Assert.That(result.BarcodeFormat, [Is].EqualTo(BarcodeFormat.CODE_128))
+        Dim bmp = DirectCast(img, Bitmap)
+        Dim row = Function(y As Integer) Enumerable.Range(0, bmp.Width).Select(Function(x) bmp.GetPixel(x, y).ToArgb()).ToList()
+        Assert.That(row(bmp.Height - 1), [Is].EqualTo(row(0)), "bars alone: the form draws the text itself")
     End Sub
 End Class

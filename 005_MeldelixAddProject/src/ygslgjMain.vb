@@ -22,6 +22,7 @@ Public Class ygslgjMain
     End Function
 
     Private Sub YgslgjMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        MonoPrinting.Patches.Apply()
         gApp = AppSetting()
         gUser = SignInUser(gApp, CInt(ConfigurationManager.AppSettings("UserID")))
         ' 表格的列即打印对话框所列的列
@@ -70,6 +71,7 @@ Public Class ygslgjMain
             printColumns = dlg.CheckedListBox2.CheckedIndices.Cast(Of Integer).Select(Function(i) i + 1).ToList()
             Dim mp As New MyPrinter With {.ptSet = ptSets}
             mp.LoadDoc(SheetDocument(printColumns, CDbl(dlg.TextBox1.Text)))
+            mp.Tsb3.Text = mp.PrintPreviewControl1.StartPage + 1
             mp.Show(Me)
         End Using
     End Sub

@@ -145,6 +145,8 @@ Public Class MyPrinter
         Try
             ' IsValid is false when PrinterName names no installed printer.
             If _PrintDoc.PrinterSettings.IsValid Then
+                ' Mono's preview control leaves its own preview controller on the document
+                _PrintDoc.PrintController = New System.Drawing.Printing.StandardPrintController
                 _PrintDoc.Print()
             Else
                 MsgBox("打印机无效")

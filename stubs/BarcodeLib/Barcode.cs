@@ -1,5 +1,6 @@
 // A stand-in for the BarcodeLib library, which no package registry here serves: it has only the members
-// the program calls, and hands the drawing of the bars, with the text below them, on to ZXing.Net.
+// the program calls, and hands the drawing of the bars on to ZXing.Net. Like the library, it draws no text
+// under the bars unless asked for a label, which the program never does.
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
@@ -27,14 +28,14 @@ namespace BarcodeLib
         public int Width { get; set; } = 300;
         public int Height { get; set; } = 150;
 
-        /// <summary>Draws data as centred bars of the given type, its text below them.</summary>
+        /// <summary>Draws data as centred bars of the given type, without its text.</summary>
         public Image Encode(TYPE type, string data)
         {
             var writer = new BarcodeWriter
             {
                 Format = BarcodeFormat.CODE_128,
-                Options = new EncodingOptions { Width = Width, Height = Height, Margin = 0 },
-                Renderer = new BitmapRenderer { Background = BackColor, Foreground = ForeColor, TextFont = LabelFont ?? new Font("verdana", 10f) }
+                Options = new EncodingOptions { Width = Width, Height = Height, Margin = 0, PureBarcode = true },
+                Renderer = new BitmapRenderer { Background = BackColor, Foreground = ForeColor }
             };
             encoded = writer.Write(data);
             return encoded;
