@@ -9,6 +9,12 @@ Public Class SMprintTests
         Assert.That(SMprint.DxNumber(105), [Is].EqualTo("壹佰零伍元整"))
         Assert.That(SMprint.DxNumber(-12.5), [Is].EqualTo("负壹拾贰元伍角整"))
         Assert.That(SMprint.DxNumber(1000.38), [Is].EqualTo("壹仟元叁角捌分"))
+        Assert.That(SMprint.DxNumber(100000000), [Is].EqualTo("壹亿元整"))
+        Assert.That(SMprint.DxNumber(300000000.5), [Is].EqualTo("叁亿元伍角整"))
+        Assert.That(SMprint.DxNumber(100010000), [Is].EqualTo("壹亿零壹万元整"))
+        Assert.That(SMprint.DxNumber(0.5), [Is].EqualTo("伍角整"))
+        Assert.That(SMprint.DxNumber(0.06), [Is].EqualTo("陆分"))
+        Assert.That(SMprint.DxNumber(1005.07), [Is].EqualTo("壹仟零伍元零柒分"))
         Assert.That(SMprint.DxNumber(10000000000000), Does.StartWith("数字太大"))
     End Sub
 
@@ -23,6 +29,7 @@ Public Class SMprintTests
     Public Sub CharAddCrlfBreaksByDisplayWidth()
         Assert.That(SMprint.CharAddCrlf("abcdef", 3, "|"), [Is].EqualTo("abc|def|"))
         Assert.That(SMprint.CharAddCrlf("工程款ab", 3, "|"), [Is].EqualTo("工程|款a|b"))
+        Assert.That(SMprint.CharAddCrlf("钢筋混凝土工程", 4, "|"), [Is].EqualTo("钢筋混|凝土工|程"), "a break once the count reaches the width")
         Assert.That(SMprint.CharAddCrlf("", 3, "|"), [Is].EqualTo(""))
     End Sub
 

@@ -880,7 +880,7 @@ namespace WelteTor
             bool SaveRichboxToWord;
             try
             {
-                StreamWriter sr = new StreamWriter(wordPath, true);
+                StreamWriter sr = new StreamWriter(wordPath, false);
                 sr.Write(RichBox.Rtf);
                 sr.Close();
                 SaveRichboxToWord = true;
@@ -1401,14 +1401,11 @@ namespace WelteTor
                 else
                 {
                     outCol = checked(dt.Columns.Count - 1);
+                    for (int c = 0; c <= outCol; c++)
+                        grid.Columns.Add(dt.Columns[c].ColumnName, dt.Columns[c].ColumnName);
                 }
 
                 int i;
-                int endindex = outCol;
-                for (i = 0; i <= endindex; i = checked(i + 1))
-                {
-                    grid.Columns.Add(dt.Columns[i].ColumnName, dt.Columns[i].ColumnName);
-                }
 
                 int endIndex2 = checked(dt.Rows.Count - 1);
                 for (int j = 0; j <= endIndex2; j = checked(j + 1))
@@ -1551,7 +1548,8 @@ namespace WelteTor
             d = d.Replace("零亿", "亿");
             d = d.Replace("零元", "元");
             d = d.Replace("元元", "元");
-            str3 = d;
+            // 亿 after a 万 group of zeros keeps no 万; an amount under one yuan starts at its 角 or 分
+            str3 = d.Replace("亿万", "亿").TrimStart('元', '零');
             return head + str3;
         }
 
@@ -1765,7 +1763,7 @@ namespace WelteTor
                 for (int i = 1; i <= endindex; i++)
                 {
                     string chr = Strings.Mid(Str, i, 1);
-                    if (cnt == Strlen)
+                    if (cnt >= Strlen)
                     {
                         RetStr = RetStr + chr + AddStr;
                         cnt = 1;

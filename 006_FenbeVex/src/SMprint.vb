@@ -38,7 +38,7 @@ Function CharAddCrlf(ByVal Str As String, ByVal Strlen As Integer, ByVal AddStr 
       NowLen = 1
       For i = 1 To Len(Str)
          tmpstr1 = Mid(Str, i, 1)
-         If NowLen = Strlen Then
+         If NowLen >= Strlen Then
             '说明已经到末尾了
             tmpstr = tmpstr & tmpstr1 & AddStr
             NowLen = 1
@@ -307,7 +307,8 @@ Public Function DxNumber(ByVal number As Double) As String
    ' With no fractional part, Money starts with 元 and nonumber ends with 元, so the joined text
    ' holds 元元 until this line merges them.
    Jico = Jico.Replace("元元", "元")
-   strM = Jico
+   ' 亿 after a 万 group of zeros keeps no 万; an amount under one yuan starts at its 角 or 分
+   strM = Jico.Replace("亿万", "亿").TrimStart("元"c, "零"c)
 
    Return (strNew & strM)
 End Function

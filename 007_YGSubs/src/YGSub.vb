@@ -121,22 +121,18 @@ Public Class YGSub
 
     '根据SQL语句(从服务器上取数),填充Treeview,按照就绪未就绪区分颜色——用于申请书目录使用
     Public Sub FillTreeBySQLforColor(ByVal iTreeView As TreeView, ByVal SQL As String, Optional NodeText As String = "name", Optional NodeImgID As String = "imgID")
-        ' Reads through a SqlDataAdapter on gApp.GCon instead of MyData. isapply true draws the
-        ' node black, false red.
+        ' isapply true draws the node black, false red.
         Try
             Dim i1 As Integer = 0 '行
             Dim You As String
-            Dim myAdapter As SqlDataAdapter
             Dim dst As DataSet = New DataSet
-            myAdapter = New SqlDataAdapter(SQL, gApp.GCon)
-            myAdapter.Fill(dst, "s")
 
             Dim iRows As Integer = 0
             Dim iCols As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
             Dim dt As DataTable
-            dt = dst.Tables("s")
+            dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             iRows = dt.Rows.Count
             iCols = dt.Columns.Count
 
@@ -393,17 +389,18 @@ Public Class YGSub
             If SQL = "" Then
                 ' All of the current company's projects are shown; other companies' projects
                 ' appear only when 群共享 = 1. With one company there is nothing shared to add. The
-                ' current company is removed from GCoIDs first, so it appears only in the first
-                ' condition.
+                ' current company is left out of a copy of GCoIDs, so it appears only in the first
+                ' condition and the user's own list stays as it is.
                 If gUser.GCoIDs.Count > 1 Then
+                    Dim others = gUser.GCoIDs.ToList()
                     For i1 = 0 To gUser.GCoIDs.Count - 1
                         If gUser.GCoIDs(i1) = gUser.GCoID Then
-                            gUser.GCoIDs.RemoveAt(i1)
+                            others.RemoveAt(i1)
                             Exit For
                         End If
                     Next
 
-                    SQL = "select id, pid, name, isclear, imgid, Darea, Jarea, 展开节点, coid, 群共享 from project where coid = " & gUser.GCoID & " or (coid in (" & String.Join(",", gUser.GCoIDs) & ") and 群共享 = 1) ORDER BY Layer, No"
+                    SQL = "select id, pid, name, isclear, imgid, Darea, Jarea, 展开节点, coid, 群共享 from project where coid = " & gUser.GCoID & " or (coid in (" & String.Join(",", others) & ") and 群共享 = 1) ORDER BY Layer, No"
                 Else
                     SQL = "select id, pid, name, isclear, imgid, Darea, Jarea, 展开节点, coid, 群共享 from project where coid = " & gUser.GCoID & " ORDER BY Layer, No"
                 End If
@@ -746,11 +743,8 @@ Public Class YGSub
             Dim iCols As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
-            Dim myAdapter As SqlDataAdapter
             Dim dt As DataTable
-            myAdapter = New SqlDataAdapter(SQL, gApp.GCon)
-            myAdapter.Fill(dst, "s")
-            dt = dst.Tables("s")
+            dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             iRows = dt.Rows.Count
             iCols = dt.Columns.Count
 

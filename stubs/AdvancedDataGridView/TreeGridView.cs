@@ -1,6 +1,7 @@
 // A stand-in for the AdvancedDataGridView tree-grid control (the NuGet package of that name is another
 // control): only the members the program calls. Every node is a row of the grid, shown expanded, its
-// first cell indented by its level; a node's children follow it.
+// first cell indented by its level; a node's children follow it. The grid's rows are its nodes alone: it
+// keeps no new-row line for the user.
 using System.Collections.Generic;
 using System.Windows.Forms;
 
@@ -8,7 +9,7 @@ namespace AdvancedDataGridView
 {
     public class TreeGridView : DataGridView
     {
-        public TreeGridView() { Nodes = new TreeGridNodeCollection(this, null); }
+        public TreeGridView() { Nodes = new TreeGridNodeCollection(this, null); AllowUserToAddRows = false; }
         public TreeGridNodeCollection Nodes { get; }
         public TreeGridNode GetNodeForRow(int index) => (TreeGridNode)Rows[index];
     }

@@ -58,6 +58,12 @@ namespace CsTests
             Assert.That(sub.DxNumber(-12.5), Is.EqualTo("负壹拾贰元伍角整"));
             Assert.That(sub.DxNumber(1.234), Is.EqualTo("壹元贰角叁分"), "rounded to cents");
             Assert.That(sub.DxNumber(0.001), Is.EqualTo("零元整"));
+            Assert.That(sub.DxNumber(100000000), Is.EqualTo("壹亿元整"));
+            Assert.That(sub.DxNumber(300000000.5), Is.EqualTo("叁亿元伍角整"));
+            Assert.That(sub.DxNumber(100010000), Is.EqualTo("壹亿零壹万元整"));
+            Assert.That(sub.DxNumber(0.5), Is.EqualTo("伍角整"));
+            Assert.That(sub.DxNumber(0.06), Is.EqualTo("陆分"));
+            Assert.That(sub.DxNumber(1005.07), Is.EqualTo("壹仟零伍元零柒分"));
             Assert.That(sub.DxNumber(1e14), Does.StartWith("数字太大"));
         }
 
@@ -206,6 +212,9 @@ namespace CsTests
             sub.ShowDtToGrid(dt, shown);
             Assert.That(shown.Columns[1].HeaderText, Is.EqualTo("名称"));
             Assert.That(shown.Rows[0].Cells[1].Value, Is.EqualTo("桩基"));
+            sub.ShowDtToGrid(dt, shown);
+            Assert.That(shown.ColumnCount, Is.EqualTo(2), "a grid with columns gets none again");
+            Assert.That(shown.Rows[1].Cells[1].Value, Is.EqualTo("桩基"));
         }
     }
 
@@ -303,6 +312,7 @@ namespace CsTests
             Assert.That(sub.DeleteStrRpeat(new[] { "a", "b", "a" }), Is.EqualTo(new[] { "a", "b" }));
             Assert.That(sub.DeleteIntRpeat(new[] { 3, 3, 1 }), Is.EqualTo(new[] { 3, 1 }));
             Assert.That(sub.CharAddCrlf("工程款ab", 3, "|"), Is.EqualTo("工程|款a|b"));
+            Assert.That(sub.CharAddCrlf("钢筋混凝土工程", 4, "|"), Is.EqualTo("钢筋混|凝土工|程"), "a break once the count reaches the width");
             Assert.That(sub.MyStringLen("42", 5), Is.EqualTo("00042"));
             Assert.That(sub.MyStringLen("123456", 5), Is.EqualTo("123456"));
             Assert.That(sub.MyFormatStr("ab"), Is.EqualTo("ab  "));
@@ -328,6 +338,10 @@ namespace CsTests
             var back = Add(new RichTextBox());
             Assert.That(sub.ReadWordToRichbox(back, file), Is.True);
             Assert.That(back.Text.Trim(), Is.EqualTo("Site notes"));
+            box.Text = "Second";
+            sub.SaveRichboxToWord(box, file);
+            sub.ReadWordToRichbox(back, file);
+            Assert.That(back.Text.Trim(), Is.EqualTo("Second"), "a save replaces the file");
             Assert.That(sub.ReadWordToRichbox(back, file + ".none"), Is.False);
         }
 
@@ -344,6 +358,7 @@ namespace CsTests
             Assert.That(sub.ExecuteCmd("hi", "/bin/echo"), Is.EqualTo("/C hi\n"));
             Assert.That(sub.ExecuteCmd("hi", "/bin/sh"), Does.Contain("/C"), "its error output when it prints nothing else");
             Assert.That(sub.AppPath(), Is.EqualTo(AppDomain.CurrentDomain.BaseDirectory));
+            Assert.That(sub.GetOSBit(), Is.EqualTo(Environment.Is64BitOperatingSystem ? 64 : 32));
         }
 
         [Test]
