@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports YGData.MyData
@@ -125,7 +124,6 @@ Public Class YGSub
         Try
             Dim i1 As Integer = 0 '行
             Dim You As String
-            Dim dst As DataSet = New DataSet
 
             Dim iRows As Integer = 0
             Dim iCols As Integer = 0
@@ -737,7 +735,6 @@ Public Class YGSub
         Try
             Dim i1 As Integer = 0 '行
             Dim You As String
-            Dim dst As DataSet = New DataSet
 
             Dim iRows As Integer = 0
             Dim iCols As Integer = 0

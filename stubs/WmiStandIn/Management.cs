@@ -24,9 +24,9 @@ namespace System.Management
 
     public class ManagementObjectSearcher
     {
-        static readonly Dictionary<string, Func<object>> Processor = new Dictionary<string, Func<object>>(StringComparer.OrdinalIgnoreCase)
+        static readonly Dictionary<string, object> Processor = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase)
         {
-            ["AddressWidth"] = () => (ushort)(Environment.Is64BitOperatingSystem ? 64 : 32),
+            ["AddressWidth"] = (ushort)(Environment.Is64BitOperatingSystem ? 64 : 32),
         };
         readonly ObjectQuery query;
 
@@ -40,7 +40,7 @@ namespace System.Management
             if (m.Success && m.Groups[2].Value.Equals("Win32_Processor", StringComparison.OrdinalIgnoreCase))
             {
                 var names = m.Groups[1].Value.Trim() == "*" ? Processor.Keys : m.Groups[1].Value.Split(',').Select(n => n.Trim());
-                found.Add(new ManagementObject(names.ToDictionary(n => n, n => Processor[n](), StringComparer.OrdinalIgnoreCase)));
+                found.Add(new ManagementObject(names.ToDictionary(n => n, n => Processor[n], StringComparer.OrdinalIgnoreCase)));
             }
             return new ManagementObjectCollection(found);
         }
