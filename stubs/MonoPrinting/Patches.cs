@@ -20,6 +20,8 @@ namespace MonoPrinting
         /// <summary>The page being printed, its drawing surface and the printer's own surface.</summary>
         static Bitmap page;
         static Graphics pageGraphics, printer;
+        /// <summary>Pixels of the printed page's bitmap to a hundredth of an inch: 300 dpi.</summary>
+        const int Scale = 3;
 
         public static void Apply()
         {
@@ -60,25 +62,24 @@ namespace MonoPrinting
             return false;
         }
 
-        /// <summary>A printed page is drawn on a white bitmap of the page at 300 dpi: three pixels a hundredth of an inch.</summary>
+        /// <summary>A printed page is drawn on a white bitmap of the page at 300 dpi.</summary>
         static void OnStartPrintedPage(PrintPageEventArgs e, ref Graphics __result)
         {
             var size = PageSize(e.PageSettings);
             printer = __result;
-            page = new Bitmap(size.Width * 3, size.Height * 3);
+            page = new Bitmap(size.Width * Scale, size.Height * Scale);
             pageGraphics = Graphics.FromImage(page);
             pageGraphics.Clear(Color.White);
-            pageGraphics.ScaleTransform(3, 3);
+            pageGraphics.ScaleTransform(Scale, Scale);
             __result = pageGraphics;
         }
 
         /// <summary>The bitmap covers the printer's page, measured in points as libgdiplus places images.</summary>
         static void OnEndPrintedPage()
         {
-            if (page == null) return;
             var unit = printer.PageUnit;
             printer.PageUnit = GraphicsUnit.Point;
-            printer.DrawImage(page, 0, 0, page.Width * 0.24f, page.Height * 0.24f);
+            printer.DrawImage(page, 0, 0, page.Width * 0.72f / Scale, page.Height * 0.72f / Scale);
             printer.PageUnit = unit;
         }
 
@@ -95,8 +96,8 @@ namespace MonoPrinting
         /// <summary>The bitmap is released only once the printer has ended its page.</summary>
         static void ReleasePage()
         {
-            pageGraphics?.Dispose();
-            page?.Dispose();
+            pageGraphics.Dispose();
+            page.Dispose();
             page = null;
             pageGraphics = printer = null;
         }
