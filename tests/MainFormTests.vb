@@ -49,5 +49,6 @@ Public Class MainFormTests
         Assert.That(DeleteBeiZhu("2]*3"), [Is].EqualTo(""))
         Assert.That(DeleteBeiZhu("]2[*3"), [Is].EqualTo(""))
         Assert.That(DeleteBeiZhu("2[x*3"), [Is].EqualTo(""))
+        Assert.That(DeleteBeiZhu("2[[x]]*3"), [Is].EqualTo(""))
     End Sub
 End Class

@@ -103,12 +103,14 @@ Public Class PrintExportTests
         End Using
         Dim xl As New ExcelStandIn.Application
         Using f As New ygslgjMain
-            Dim g = SheetWithRows(f, 1)
+            Dim g = SheetWithRows(f, 2)
             g.Columns(1).Visible = False
-            Call New PrintToSheet().DouChuByGrid(g, xl, "工程量", Align:="0,2")
+            g.Rows(0).Visible = False
+            Call New PrintToSheet().DouChuByGrid(g, xl, "工程量", 左下标题1:="制表", Align:="0,2")
         End Using
         Dim sheet = xl.Workbooks(0).Worksheets(0)
         Assert.That(sheet.Cells(1, 1).Value, [Is].EqualTo("工程量"))
+        Assert.That(sheet.Cells(6, 1).Value, [Is].EqualTo("制表"), "the footer under the rows written")
         Assert.That(sheet.Cells(3, 2).Value, [Is].EqualTo("楼层"), "hidden column left out")
         Assert.That(sheet.Cells(4, 2).Value, [Is].EqualTo("一层"))
         Assert.That(sheet.Columns(2).HorizontalAlignment, [Is].EqualTo(-4152))

@@ -43,6 +43,7 @@ Public Class PrintFormTests
         Insert("splx", "sp流程类型", "type,name", 3, "付款审批流程")
         Insert("sp", "sp审批", "type,pjid,name,事项,结论描述,审批通过,jine2", 3, ids("pj"), "审批名称子", "事项说明丑", "结论寅", 1, 5000)
         Insert("spmx", "sp流程明细", "spid,审批人,次序,已审批,审批通过,tag", ids("sp"), ids("user"), 1, 1, 1, "同意卯")
+        Insert("spmx2", "sp流程明细", "spid,审批人,次序", ids("sp"), 9999, 2) ' 审批人已不在 userx
         Insert("wx", "weixiumulu", "code,text,bjine,tag,yfid", "WX-01", "维修名称辰", 3000, "维修说明巳", ids("yi"))
         Insert("wxmx", "weixiu", "pid,fanghao,wenti", ids("wx"), "1-101", "卫生间漏水")
         Insert("wz", "weixiuZhifu", "wxid,jine,name,tag,crdate1,crdate2", ids("wx"), 2500, "支付名称午", "支付说明未", "2026-05-02", "2026-05-03")
@@ -60,28 +61,37 @@ Public Class PrintFormTests
         main.Dispose()
     End Sub
 
-    ''' <summary>点菜单项,输入id;所开的预览关闭后再画一次,返回预览的各页、画出的文字与弹出的消息</summary>
+    ''' <summary>点菜单项,输入id</summary>
     Private Function PrintThroughMenu(item As String, id As Integer) As (Pages As PreviewPageInfo(), Texts As List(Of (Text As String, Box As RectangleF)), Messages As List(Of String))
-        Dim doc As PrintDocument = Nothing
         Dim menu = main.tsbForms.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = item)
-        Dim messages = Answering(Sub() menu.PerformClick(),
+        Return Previewed(Sub() menu.PerformClick(), id)
+    End Function
+
+    ''' <summary>运行 action,答复其对话框(输入 id);所开的预览关闭前再画一次,返回预览的各页、画出的文字与弹出的消息</summary>
+    Private Function Previewed(action As Action, Optional id As Integer = 0) As (Pages As PreviewPageInfo(), Texts As List(Of (Text As String, Box As RectangleF)), Messages As List(Of String))
+        Dim pages As PreviewPageInfo() = {}
+        Dim texts As New List(Of (Text As String, Box As RectangleF))
+        Dim printed As New List(Of String)
+        Dim messages = Answering(action,
             Sub(d)
                 If TypeOf d Is TxtDialogOne Then
                     DirectCast(d, TxtDialogOne).tbxText.Text = id
                     DirectCast(d, TxtDialogOne).OK_Button.PerformClick()
                 ElseIf TypeOf d Is MyPrinter Then
-                    doc = DirectCast(d, MyPrinter).PrintPreviewControl1.Document
+                    Dim doc = DirectCast(d, MyPrinter).PrintPreviewControl1.Document
+                    Dim preview As New PreviewPrintController
+                    doc.PrintController = preview
+                    Drawn.Texts.Clear()
+                    printed = Answering(Sub() doc.Print())
+                    pages = preview.GetPreviewPageInfo()
+                    texts = Drawn.Texts.ToList()
                     d.Close()
                 ElseIf TypeOf d Is YGPrintter.工程款支付审批表Dialog10 Then
                     DirectCast(d, YGPrintter.工程款支付审批表Dialog10).OK_Button.PerformClick()
                 End If
             End Sub)
-        If doc Is Nothing Then Return ({}, New List(Of (Text As String, Box As RectangleF)), messages)
-        Dim preview As New PreviewPrintController
-        doc.PrintController = preview
-        Drawn.Texts.Clear()
-        messages.AddRange(Answering(Sub() doc.Print()))
-        Return (preview.GetPreviewPageInfo(), Drawn.Texts.ToList(), messages)
+        messages.AddRange(printed)
+        Return (pages, texts, messages)
     End Function
 
     <TestCase("立项申请", "lx", "立项名称甲", "立项说明乙", "￥500,000.00元", "伍拾万元整", "480,000.00", "指标内容丙")>
@@ -99,7 +109,7 @@ Public Class PrintFormTests
     <TestCase("扣款通知单", "kk", "KK-001", "1,234.50", "壹仟贰佰叁拾肆元伍角整", "扣款说明壬", "乙方建筑")>
     <TestCase("签证申请单", "qz", "工程签证申请单", "签证名称癸", "￥8,800.00元", "设计变更", "施工图纸", "HT-01   主合同")>
     <TestCase("签证审批单", "qz", "工程签证审批单", "签证名称癸", "设计变更")>
-    <TestCase("流程审批单", "sp", "审批名称子", "￥5,000.00元", "事项说明丑", "付款审批流程", "同意卯", "经理")>
+    <TestCase("流程审批单", "sp", "审批名称子", "￥5,000.00元", "事项说明丑", "付款审批流程", "同意卯", "经理", "结论寅", " 审批通过")>
     <TestCase("维修申请表", "wx", "物业维修申请审批表", "维修名称辰", "1-101:卫生间漏水", "3,000.00", "叁仟元整")>
     <TestCase("维修支付申请表", "wz", "维修款支付申请审批表", "支付名称午", "维修名称辰")>
     <TestCase("保修申请表", "ts", "保修申请表", "王五", "门窗变形", "13900000000")>
@@ -118,15 +128,51 @@ Public Class PrintFormTests
         Next
     End Sub
 
+    <TestCase("报价书封面", "tb", "投标人（盖章）")>
+    <TestCase("投诉处置表", "ts", "门窗变形")>
+    Public Sub TextEndsAboveWhatFollows(item As String, key As String, text As String)
+        Dim r = PrintThroughMenu(item, ids(key))
+        Dim i = r.Texts.FindIndex(Function(t) t.Text.Contains(text))
+        Assert.That(r.Texts(i).Box.Bottom, [Is].LessThanOrEqualTo(r.Texts(i + 1).Box.Top), r.Texts(i + 1).Text)
+    End Sub
+
     <Test>
-    Public Sub MoreThanFiveContractsGetAListPage()
+    Public Sub OneObjectPrintsEachFormAlone()
+        Dim baoxiu As New YGPrintter.YGPrint.YGPrintBaoxiuqi(main.gApp, main.gUser) With {.PrintSet = PrintModule.pA4sx}
+        Previewed(Sub() baoxiu.PrintBaoxiuHegeshu(ids("wk")))
+        Dim texts = Previewed(Sub() baoxiu.PrintBaoxiuGuanliBaogao(ids("wk"))).Texts.Select(Function(t) t.Text)
+        Assert.That(texts, Has.Some.Contains("工程保修管理报告"))
+        Assert.That(texts, Has.None.Contains("工程保修合格证明"))
+    End Sub
+
+    <Test>
+    Public Sub MoreThanSixContractsGetListPages()
         Dim js = Insert("js6", "jiesuanlist", "wkid,pjid,userid,text,jine", ids("wk"), ids("pj"), ids("user"), "六合同结算", 1)
         For i = 1 To 6
             Insert("ht" & i, "Contract", "jsID,type,code,name", js, 1, "HT-6" & i, "合同" & i)
         Next
+        Assert.That(PrintThroughMenu("结算审批表(简表)", js).Pages.Length, [Is].EqualTo(1), "six fit on the form")
+        Insert("ht7", "Contract", "jsID,type,code,name", js, 1, "HT-67", "合同7")
         Dim r = PrintThroughMenu("结算审批表(简表)", js)
         Assert.That(r.Pages.Length, [Is].EqualTo(2))
-        Assert.That(r.Texts.Select(Function(t) t.Text), Has.Some.Contains("HT-66"))
+        Assert.That(r.Texts.Select(Function(t) t.Text), Has.Some.Contains("HT-67"))
+        For i = 8 To 130
+            Insert("ht" & i, "Contract", "jsID,type,code,name", js, 1, "HT-6" & i, "合同" & i)
+        Next
+        For Each item In {"结算审批表(内容)", "结算审批表(简表)", "结算书"}
+            r = PrintThroughMenu(item, js)
+            Assert.That(r.Pages.Length, [Is].EqualTo(If(item = "结算审批表(内容)", 5, 6)), item)
+            Dim lists = r.Texts.Where(Function(t) t.Text.StartsWith("本结算包含")).ToList()
+            Assert.That(Enumerable.Range(1, 130).Where(Function(i) Not lists.Any(Function(l) l.Text.Contains("(HT-6" & i & ")"))), [Is].Empty, item)
+            Assert.That(lists.Last().Text, Does.EndWith("（以下无结算内容）"), item)
+            Using g = Graphics.FromImage(New Bitmap(1, 1)), font As New Font("宋体", 12)
+                g.PageUnit = GraphicsUnit.Inch
+                g.PageScale = 0.01
+                For Each list In lists
+                    Assert.That(g.MeasureString(list.Text, font, CInt(list.Box.Width)).Height, [Is].LessThanOrEqualTo(list.Box.Height), item & " fits its box")
+                Next
+            End Using
+        Next
         Dim missing = PrintThroughMenu("结算审批表", -1)
         Assert.That(missing.Pages, [Is].Empty, "no such settlement: no preview and no message")
         Assert.That(missing.Messages, [Is].Empty)
@@ -154,7 +200,7 @@ Public Class PrintFormTests
     <Test>
     Public Sub StartOrderAndOwnFormsPrint()
         Dim asked As New List(Of String)
-        Dim doc As PrintDocument = Nothing
+        Dim texts As New List(Of String)
         Answering(Sub() main.tsbForms.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "开工令").PerformClick(),
             Sub(d)
                 If TypeOf d Is TxtDialogOne Then
@@ -163,17 +209,25 @@ Public Class PrintFormTests
                     ask.tbxText.Text = ask.lbl.Text & "X"
                     ask.OK_Button.PerformClick()
                 ElseIf TypeOf d Is MyPrinter Then
-                    doc = DirectCast(d, MyPrinter).PrintPreviewControl1.Document
+                    Dim doc = DirectCast(d, MyPrinter).PrintPreviewControl1.Document
+                    Drawn.Texts.Clear()
+                    doc.PrintController = New PreviewPrintController
+                    doc.Print()
+                    texts = Drawn.Texts.Select(Function(t) t.Text).ToList()
                     d.Close()
                 End If
             End Sub)
         Assert.That(asked, [Is].EqualTo({"乙方", "开工令内容", "编号", "甲方"}))
-        Drawn.Texts.Clear()
-        doc.PrintController = New PreviewPrintController
-        doc.Print()
-        Assert.That(Drawn.Texts.Select(Function(t) t.Text), Has.Some.Contains("开工令内容X"))
+        Assert.That(texts, Has.Some.Contains("开工令内容X"))
         Answering(Sub() main.tsbForms.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "自定义工程款支付审批表").PerformClick())
         Dim own = Application.OpenForms.OfType(Of YGPrintter.打印自定义工程款支付审批表).Single()
+        For Each box In {own.tbxHTJine, own.tbxBenCiPikuan, own.tbxWanGongChanzhi, own.tbxLeijiYingfuKuan, own.tbxLeijiYifukuan, own.tbxPikuanCode}
+            box.Text = "1"
+        Next
+        own.tbxshenpidanCode.Text = "12345678901"
+        Dim r = Previewed(Sub() own.Button1.PerformClick())
+        Assert.That(r.Messages, [Is].Empty)
+        Assert.That(r.Texts.Select(Function(t) t.Text), Has.Some.Contains("审核单据号:12345678901"))
         own.Close()
     End Sub
 End Class

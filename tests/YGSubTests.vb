@@ -176,6 +176,23 @@ Public Class YGSubTests
         Assert.That(g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(4).Value), [Is].EqualTo({"√", "√", "no"}))
         Assert.That(g.Rows(2).DefaultCellStyle.ForeColor, [Is].EqualTo(Color.Red))
         Assert.That(data.GetSqlDataByQuick("select md5 from fielsData").Rows.Count, [Is].EqualTo(1))
+        ' 发送失败的文件,重试时照样发送;散列写不进表的,算作失败
+        Dim file2 = Path.GetTempFileName()
+        File.WriteAllText(file2, "变更")
+        Dim md5b = New WelteTor.ShareSub().GetMD5(file2)
+        g.Rows.Clear()
+        g.Rows.Add("d.dwg", "", md5b, "", file2)
+        g.Rows.Add("e.dwg", "", New String("f"c, 40), "", file2)
+        For Each r As DataGridViewRow In g.Rows
+            r.Cells(3).Tag = 6
+        Next
+        Dim store = gApp.GFileStore
+        gApp.GFileStore = file2
+        Assert.That(Answering(Sub() ygs.ShangChuanWenjian(g)), [Is].EqualTo({"红色文件未能成功上传,可能该文件已经被打开,请关闭该文件后再试."}))
+        gApp.GFileStore = store
+        Assert.That(Answering(Sub() ygs.ShangChuanWenjian(g)), [Is].EqualTo({"红色文件未能成功上传,可能该文件已经被打开,请关闭该文件后再试."}))
+        Assert.That(File.ReadAllText(Path.Combine(store, md5b)), [Is].EqualTo("变更"))
+        Assert.That(g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(4).Value), [Is].EqualTo({"√", file2}))
         Dim files(,) As String = {{"a.dwg", md5, "6"}}
         Assert.That(ygs.UpFuJian(3, 42, files), [Is].True)
         Assert.That(data.GetSqlDataByQuick("select filename, coid from fiels where tbid = 3 and fid = 42").Rows(0).ItemArray, [Is].EqualTo({"a.dwg", 7}))

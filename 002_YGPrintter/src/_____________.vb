@@ -66,9 +66,9 @@ Public Class 打印自定义工程款支付审批表
 
         Dim pr As New YGPrintter.YGPrint.YGPrintJindu(Nothing, Nothing, _p241sx)
         pr.PrintSet = _p241sx
-        ' Form numbers pass through CInt, so leading zeros drop and decimals round to even: "007"
+        ' Form numbers pass through CLng, so leading zeros drop and decimals round to even: "007"
         ' prints as "7", "12.5" as "12". Amounts go as typed.
-        pr.PrintZidingyiShenpibiao(tbxjiafang.Text, tbxyifang.Text, tbxPJID.Text, tbxWKID.Text, tbxHTcode.Text, tbxLianxiren.Text, CStr(CInt(tbxshenpidanCode.Text)), CStr(CInt(tbxPikuanCode.Text)), tbxType.Text, tbxDate.Value.ToShortDateString, tbxHTJine.Text, rbtIsJiesuan.Checked, CType(IIf(rbtIsJiesuan.Checked, tbxJieSuanJine.Text, 0), String), tbxWanGongChanzhi.Text, tbxLeijiYingfuKuan.Text, tbxLeijiYifukuan.Text, tbxBenCiPikuan.Text, tbxTag.Text, tbxdijicifukuang.Text, CheckBox1.Checked)
+        pr.PrintZidingyiShenpibiao(tbxjiafang.Text, tbxyifang.Text, tbxPJID.Text, tbxWKID.Text, tbxHTcode.Text, tbxLianxiren.Text, CStr(CLng(tbxshenpidanCode.Text)), CStr(CLng(tbxPikuanCode.Text)), tbxType.Text, tbxDate.Value.ToShortDateString, tbxHTJine.Text, rbtIsJiesuan.Checked, CType(IIf(rbtIsJiesuan.Checked, tbxJieSuanJine.Text, 0), String), tbxWanGongChanzhi.Text, tbxLeijiYingfuKuan.Text, tbxLeijiYifukuan.Text, tbxBenCiPikuan.Text, tbxTag.Text, tbxdijicifukuang.Text, CheckBox1.Checked)
 
     End Sub
 

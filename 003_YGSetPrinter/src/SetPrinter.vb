@@ -152,7 +152,7 @@ Public Class SetPrinter
                         .PName = ps(1)
                         .PWidth = ps(2)
                         .PHeight = ps(3)
-                        ' Only this format uses a fixed 420 for the height.
+                        ' The A3 formats use a fixed 420 for the height.
                         .PHeight = 420
                         .PTop = 20
                         .PBottom = 20
@@ -160,7 +160,7 @@ Public Class SetPrinter
                         .PRight = 20
                         .PIsCut = False
                         .PLeftRight = 11
-                        .PXY = False
+                        .PXY = True
                         .Copys = 1
                     End With
 
@@ -171,7 +171,7 @@ Public Class SetPrinter
                         .PName = ps(1)
                         .PWidth = ps(2)
                         .PHeight = ps(3)
-                        .PHeight = 297
+                        .PHeight = 420
                         .PTop = 20
                         .PBottom = 20
                         .PLeft = 20
@@ -259,6 +259,7 @@ Public Class SetPrinter
                 End With
 
             End If
+            fp.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")

@@ -122,7 +122,7 @@ Partial Class pSetDialog
         Me.pName.Font = New System.Drawing.Font("宋体", 10.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.pName.FormattingEnabled = True
         Me.pName.ItemHeight = 14
-        Me.pName.Items.AddRange(New Object() {"A4横向 297*210", "A4竖向 210*297", "A3横向 297*420", "A3竖向 420*297", "连续纸241整张横 280*241", "连续纸241整张竖 241*280", "连续纸241宽1/2横 186*241", "连续纸241宽1/2竖 241*140", "连续纸241宽1/3横 93*241", "连续纸241宽1/3竖 241*93"})
+        Me.pName.Items.AddRange(New Object() {"A4横向 297*210", "A4竖向 210*297", "A3横向 297*420", "A3竖向 420*297", "连续纸241整张横 280*241", "连续纸241整张竖 241*280", "连续纸241宽1/2横 140*241", "连续纸241宽1/2竖 241*140", "连续纸241宽1/3横 93*241", "连续纸241宽1/3竖 241*93"})
         Me.pName.Location = New System.Drawing.Point(79, 33)
         Me.pName.Name = "pName"
         Me.pName.Size = New System.Drawing.Size(321, 22)

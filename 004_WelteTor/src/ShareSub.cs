@@ -980,7 +980,7 @@ namespace WelteTor
                 }
                 try
                 {
-                    GetExcelApp = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("excel.application", ""));
+                    GetExcelApp = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("ET.Application", ""));
                 }
                 catch (Exception localException2)
                 {
@@ -1366,8 +1366,10 @@ namespace WelteTor
             startInfo.UseShellExecute = false;
             startInfo.CreateNoWindow = true;
             Process Proc = Process.Start(startInfo);
+            // 错误输出另行读取,以免其缓冲区满时子进程阻塞
+            var err = Proc.StandardError.ReadToEndAsync();
             string s = Proc.StandardOutput.ReadToEnd();
-            string msg = Proc.StandardError.ReadToEnd();
+            string msg = err.Result;
             Proc.WaitForExit();
             if (s.Length != 0)
             {

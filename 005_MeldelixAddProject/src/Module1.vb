@@ -32,6 +32,8 @@ Module Module1
         Dim i As Integer
         For i = 1 To arr.Count - 1
             ' Keeps only the text after the first "]" of each piece, so "a[x]b[y]c" becomes "abc".
+            ' A piece with no "]", as in "a[[x]]b", is unbalanced too and returns "".
+            If Split(arr(i), "]").Count < 2 Then Return ""
             arr(i) = Split(arr(i), "]")(1)
         Next
         Return Join(arr, "")
@@ -79,9 +81,13 @@ Module Module1
 
         '//根据文件流的首字节判断Encoding
 
-        If bytes.Length > 0 AndAlso bytes(0) >= &HEF Then
+        If bytes.Length = 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF Then
 
             Return Encoding.UTF8
+
+        ElseIf bytes.Length > 1 AndAlso bytes(0) = &HFF AndAlso bytes(1) = &HFE Then
+
+            Return Encoding.Unicode
 
         Else
 

@@ -68,8 +68,8 @@ Module PrintModule
                         .PName = pts(1)
                         .PWidth = CInt(pts(2))
                         .PHeight = CInt(pts(3))
-                        ' The A4 and A3 layouts always get a height of 297, replacing the printer
-                        ' height assigned on the line above.
+                        ' The A4 and A3 layouts always get a height of 297 and 420, replacing the
+                        ' printer height assigned on the line above.
                         .PHeight = 297
                         .PTop = 20
                         .PBottom = 20
@@ -106,7 +106,7 @@ Module PrintModule
                         .PName = pts(1)
                         .PWidth = CInt(pts(2))
                         .PHeight = CInt(pts(3))
-                        .PHeight = 297
+                        .PHeight = 420
                         .PTop = 20
                         .PBottom = 20
                         .PLeft = 20
@@ -124,14 +124,14 @@ Module PrintModule
                         .PName = pts(1)
                         .PWidth = CInt(pts(2))
                         .PHeight = CInt(pts(3))
-                        .PHeight = 297
+                        .PHeight = 420
                         .PTop = 20
                         .PBottom = 20
                         .PLeft = 20
                         .PRight = 20
                         .PIsCut = False
                         .PLeftRight = 11
-                        .PXY = False
+                        .PXY = True
                         .Copys = 1
                     End With
                 End If
@@ -209,7 +209,7 @@ Module PrintModule
                         .PName = pts(1)
                         .PWidth = CInt(pts(2))
                         .PHeight = CInt(pts(3))
-                        .PHeight = 297
+                        .PHeight = 420
                         .PTop = 20
                         .PBottom = 20
                         .PLeft = 20
@@ -226,14 +226,14 @@ Module PrintModule
                         .PName = pts(1)
                         .PWidth = CInt(pts(2))
                         .PHeight = CInt(pts(3))
-                        .PHeight = 297
+                        .PHeight = 420
                         .PTop = 20
                         .PBottom = 20
                         .PLeft = 20
                         .PRight = 20
                         .PIsCut = False
                         .PLeftRight = 11
-                        .PXY = False
+                        .PXY = True
                         .Copys = 1
                     End With
                 End If
@@ -294,6 +294,7 @@ Module PrintModule
                     .Copys = CShort(psd.pCopys.Text)
                 End With
             End If
+            psd.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, , "温馨提示")
         End Try

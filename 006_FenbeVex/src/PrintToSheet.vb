@@ -172,6 +172,8 @@ Public Class PrintToSheet
         xlApp.CalculateBeforeSave = True
         xlSheet.Cells(1, 1) = 标题
         xlSheet.Cells(2, 1) = 左上标题
+        ' With hidden rows left out, the footer follows the rows written, as Set_Excel sized it.
+        If 忽略隐藏行 = True Then iRows = iRow - 1
         xlSheet.Cells((iRows + 4), 1) = 左下标题1
         xlSheet.Cells((iRows + 5), 1) = 左下标题2
 
@@ -360,7 +362,7 @@ Public Class PrintToSheet
                         ' their column positions.
                         sRowString += Convert.ToString(" ") + Convert.ToChar(9)
                     Else
-                        sRowString += grid.Rows(iRow).Cells(0).Value.ToString() + Convert.ToChar(9)
+                        sRowString += grid.Rows(iRow).Cells(0).Value.ToString().Replace(Chr(13) & Chr(10), " ").Replace(Chr(9), " ") + Convert.ToChar(9)
                     End If
                 End If
                 For iCol = 1 To grid.Columns.Count - 1
@@ -370,10 +372,10 @@ Public Class PrintToSheet
                         Else
                             Dim sCellText As String = ""
                             sCellText = grid.Rows(iRow).Cells(iCol).Value.ToString
-                            If sCellText.IndexOf(Chr(13) & Chr(10)) > 0 Then
+                            If sCellText.IndexOf(Chr(13) & Chr(10)) >= 0 Then
                                 sCellText = sCellText.Replace(Chr(13) & Chr(10), " ")
                             End If
-                            If sCellText.IndexOf(Chr(9)) > 0 Then
+                            If sCellText.IndexOf(Chr(9)) >= 0 Then
                                 sCellText = sCellText.Replace(Chr(9), " ")
                             End If
                             sRowString += sCellText + Convert.ToChar(9)

@@ -114,7 +114,7 @@ Function GetExcelApp(Optional ByVal isNewObject As Boolean = False) As Object
       Catch ex As Exception
          Debug.Print(ex.ToString)
          Try
-            tmp = CreateObject("excel.application")
+            tmp = CreateObject("ET.Application")
             GetExcelApp = tmp
          Catch ex1 As Exception
             GetExcelApp = Nothing

@@ -168,6 +168,7 @@ Public Class YGSub
             ' update touches no row and the version is not recorded.
             sqlData.RunSQL("update ServerDateVersion set version = " & Version & " where coid = " & gUser.GCoID & " and TableID = " & TableID)
         Catch ex As Exception
+            MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
 
         End Try
     End Sub
@@ -945,6 +946,7 @@ Public Class YGSub
                     Nodidn = False
                 Next
             End With
+            If isReadonly Then grid.ReadOnly = True
             ygSSub.SetGridColumnsWidth(grid, 3, Nothing)
         Catch exMsg As Exception
             MsgBox(exMsg.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -1092,6 +1094,7 @@ Public Class YGSub
                 Next
             End With
         Catch exMsg As Exception
+            MsgBox(exMsg.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try
     End Sub
 
@@ -1223,14 +1226,16 @@ Public Class YGSub
                                 .Rows(i).Cells(4).Value = "√"
                                 .Rows(i).DefaultCellStyle.BackColor = Color.Empty
                             Else
+                                ' The hash row goes again, so a retry sends the file.
+                                sqlData.GetSqlDataByQuick("delete from fielsData where md5 = @p0", .Rows(i).Cells(2).Value)
                                 iCount += 1
                                 .Rows(i).DefaultCellStyle.BackColor = Color.Red
                             End If
                         Else
-                            ' When the hash insert reports failure, the row is still marked done
-                            ' and nothing is sent.
-                            .Rows(i).Cells(4).Value = "√"
-                            .Rows(i).DefaultCellStyle.BackColor = Color.Empty
+                            ' When the hash insert reports failure, nothing is sent and the row
+                            ' counts as failed.
+                            iCount += 1
+                            .Rows(i).DefaultCellStyle.BackColor = Color.Red
                         End If
                     End If
                 Next

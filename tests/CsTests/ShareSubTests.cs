@@ -357,6 +357,12 @@ namespace CsTests
                 Assert.That(sub.FileIsReady(file), Is.False, "still open elsewhere");
             Assert.That(sub.ExecuteCmd("hi", "/bin/echo"), Is.EqualTo("/C hi\n"));
             Assert.That(sub.ExecuteCmd("hi", "/bin/sh"), Does.Contain("/C"), "its error output when it prints nothing else");
+            var noisy = Path.GetTempFileName();
+            File.WriteAllText(noisy, "#!/bin/sh\nhead -c 200000 /dev/zero >&2\necho done\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + noisy).WaitForExit();
+            var run = System.Threading.Tasks.Task.Run(() => sub.ExecuteCmd("hi", noisy));
+            Assert.That(run.Wait(10000), Is.True, "much error output does not hold the command up");
+            Assert.That(run.Result, Is.EqualTo("done\n"));
             Assert.That(sub.AppPath(), Is.EqualTo(AppDomain.CurrentDomain.BaseDirectory));
             Assert.That(sub.GetOSBit(), Is.EqualTo(Environment.Is64BitOperatingSystem ? 64 : 32));
         }

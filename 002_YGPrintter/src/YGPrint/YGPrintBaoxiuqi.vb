@@ -158,6 +158,8 @@ Namespace YGPrint
                 Next
                 ' Modal: the method returns only after the preview window is closed.
                 pp.ShowDialog()
+                pp.Dispose()
+                RemoveHandler PrintDoc.PrintPage, AddressOf PrintBaoxiuHegeshu_PrintPage
             Catch ex As Exception
                 MsgBox(ex.ToString(), vbOKOnly, "温馨提示")
             End Try
@@ -427,6 +429,8 @@ Namespace YGPrint
                     pp.Tsb3.Items.Add(i)
                 Next
                 pp.ShowDialog()
+                pp.Dispose()
+                RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
             Catch ex As Exception
                 MsgBox(ex.ToString(), vbOKOnly, "温馨提示")
             End Try
@@ -717,6 +721,8 @@ Namespace YGPrint
                     pp.Tsb3.Items.Add(i)
                 Next
                 pp.ShowDialog()
+                pp.Dispose()
+                RemoveHandler PrintDoc.PrintPage, AddressOf PrintZhiliangHegeZhengming_PrintPage
             Catch ex As Exception
                 MsgBox(ex.ToString(), vbOKOnly, "温馨提示")
             End Try
@@ -1010,6 +1016,8 @@ Namespace YGPrint
                     pp.Tsb3.Items.Add(i)
                 Next
                 pp.ShowDialog()
+                pp.Dispose()
+                RemoveHandler PrintDoc.PrintPage, AddressOf PrintKaiGongLing_PrintPage
 
             Catch ex As Exception
                 MsgBox(ex.ToString(), vbOKOnly, "温馨提示")
@@ -1215,6 +1223,8 @@ Namespace YGPrint
                     pp.Tsb3.Items.Add(i)
                 Next
                 pp.ShowDialog()
+                pp.Dispose()
+                RemoveHandler PrintDoc.PrintPage, AddressOf PrintZhiliangYanshou_PrintPage
 
             Catch ex As Exception
                 MsgBox(ex.ToString(), vbOKOnly, "温馨提示")

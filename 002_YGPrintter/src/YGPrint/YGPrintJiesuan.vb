@@ -46,8 +46,8 @@ Public Class YGPrintJiesuan
         Set(value As YGPrintSettings.PrintSettings)
             _PrintSet = value
             ' Every assignment builds a new PrintDocument, which drops any PrintPage handlers
-            ' added to the previous one. The print methods add one more handler each time they
-            ' run.
+            ' added to the previous one. The print methods add their handler and remove it once
+            ' the preview is closed.
             Me.PrintDoc = New PrintDocument()
             Me.PrintDoc.DocumentName = "工程款审批表"
             ' With OriginAtMargins False, the margins do not shift the drawing origin. Every
@@ -137,8 +137,6 @@ Public Class YGPrintJiesuan
                 ' text boxes. A Nothing result ends the method before a handler is added.
                 dlgwk = GetWorkInf(dt.Rows(0)(0), 0, 0, gApp, True)
                 If dlgwk Is Nothing Then Exit Sub
-                ' Each call adds one more handler to PrintDoc. Only assigning PrintSet again
-                ' starts from a document with none.
                 AddHandler PrintDoc.PrintPage, AddressOf PrintJiesuanShenpibiao_PrintPage
             ElseIf type = 1 Then
                 AddHandler PrintDoc.PrintPage, AddressOf PrintJiesuanNeirong_PrintPage
@@ -195,6 +193,10 @@ Public Class YGPrintJiesuan
             ' ShowDialog blocks until the preview window closes. Pages are drawn by the handler
             ' added above while the window is open.
             ptForm.ShowDialog()
+            ptForm.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintJiesuanShenpibiao_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintJiesuanNeirong_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintJiesuanShenpibiao_PrintPage2
 
 
         Catch exp As Exception
@@ -691,8 +693,8 @@ Public Class YGPrintJiesuan
     End Sub
 
     ''' <summary>
-    ''' Draws one page listing every contract, supplement and visa of the settlement (types below
-    ''' 3), with the header data above it. It never sets HasMorePages.
+    ''' Draws pages listing the contracts, supplements and visas of the settlement (types below
+    ''' 3), 30 a page, with the header data above them.
     ''' </summary>
     Private Sub PrintJiesuanNeirong_PrintPage(sender As Object, ev As Drawing.Printing.PrintPageEventArgs)
         Try
@@ -856,7 +858,7 @@ Public Class YGPrintJiesuan
             txtHetong = "本结算包含的合同、补充协议及签证等："
 
 
-            For i As Integer = 0 To dtHetong.Rows.Count - 1
+            For i As Integer = (pageNum - 1) * 30 To Math.Min(dtHetong.Rows.Count, pageNum * 30) - 1
                 dr = dtHetong.Rows(i)
                 Select Case dr(2)
                     Case 0
@@ -869,9 +871,8 @@ Public Class YGPrintJiesuan
                         txtHetong = txtHetong & vbCrLf & "  ●辅助项(" & dr(0) & "): " & dr(1)
                 End Select
             Next
-            ' Above 60 rows only the closing note changes. This handler still draws a single page,
-            ' and LineLimit drops any line that does not fit the box entirely.
-            If dtHetong.Rows.Count > 60 Then
+            ' Rows past this page's 30 go on the next page.
+            If dtHetong.Rows.Count > pageNum * 30 Then
                 txtHetong = txtHetong & vbCrLf & "（未完...续下页）"
             Else
                 txtHetong = txtHetong & vbCrLf & "（以下无结算内容）"
@@ -907,6 +908,12 @@ Public Class YGPrintJiesuan
             rectt.X = Pleft
             rectt.Y = Pheigh - Pbottom
             ev.Graphics.DrawString("by: 阳光·工程成本与造价管理系统 Email:contact@mail.example;QQ:12345678", New Font("宋体", 8, FontStyle.Regular), Brushes.Black, rectt, sf)
+            If dtHetong.Rows.Count > pageNum * 30 Then
+                pageNum += 1
+                ev.HasMorePages = True
+            Else
+                pageNum = 1
+            End If
 
         Catch exp As Exception
             MsgBox(exp.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -916,7 +923,7 @@ Public Class YGPrintJiesuan
 
     ''' <summary>
     ''' Draws the approval form with the amount taken from jiesuanlist and up to six contract lines.
-    ''' When more than five contracts exist, a second page lists them all.
+    ''' When more than six contracts exist, list pages of 30 follow.
     ''' </summary>
     Private Sub PrintJiesuanShenpibiao_PrintPage2(sender As Object, ev As Drawing.Printing.PrintPageEventArgs)
         Try
@@ -1131,9 +1138,8 @@ Public Class YGPrintJiesuan
                             txtHetong = txtHetong & vbCrLf & "  ●辅助项(" & dr(0) & "): " & dr(1)
                     End Select
                 Next
-                ' The threshold here is five while the loop shows up to six. With exactly six
-                ' rows, all six appear and the list page is still added.
-                If dtHetong.Rows.Count > 5 Then
+                ' With more than the six rows shown here, the list page follows.
+                If dtHetong.Rows.Count > 6 Then
                     txtHetong = txtHetong & vbCrLf & "（未完... ，明细详见附表）"
                 Else
                     txtHetong = txtHetong & vbCrLf & "   - - -"
@@ -1283,9 +1289,9 @@ Public Class YGPrintJiesuan
                 ' pageNum decides which layout the next PrintPage call draws. After this page it
                 ' is 2, so any further page in this pass is the contract list.
                 pageNum += 1
-                ' The list page follows whenever more than five contracts belong to this
-                ' settlement. The else branch then lists every row on that one page.
-                If dtHetong.Rows.Count > 5 Then
+                ' The list page follows whenever more than six contracts belong to this
+                ' settlement.
+                If dtHetong.Rows.Count > 6 Then
                     ev.HasMorePages = True
                 Else
                     pageNum = 1
@@ -1293,8 +1299,8 @@ Public Class YGPrintJiesuan
 
 
             Else
-                ' This is the list page: the header is repeated, and every contract row is listed
-                ' in the remaining height of the page.
+                ' This is a list page: the header is repeated, and the contract rows are listed 30
+                ' a page in the remaining height of the page.
                 strSQL = "select crdate, wkid, pjid from jiesuanlist where ID = " & Me.intJiesuanid
 
                 dt = (New YGData.MyData(gApp)).GetSqlDataByQuick(strSQL)
@@ -1436,7 +1442,7 @@ Public Class YGPrintJiesuan
                 txtHetong = "本结算包含的合同、补充协议及签证等："
 
 
-                For i As Integer = 0 To dtHetong.Rows.Count - 1
+                For i As Integer = (pageNum - 2) * 30 To Math.Min(dtHetong.Rows.Count, (pageNum - 1) * 30) - 1
                     dr = dtHetong.Rows(i)
                     Select Case dr(2)
                         Case 0
@@ -1449,7 +1455,7 @@ Public Class YGPrintJiesuan
                             txtHetong = txtHetong & vbCrLf & "  ●辅助项(" & dr(0) & "): " & dr(1)
                     End Select
                 Next
-                If dtHetong.Rows.Count > 60 Then
+                If dtHetong.Rows.Count > (pageNum - 1) * 30 Then
                     txtHetong = txtHetong & vbCrLf & "（未完...续下页）"
                 Else
                     txtHetong = txtHetong & vbCrLf & "（以下无结算内容）"
@@ -1484,9 +1490,14 @@ Public Class YGPrintJiesuan
                 rectt.Y = Pheigh - Pbottom
                 ev.Graphics.DrawString("by: 阳光·工程成本与造价管理系统 Email:contact@mail.example;QQ:12345678", New Font("宋体", 8, FontStyle.Regular), Brushes.Black, rectt, sf)
 
-                ' Resetting to 1 lets a later rendering of the same document, such as printing
-                ' after the preview, start again with the approval form.
-                pageNum = 1
+                ' After the last list page, resetting to 1 lets a later rendering of the same
+                ' document, such as printing after the preview, start again with the approval form.
+                If dtHetong.Rows.Count > (pageNum - 1) * 30 Then
+                    pageNum += 1
+                    ev.HasMorePages = True
+                Else
+                    pageNum = 1
+                End If
             End If
         Catch exp As Exception
             MsgBox(exp.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -1496,7 +1507,7 @@ Public Class YGPrintJiesuan
 
     ''' <summary>
     ''' Opens a preview of the settlement agreement. The first page holds amounts, agreement text
-    ''' and signature boxes. List pages of 50 contracts each follow when more than six exist.
+    ''' and signature boxes. List pages of 30 contracts each follow when more than six exist.
     ''' </summary>
     Public Sub PrintJiesuanXieyi(_Jiesuanid As Integer)
         Try
@@ -1504,8 +1515,7 @@ Public Class YGPrintJiesuan
             ' it for the list pages.
             pageNum = 1
             Me.intJiesuanid = _Jiesuanid
-            ' As in the other print method, each call adds a handler, and only a new PrintSet
-            ' assignment clears them.
+            ' As in the other print method, the handler is removed once the preview is closed.
             AddHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
 
             '设定纸张高宽
@@ -1541,6 +1551,8 @@ Public Class YGPrintJiesuan
                 ptForm.Tsb3.Items.Add(PG)
             Next
             ptForm.ShowDialog()
+            ptForm.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
 
 
         Catch exp As Exception
@@ -2050,11 +2062,11 @@ Public Class YGPrintJiesuan
                 ev.Graphics.DrawRectangle(pn, rectt)
 
                 Dim txtHetong As String = "本结算包含的合同、补充协议及签证等："
-                ' Page N lists rows (N−2)*50 through (N−1)*50−1, so page 2 shows rows 0 to 49 and
-                ' page 3 rows 50 to 99. The list restarts at row 0, so the up to six rows shown on
+                ' Page N lists rows (N−2)*30 through (N−1)*30−1, so page 2 shows rows 0 to 29 and
+                ' page 3 rows 30 to 59, as many as fit the box. The list restarts at row 0, so the up to six rows shown on
                 ' the first page appear again here.
-                For i As Integer = (pageNum - 2) * 50 To (pageNum - 1) * 50 - 1
-                    ' The last list page usually holds fewer than 50 rows. Leaving the loop at the
+                For i As Integer = (pageNum - 2) * 30 To (pageNum - 1) * 30 - 1
+                    ' The last list page usually holds fewer than 30 rows. Leaving the loop at the
                     ' end of the table keeps Rows(i) from being read past its last index.
                     If i > dtHetong.Rows.Count - 1 Then Exit For
                     dr = dtHetong.Rows(i)
@@ -2070,7 +2082,7 @@ Public Class YGPrintJiesuan
                     End Select
                 Next
 
-                If dtHetong.Rows.Count > 60 Then
+                If (pageNum - 1) * 30 < dtHetong.Rows.Count Then
                     txtHetong = txtHetong & vbCrLf & "（未完... ，续下页）"
                 Else
                     txtHetong = txtHetong & vbCrLf & "（以下无结算内容）"
@@ -2100,11 +2112,11 @@ Public Class YGPrintJiesuan
                 rectt.Y = Pheigh - Pbottom
                 ev.Graphics.DrawString("by: 阳光·工程成本与造价管理系统 Email:contact@mail.example;QQ:12345678", New Font("宋体", 8, FontStyle.Regular), Brushes.Black, rectt, sf)
 
-                ' The list pages go on while rows remain past this page's block. With 120 rows,
-                ' page 2 checks 50 < 120 and page 3 checks 100 < 120, so page 4 prints rows 100 to
-                ' 119; then 150 < 120 fails and pageNum returns to 1 for the next rendering. With
-                ' 7 rows, page 2 checks 50 < 7, so it is the last page.
-                If (pageNum - 1) * 50 < dtHetong.Rows.Count Then
+                ' The list pages go on while rows remain past this page's block. With 70 rows,
+                ' page 2 checks 30 < 70 and page 3 checks 60 < 70, so page 4 prints rows 60 to
+                ' 69; then 90 < 70 fails and pageNum returns to 1 for the next rendering. With
+                ' 7 rows, page 2 checks 30 < 7, so it is the last page.
+                If (pageNum - 1) * 30 < dtHetong.Rows.Count Then
                     pageNum += 1
                     ev.HasMorePages = True
                 Else

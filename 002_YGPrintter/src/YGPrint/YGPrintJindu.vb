@@ -254,6 +254,7 @@ Public Class YGPrintJindu
 
 
                 If frmPinput.ShowDialog <> DialogResult.OK Then
+                    frmPinput.Dispose()
                     Exit Sub
                 End If
 
@@ -269,6 +270,7 @@ Public Class YGPrintJindu
                 GcValue.BenQiPikuan = CDbl(frmPinput.tbxBenCiPikuan.Text)
 
                 GcValue.strTag = frmPinput.tbxTag.Text
+                frmPinput.Dispose()
                 GcValue.shtType = dtWkjindu.Rows(0)("type")
             Else
                 ' A blank form zeroes every figure, including shtType. It is therefore always
@@ -288,8 +290,7 @@ Public Class YGPrintJindu
 
             If _boolPrinData Then
                 ' PrintDoc exists only after PrintSet has been assigned. The handler added here
-                ' stays attached to that document; assigning PrintSet again creates a new document
-                ' with no handlers.
+                ' is removed once the preview is closed.
                 AddHandler PrintDoc.PrintPage, AddressOf Me.PrintShenqingbiaoWithData_PrintPage
             Else
                 AddHandler PrintDoc.PrintPage, AddressOf Me.PrintShenqingbiaoNoData_PrintPage
@@ -341,6 +342,9 @@ Public Class YGPrintJindu
             Next
 
             frmPreview.ShowDialog()
+            frmPreview.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintShenqingbiaoWithData_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintShenqingbiaoNoData_PrintPage
 
         Catch ex As Exception
             ' Any failure while loading data or building the dialog ends here with the full
@@ -1354,6 +1358,7 @@ Public Class YGPrintJindu
             ' Cancelling leaves GcValue holding the previous call's figures, but no handler is
             ' added and nothing prints.
             If frmPinput.ShowDialog <> DialogResult.OK Then
+                frmPinput.Dispose()
                 Exit Sub
             End If
 
@@ -1371,6 +1376,7 @@ Public Class YGPrintJindu
             GcValue.shtType = dtWkjindu.Rows(0)("type")
 
             GcValue.YifuZongE = CDbl(frmPinput.tbxLeijiYifukuan.Text)
+            frmPinput.Dispose()
 
             AddHandler PrintDoc.PrintPage, AddressOf Me.PrintShenpibiao_PrintPage
 
@@ -1407,6 +1413,8 @@ Public Class YGPrintJindu
             Next
 
             frmPreview.ShowDialog()
+            frmPreview.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintShenpibiao_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, , "温馨提示")
         End Try
@@ -1808,6 +1816,7 @@ Public Class YGPrintJindu
         Next
 
         frmPreview.ShowDialog()
+        frmPreview.Dispose()
 
     End Sub
 
@@ -1923,6 +1932,8 @@ Public Class YGPrintJindu
             Next
 
             frmPreview.ShowDialog()
+            frmPreview.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintZidingyiShenpibiao_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, , "温馨提示")
         End Try

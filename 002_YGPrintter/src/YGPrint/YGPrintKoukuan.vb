@@ -85,7 +85,7 @@ Public Class YGPrintKoukuan
 
             intkkdid = _kkdid
 
-            ' The handler is attached each time this method runs on the same PrintDoc.
+            ' The handler is attached while the preview is open and removed once it is closed.
             AddHandler PrintDoc.PrintPage, AddressOf Koukuandan_PrintPage
 
 
@@ -144,6 +144,8 @@ Public Class YGPrintKoukuan
                 .ShowDialog()
 
             End With
+            fmMyPrint.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf Koukuandan_PrintPage
 
 
         Catch ex As Exception

@@ -121,6 +121,8 @@ Public Class YGPrintLixiangClass
                 MyP.Tsb3.Items.Add(i)
             Next
             MyP.ShowDialog()
+            MyP.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try

@@ -154,6 +154,8 @@ Public Class YGPrintQianzhengdan
                 pView.Tsb3.Items.Add(fn)
             Next
             pView.ShowDialog()
+            pView.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try
@@ -763,6 +765,8 @@ Public Class YGPrintQianzhengdan
                 pView.Tsb3.Items.Add(fn)
             Next
             pView.ShowDialog()
+            pView.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try

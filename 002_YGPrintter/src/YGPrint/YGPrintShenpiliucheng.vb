@@ -151,6 +151,8 @@ Public Class YGPrintShenpiliucheng
                 Next
                 .ShowDialog() 'module
             End With
+            printerForm.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintDocument1_PrintPage
         Catch ex As Exception
             ' Any failure while setting up or previewing, including missing settings, ends here
             ' with a single message.
@@ -176,7 +178,8 @@ Public Class YGPrintShenpiliucheng
             Dim CellF As New Rectangle
             Dim MyPen As New Pen(Brushes.Black, 1)
             ' The Rows(0)(n) reads below depend on this column order (0 id, 1 type, 2 name, 3
-            ' matter, 6 amount, 7 project name). Reordering the select shifts every index.
+            ' matter, 4 conclusion, 5 passed, 6 amount, 7 project name). Reordering the select
+            ' shifts every index.
             Dim _sql As String = "select sp审批.id, sp审批.type, sp审批.name, sp审批.事项, sp审批.结论描述, sp审批.审批通过, sp审批.jine2, " & _
                     "project.name from sp审批 left join project on sp审批.pjid = project.id where sp审批.ID = " & spid.ToString
             ' Every Rows(0) read assumes the query found a row. For an unknown spid it throws, and
@@ -351,10 +354,10 @@ Public Class YGPrintShenpiliucheng
                     CellF.Y = X + 7 + 30 * (i + 1)
                     CellF.Width = 110
                     CellF.X = Pleft + 90
-                    ev.Graphics.DrawString(.Rows(i)(0), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
+                    ev.Graphics.DrawString(.Rows(i)(0).ToString, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
                     CellF.Width = 75
                     CellF.X = Pleft + 90 + 110
-                    ev.Graphics.DrawString(.Rows(i)(1), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
+                    ev.Graphics.DrawString(.Rows(i)(1).ToString, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
                     CellF.Width = 70
                     CellF.X = Pleft + 90 + 110 + 75
                     ev.Graphics.DrawString(IIf(.Rows(i)(2), "√是", "×否"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
@@ -366,7 +369,7 @@ Public Class YGPrintShenpiliucheng
                     ev.Graphics.DrawString(IIf(.Rows(i)(4), "并且", "或者"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
                     CellF.Width = -505 + Pwidth - Pleft - Pright
                     CellF.X = Pleft + 90 + 110 + 75 + 70 + 80 + 80
-                    ev.Graphics.DrawString(.Rows(i)(5), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
+                    ev.Graphics.DrawString(.Rows(i)(5).ToString, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, CellF, strF)
                 Next i
                 ' After the loop, i equals Rows.Count, so the marker lands one row below the last
                 ' entry. With no rows it sits directly under the header.
@@ -396,7 +399,7 @@ Public Class YGPrintShenpiliucheng
             CellF.X = Pleft + 90
             CellF.Y = X
             X += 40
-            ev.Graphics.DrawString(" 未审批结束，未有结论", New Font("宋体", 12, FontStyle.Regular), Brushes.Black, CellF, strF)
+            ev.Graphics.DrawString(If(dt.Rows(0)(4).ToString = "", " 未审批结束，未有结论", " " & dt.Rows(0)(4).ToString), New Font("宋体", 12, FontStyle.Regular), Brushes.Black, CellF, strF)
             ev.Graphics.DrawRectangle(MyPen, CellF)
 
             strF.Alignment = StringAlignment.Near
@@ -410,7 +413,7 @@ Public Class YGPrintShenpiliucheng
             CellF.X = Pleft + 90
             CellF.Y = X
             X += 40
-            ev.Graphics.DrawString(" 未审批结束，尚未有结果", New Font("宋体", 12, FontStyle.Regular), Brushes.Black, CellF, strF)
+            ev.Graphics.DrawString(If(dt.Rows(0)(4).ToString = "", " 未审批结束，尚未有结果", If(CBool(dt.Rows(0)(5)), " 审批通过", " 审批未通过")), New Font("宋体", 12, FontStyle.Regular), Brushes.Black, CellF, strF)
             ev.Graphics.DrawRectangle(MyPen, CellF)
 
             strF.Alignment = StringAlignment.Near

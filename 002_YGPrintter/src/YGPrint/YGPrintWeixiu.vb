@@ -178,6 +178,8 @@ Public Class YGPrintWeixiu
             ' ShowDialog returns only after the preview window is closed. Any exception during
             ' setup is shown in a message box and is not passed to the caller.
             frmPrintView1.ShowDialog()
+            frmPrintView1.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -213,7 +215,7 @@ Public Class YGPrintWeixiu
             Else
                 drI = dt.Rows.Add
                 drI(0) = 0
-                drI(1) = ""
+                drI(1) = myNow
                 drI(2) = ""
                 drI(3) = ""
                 drI(4) = 0
@@ -350,7 +352,7 @@ Public Class YGPrintWeixiu
             myStringFormat.LineAlignment = StringAlignment.Near
             ' The text rectangle is inset 7 from the frame's left and top edges so the text does
             ' not touch the lines.
-            rect.Height = 193
+            rect.Height = 163
             rect.Width = -90 + Pwidth - Pleft - Pright - 7
             rect.X = Pleft + 90 + 7
             rect.Y = top + 7
@@ -601,6 +603,8 @@ Public Class YGPrintWeixiu
                 frmPrintView1.Tsb3.Items.Add(i)
             Next
             frmPrintView1.ShowDialog()
+            frmPrintView1.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintWeixiuZhifuShenqingbiao_PrintPage
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -998,6 +1002,8 @@ Public Class YGPrintWeixiu
                 frmPrintView1.Tsb3.Items.Add(i)
             Next
             frmPrintView1.ShowDialog()
+            frmPrintView1.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintToushuDan_PrintPage
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -1243,6 +1249,8 @@ Public Class YGPrintWeixiu
                 frmPrintView1.Tsb3.Items.Add(i)
             Next
             frmPrintView1.ShowDialog()
+            frmPrintView1.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintToushuChuzhiDan_PrintPage
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -1404,7 +1412,7 @@ Public Class YGPrintWeixiu
             ev.Graphics.DrawRectangle(blackPen, rect)
 
             rect.Width = -90 + Pwidth - Pleft - Pright - 7
-            rect.Height = 433
+            rect.Height = 233
             rect.X = Pleft + 90 + 7
             rect.Y = top + 7
 

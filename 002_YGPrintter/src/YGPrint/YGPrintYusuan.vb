@@ -195,6 +195,9 @@ Public Class YGPrintYusuan
                 .ShowDialog()
 
             End With
+            pptFM.Dispose()
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintYusuanFengmian_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintYusuanFengmian2_PrintPage
 
         Catch ex As Exception
             ' Any failure here, including an unset PrintSet, is reported as a print settings
@@ -692,10 +695,11 @@ Public Class YGPrintYusuan
             ev.Graphics.DrawRectangle(drawPen, rect2)
 
             '开始打印
-            rect2.Width = Pwidth - Pleft - Pright
-            rect2.Height = 450
-            ' The text is centred in a rectangle moved 400 right and 320 down. This places the
-            ' stamp and date block toward the lower right of the 450-high box drawn above.
+            rect2.Width = Pwidth - Pleft - Pright - 400
+            rect2.Height = 450 - 320
+            ' The text is centred in the part of the box 400 right and 320 down from its corner.
+            ' This places the stamp and date block in the lower right of the 450-high box drawn
+            ' above.
             rect2.X = Pleft + 400
             rect2.Y = ypos + 320
             ev.Graphics.DrawString("投标人（盖章）" & vbCrLf & vbCrLf & vbCrLf & vbCrLf & "日期", New Drawing.Font("宋体", 12, FontStyle.Regular), drawBrush, rect2, drawFormat2)
