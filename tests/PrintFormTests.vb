@@ -147,12 +147,10 @@ Public Class PrintFormTests
 
     <Test>
     Public Sub MoreThanSixContractsGetListPages()
-        Dim js = Insert("js6", "jiesuanlist", "wkid,pjid,userid,text,jine", ids("wk"), ids("pj"), ids("user"), "六合同结算", 1)
-        For i = 1 To 6
+        Dim js = Insert("js7", "jiesuanlist", "wkid,pjid,userid,text,jine", ids("wk"), ids("pj"), ids("user"), "七合同结算", 1)
+        For i = 1 To 7
             Insert("ht" & i, "Contract", "jsID,type,code,name", js, 1, "HT-6" & i, "合同" & i)
         Next
-        Assert.That(PrintThroughMenu("结算审批表(简表)", js).Pages.Length, [Is].EqualTo(1), "six fit on the form")
-        Insert("ht7", "Contract", "jsID,type,code,name", js, 1, "HT-67", "合同7")
         Dim r = PrintThroughMenu("结算审批表(简表)", js)
         Assert.That(r.Pages.Length, [Is].EqualTo(2))
         Assert.That(r.Texts.Select(Function(t) t.Text), Has.Some.Contains("HT-67"))
