@@ -68,8 +68,8 @@ Module PrintModule
                         .PName = pts(1)
                         .PWidth = CInt(pts(2))
                         .PHeight = CInt(pts(3))
-                        ' The A4 and A3 layouts always get a height of 297 and 420, replacing the
-                        ' printer height assigned on the line above.
+                        ' The A4 layouts always get a height of 297 and the A3 layouts 420, replacing
+                        ' the printer height assigned on the line above.
                         .PHeight = 297
                         .PTop = 20
                         .PBottom = 20

@@ -2063,8 +2063,8 @@ Public Class YGPrintJiesuan
 
                 Dim txtHetong As String = "本结算包含的合同、补充协议及签证等："
                 ' Page N lists rows (N−2)*30 through (N−1)*30−1, so page 2 shows rows 0 to 29 and
-                ' page 3 rows 30 to 59, as many as fit the box. The list restarts at row 0, so the up to six rows shown on
-                ' the first page appear again here.
+                ' page 3 rows 30 to 59, as many as fit the box. The list restarts at row 0, so the up
+                ' to six rows shown on the first page appear again here.
                 For i As Integer = (pageNum - 2) * 30 To (pageNum - 1) * 30 - 1
                     ' The last list page usually holds fewer than 30 rows. Leaving the loop at the
                     ' end of the table keeps Rows(i) from being read past its last index.
