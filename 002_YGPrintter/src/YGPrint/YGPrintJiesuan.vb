@@ -22,6 +22,10 @@ Public Class YGPrintJiesuan
     Private dlgwk As 工程款支付审批表Dialog10
     Private pageNum As Integer      '定义从第几页开北打印，主要用于最后都有结算协议时的特殊情况的=2
     ''' <summary>
+    ''' 结算内容框一页列出的合同行数:按宋体12号,这些行连同首尾两行放得进列表页的框
+    ''' </summary>
+    Private Const ListRows As Integer = 30
+    ''' <summary>
     ''' Only PrintDocument2_PrintPage reads this field. The other handlers declare a local dtHetong
     ''' that hides it. It keeps the rows of the last agreement page drawn until the next one
     ''' replaces them.
@@ -858,7 +862,7 @@ Public Class YGPrintJiesuan
             txtHetong = "本结算包含的合同、补充协议及签证等："
 
 
-            For i As Integer = (pageNum - 1) * 30 To Math.Min(dtHetong.Rows.Count, pageNum * 30) - 1
+            For i As Integer = (pageNum - 1) * ListRows To Math.Min(dtHetong.Rows.Count, pageNum * ListRows) - 1
                 dr = dtHetong.Rows(i)
                 Select Case dr(2)
                     Case 0
@@ -872,7 +876,7 @@ Public Class YGPrintJiesuan
                 End Select
             Next
             ' Rows past this page's 30 go on the next page.
-            If dtHetong.Rows.Count > pageNum * 30 Then
+            If dtHetong.Rows.Count > pageNum * ListRows Then
                 txtHetong = txtHetong & vbCrLf & "（未完...续下页）"
             Else
                 txtHetong = txtHetong & vbCrLf & "（以下无结算内容）"
@@ -908,7 +912,7 @@ Public Class YGPrintJiesuan
             rectt.X = Pleft
             rectt.Y = Pheigh - Pbottom
             ev.Graphics.DrawString("by: 阳光·工程成本与造价管理系统 Email:contact@mail.example;QQ:12345678", New Font("宋体", 8, FontStyle.Regular), Brushes.Black, rectt, sf)
-            If dtHetong.Rows.Count > pageNum * 30 Then
+            If dtHetong.Rows.Count > pageNum * ListRows Then
                 pageNum += 1
                 ev.HasMorePages = True
             Else
@@ -1442,7 +1446,7 @@ Public Class YGPrintJiesuan
                 txtHetong = "本结算包含的合同、补充协议及签证等："
 
 
-                For i As Integer = (pageNum - 2) * 30 To Math.Min(dtHetong.Rows.Count, (pageNum - 1) * 30) - 1
+                For i As Integer = (pageNum - 2) * ListRows To Math.Min(dtHetong.Rows.Count, (pageNum - 1) * ListRows) - 1
                     dr = dtHetong.Rows(i)
                     Select Case dr(2)
                         Case 0
@@ -1455,7 +1459,7 @@ Public Class YGPrintJiesuan
                             txtHetong = txtHetong & vbCrLf & "  ●辅助项(" & dr(0) & "): " & dr(1)
                     End Select
                 Next
-                If dtHetong.Rows.Count > (pageNum - 1) * 30 Then
+                If dtHetong.Rows.Count > (pageNum - 1) * ListRows Then
                     txtHetong = txtHetong & vbCrLf & "（未完...续下页）"
                 Else
                     txtHetong = txtHetong & vbCrLf & "（以下无结算内容）"
@@ -1492,7 +1496,7 @@ Public Class YGPrintJiesuan
 
                 ' After the last list page, resetting to 1 lets a later rendering of the same
                 ' document, such as printing after the preview, start again with the approval form.
-                If dtHetong.Rows.Count > (pageNum - 1) * 30 Then
+                If dtHetong.Rows.Count > (pageNum - 1) * ListRows Then
                     pageNum += 1
                     ev.HasMorePages = True
                 Else
@@ -2065,7 +2069,7 @@ Public Class YGPrintJiesuan
                 ' Page N lists rows (N−2)*30 through (N−1)*30−1, so page 2 shows rows 0 to 29 and
                 ' page 3 rows 30 to 59, as many as fit the box. The list restarts at row 0, so the up
                 ' to six rows shown on the first page appear again here.
-                For i As Integer = (pageNum - 2) * 30 To (pageNum - 1) * 30 - 1
+                For i As Integer = (pageNum - 2) * ListRows To (pageNum - 1) * ListRows - 1
                     ' The last list page usually holds fewer than 30 rows. Leaving the loop at the
                     ' end of the table keeps Rows(i) from being read past its last index.
                     If i > dtHetong.Rows.Count - 1 Then Exit For
@@ -2082,7 +2086,7 @@ Public Class YGPrintJiesuan
                     End Select
                 Next
 
-                If (pageNum - 1) * 30 < dtHetong.Rows.Count Then
+                If (pageNum - 1) * ListRows < dtHetong.Rows.Count Then
                     txtHetong = txtHetong & vbCrLf & "（未完... ，续下页）"
                 Else
                     txtHetong = txtHetong & vbCrLf & "（以下无结算内容）"
@@ -2116,7 +2120,7 @@ Public Class YGPrintJiesuan
                 ' page 2 checks 30 < 70 and page 3 checks 60 < 70, so page 4 prints rows 60 to
                 ' 69; then 90 < 70 fails and pageNum returns to 1 for the next rendering. With
                 ' 7 rows, page 2 checks 30 < 7, so it is the last page.
-                If (pageNum - 1) * 30 < dtHetong.Rows.Count Then
+                If (pageNum - 1) * ListRows < dtHetong.Rows.Count Then
                     pageNum += 1
                     ev.HasMorePages = True
                 Else
