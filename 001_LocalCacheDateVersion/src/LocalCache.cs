@@ -16,30 +16,25 @@ namespace LocalCacheDateVersion
 
         private DataTable ReadLocalCacheDateVersion()
         {
-            DataTable functionReturnValue = default;
-            functionReturnValue = new DataTable("LocalCacheDateVersion");
-            string XmlPath;
-            XmlPath = (_AppPath + @"\bin\LocalCacheDateVersion.xml");
-            if (My.MyProject.Computer.FileSystem.FileExists(XmlPath))
-                functionReturnValue.ReadXml(XmlPath);
+            var table = new DataTable("LocalCacheDateVersion");
+            string xmlPath = _AppPath + @"\bin\LocalCacheDateVersion.xml";
+            if (My.MyProject.Computer.FileSystem.FileExists(xmlPath))
+                table.ReadXml(xmlPath);
             else
             {
-                functionReturnValue.Columns.Add("TableID");
-                functionReturnValue.Columns.Add("version");
-                DataRow dr;
-                int I;
-                var loopTo = 30;
-                for (I = 0; I <= loopTo; I++)
+                table.Columns.Add("TableID");
+                table.Columns.Add("version");
+                for (int I = 0; I <= 30; I++)
                 {
-                    dr = functionReturnValue.Rows.Add();
+                    DataRow dr = table.Rows.Add();
                     dr[0] = I;
                     dr[1] = 0;
                 }
 
-                functionReturnValue.WriteXml(XmlPath, XmlWriteMode.WriteSchema, true);
+                table.WriteXml(xmlPath, XmlWriteMode.WriteSchema, true);
             }
 
-            return functionReturnValue;
+            return table;
         }
 
         /// <summary>
@@ -83,8 +78,8 @@ namespace LocalCacheDateVersion
         /// </summary>
         public DataTable ReadLocalCacheDate(int TableID)
         {
-            DataTable returnValue = new DataTable(Conversions.ToString(TableID));
-            string xmlPath = _AppPath + @"bin\LocalCacheDate\n" + Conversions.ToString(TableID) + ".xml";
+            DataTable returnValue = new DataTable(TableID.ToString());
+            string xmlPath = _AppPath + @"bin\LocalCacheDate\n" + TableID + ".xml";
             if (My.MyProject.Computer.FileSystem.FileExists(xmlPath))
                 returnValue.ReadXml(xmlPath);
             else
@@ -101,7 +96,7 @@ namespace LocalCacheDateVersion
         public void SaveLocalCacheDate(int TableID, DataTable CacheDate)
         {
             My.MyProject.Computer.FileSystem.CreateDirectory(_AppPath + @"bin\LocalCacheDate");
-            CacheDate.WriteXml(_AppPath + @"bin\LocalCacheDate\n" + Conversions.ToString(TableID) + ".xml", XmlWriteMode.WriteSchema, true);
+            CacheDate.WriteXml(_AppPath + @"bin\LocalCacheDate\n" + TableID + ".xml", XmlWriteMode.WriteSchema, true);
         }
     }
 }
