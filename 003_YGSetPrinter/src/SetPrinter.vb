@@ -16,15 +16,15 @@ Public Class SetPrinter
     ''' <param name="pType"></param>
     ''' <remarks></remarks>
     Public Sub LoadPaper(Optional ByVal pType As String = "")
-        Dim pDailog As New PrintDialog
+        Dim pDialog As New PrintDialog
         Dim ps(3) As String '用于存打印机，纸张的参数
-        ps(0) = pDailog.PrinterSettings.PrinterName '打印机
-        ps(1) = pDailog.PrinterSettings.DefaultPageSettings.PaperSize.PaperName  '纸张名
+        ps(0) = pDialog.PrinterSettings.PrinterName '打印机
+        ps(1) = pDialog.PrinterSettings.DefaultPageSettings.PaperSize.PaperName  '纸张名
         ' PaperSize is in hundredths of an inch: /100 gives inches, CInch gives tenths of a
         ' millimetre, and /10 gives millimetres. For example, 827 → 8.27 → 2100.58 → 210.058. The
         ' result is stored as text in ps.
-        ps(2) = CInch((pDailog.PrinterSettings.DefaultPageSettings.PaperSize.Width / 100), True) / 10
-        ps(3) = CInch((pDailog.PrinterSettings.DefaultPageSettings.PaperSize.Height / 100), True) / 10
+        ps(2) = CInch(pDialog.PrinterSettings.DefaultPageSettings.PaperSize.Width / 100, True) / 10
+        ps(3) = CInch(pDialog.PrinterSettings.DefaultPageSettings.PaperSize.Height / 100, True) / 10
 
         Select Case pType
             Case "p241sx"
@@ -184,7 +184,6 @@ Public Class SetPrinter
 
                 End If
         End Select
-        Return
 
     End Sub
 

@@ -55,7 +55,7 @@ Public Class pSetDialog
 
     End Sub
 
-    Private Sub PPapers_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles pName.SelectedIndexChanged
+    Private Sub PName_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles pName.SelectedIndexChanged
         ' Any failure here, such as a value with fewer than two parts, is swallowed and leaves the
         ' size boxes as they were.
         Try
@@ -72,8 +72,8 @@ Public Class pSetDialog
 
                     ' ps(0) / 100 turns hundredths of an inch into inches before CInch. For
                     ' example, 827 becomes 8.27.
-                    Me.pWidth.Text = CInt((p.CInch(ps(0) / 100, True) / 10))
-                    Me.pHeight.Text = CInt((p.CInch(ps(1) / 100, True) / 10))
+                    Me.pWidth.Text = CInt(p.CInch(ps(0) / 100, True) / 10)
+                    Me.pHeight.Text = CInt(p.CInch(ps(1) / 100, True) / 10)
                 End If
             End If
         Catch ex As Exception
@@ -88,7 +88,7 @@ Public Class pSetDialog
     ''' <summary>
     ''' These checks match OK_Button_Click. Saving does not close the dialog.
     ''' </summary>
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles bnt_save.Click
+    Private Sub Bnt_save_Click(sender As System.Object, e As System.EventArgs) Handles bnt_save.Click
         If pPrinters.Text = "" Then
             MsgBox("打印机不能为空", MsgBoxStyle.OkOnly, "温馨提示")
         ElseIf pName.Text = "" Then
