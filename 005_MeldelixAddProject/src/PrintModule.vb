@@ -15,20 +15,20 @@ Module PrintModule
     Public pA3sx As New PrintSettings
 
     Public Sub LoadPaper(Optional pType As String = "")
-        Dim ptDemo As New PrintDialog
+        Dim pDialog As New PrintDialog
         ' PaperSize sizes are in hundredths of an inch: /100 gives inches, CInch turns inches into
         ' tenths of a millimetre, and /10 gives millimetres. A width of 827 becomes 8.27 in, then
         ' 2100.58, then 210.058 mm, which CInt later rounds to 210.
-        Dim pts() As String = {ptDemo.PrinterSettings.PrinterName,
-                              ptDemo.PrinterSettings.DefaultPageSettings.PaperSize.PaperName,
-                              CInch(ptDemo.PrinterSettings.DefaultPageSettings.PaperSize.Width / 100) / 10,
-                              CInch(ptDemo.PrinterSettings.DefaultPageSettings.PaperSize.Height / 100) / 10}
+        Dim pts() As String = {pDialog.PrinterSettings.PrinterName,
+                              pDialog.PrinterSettings.DefaultPageSettings.PaperSize.PaperName,
+                              CInch(pDialog.PrinterSettings.DefaultPageSettings.PaperSize.Width / 100) / 10,
+                              CInch(pDialog.PrinterSettings.DefaultPageSettings.PaperSize.Height / 100) / 10}
 
         ' A name not listed here changes nothing, and an empty name loads all six layouts. Each
         ' layout gets the built-in defaults only when ReadPtset finds no saved row for it.
         Select Case pType
             Case "p241sx"
-                If (Not ReadPtset("p241sx", p241sx)) Then
+                If Not ReadPtset("p241sx", p241sx) Then
                     With p241sx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -45,7 +45,7 @@ Module PrintModule
                     End With
                 End If
             Case "p241hx"
-                If (Not ReadPtset("p241hx", p241hx)) Then
+                If Not ReadPtset("p241hx", p241hx) Then
                     With p241hx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -62,7 +62,7 @@ Module PrintModule
                     End With
                 End If
             Case "pA4hx"
-                If (Not ReadPtset("pA4hx", pA4hx)) Then
+                If Not ReadPtset("pA4hx", pA4hx) Then
                     With pA4hx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -82,7 +82,7 @@ Module PrintModule
                     End With
                 End If
             Case "pA4sx"
-                If (Not ReadPtset("pA4sx", pA4sx)) Then
+                If Not ReadPtset("pA4sx", pA4sx) Then
                     With pA4sx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -100,7 +100,7 @@ Module PrintModule
                     End With
                 End If
             Case "pA3sx"
-                If (Not ReadPtset("pA3sx", pA3sx)) Then
+                If Not ReadPtset("pA3sx", pA3sx) Then
                     With pA3sx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -118,7 +118,7 @@ Module PrintModule
                     End With
                 End If
             Case "pA3hx"
-                If (Not ReadPtset("pA3hx", pA3hx)) Then
+                If Not ReadPtset("pA3hx", pA3hx) Then
                     With pA3hx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -137,7 +137,7 @@ Module PrintModule
                 End If
             Case ""
 
-                If (Not ReadPtset("p241sx", p241sx)) Then
+                If Not ReadPtset("p241sx", p241sx) Then
                     With p241sx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -153,7 +153,7 @@ Module PrintModule
                         .Copys = 1
                     End With
                 End If
-                If (Not ReadPtset("p241hx", p241hx)) Then
+                If Not ReadPtset("p241hx", p241hx) Then
                     With p241hx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -169,7 +169,7 @@ Module PrintModule
                         .Copys = 1
                     End With
                 End If
-                If (Not ReadPtset("pA4hx", pA4hx)) Then
+                If Not ReadPtset("pA4hx", pA4hx) Then
                     With pA4hx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -186,7 +186,7 @@ Module PrintModule
                         .Copys = 1
                     End With
                 End If
-                If (Not ReadPtset("pA4sx", pA4sx)) Then
+                If Not ReadPtset("pA4sx", pA4sx) Then
                     With pA4sx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -203,7 +203,7 @@ Module PrintModule
                         .Copys = 1
                     End With
                 End If
-                If (Not ReadPtset("pA3sx", pA3sx)) Then
+                If Not ReadPtset("pA3sx", pA3sx) Then
                     With pA3sx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -220,7 +220,7 @@ Module PrintModule
                         .Copys = 1
                     End With
                 End If
-                If (Not ReadPtset("pA3hx", pA3hx)) Then
+                If Not ReadPtset("pA3hx", pA3hx) Then
                     With pA3hx
                         .PrintName = pts(0)
                         .PName = pts(1)
@@ -311,7 +311,7 @@ Module PrintModule
             Dim dt As New Data.DataTable("页面设置库")
             dt.ReadXml(xmlPath)
             Dim Row As DataRow = FindPtset(ptName, dt)
-            If (Row Is Nothing) Then
+            If Row Is Nothing Then
                 ' A new row starts with no values, and every column is filled below before
                 ' writing.
                 Row = dt.Rows.Add()
@@ -414,7 +414,7 @@ Module PrintModule
             Return False
         End Try
         Dim psrow As DataRow = FindPtset(ptName, dt)
-        If Not (psrow Is Nothing) Then
+        If psrow IsNot Nothing Then
             With psSet
                 .PrintName = psrow(1)
                 .PName = psrow(2)
