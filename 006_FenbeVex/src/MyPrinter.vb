@@ -7,7 +7,7 @@ Public Class MyPrinter
     Dim m_SetPositionMethod As System.Reflection.MethodInfo
 
     Dim isMouseDown As Boolean
-    Dim startPosition1 As System.Drawing.Point
+    Dim startPosition As System.Drawing.Point
     Dim endPosition As System.Drawing.Point
     Dim curPos As System.Drawing.Point
 
@@ -94,7 +94,7 @@ Public Class MyPrinter
                 .pCut.Text = iptSet.PLeftRight
                 .pX.Checked = iptSet.PXY
                 .pY.Checked = Not iptSet.PXY
-                .pCopys.Text = CInt(iptSet.Copys)
+                .pCopys.Text = iptSet.Copys
             End With
 
             ' A non-numeric field makes CInt or CShort throw. Fields assigned before that point
@@ -179,7 +179,7 @@ Public Class MyPrinter
 
     Private Sub PrintPreviewControl1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PrintPreviewControl1.MouseDown
         isMouseDown = True
-        startPosition1 = New Point(e.X, e.Y)
+        startPosition = New Point(e.X, e.Y)
         ' The start position is captured once, and every move is measured from it, not from the
         ' previous move.
         curPos = PreviewPosition()
@@ -191,13 +191,13 @@ Public Class MyPrinter
         ' The new position is the start position plus how far the mouse moved, reversed, so the
         ' page follows the mouse. Example: position (100,50) with the mouse moving from (300,200)
         ' to (260,170) gives (140,80).
-        SetPreviewPosition(New Point(curPos.X + (startPosition1.X - endPosition.X), curPos.Y + (startPosition1.Y - endPosition.Y)))
+        SetPreviewPosition(New Point(curPos.X + (startPosition.X - endPosition.X), curPos.Y + (startPosition.Y - endPosition.Y)))
     End Sub
 
     Private Sub PrintPreviewControl1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
-        If (isMouseDown) Then
+        If isMouseDown Then
             endPosition = New Point(e.X, e.Y)
-            SetPreviewPosition(New Point(curPos.X + (startPosition1.X - endPosition.X), curPos.Y + (startPosition1.Y - endPosition.Y)))
+            SetPreviewPosition(New Point(curPos.X + (startPosition.X - endPosition.X), curPos.Y + (startPosition.Y - endPosition.Y)))
         End If
     End Sub
 
@@ -212,7 +212,7 @@ Public Class MyPrinter
             PrintPreviewControl1.StartPage += 1
             ' StartPage counts from zero, but the box shows pages counting from one. For example,
             ' StartPage 2 shows as 3.
-            Tsb3.Text = CInt(PrintPreviewControl1.StartPage + 1)
+            Tsb3.Text = PrintPreviewControl1.StartPage + 1
         Catch ex As Exception
 
         End Try
@@ -221,7 +221,7 @@ Public Class MyPrinter
     Private Sub TsbT2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TsbT2.Click
         Try
             PrintPreviewControl1.StartPage -= 1
-            Tsb3.Text = CInt(PrintPreviewControl1.StartPage + 1)
+            Tsb3.Text = PrintPreviewControl1.StartPage + 1
         Catch ex As Exception
 
         End Try

@@ -8,16 +8,14 @@ Public Class PrintToSheet
         ' program is not installed.
         If isNewObject = False Then
             Try
-                Dim oWps = GetObject(, "ET.Application")
-                Return oWps
+                Return GetObject(, "ET.Application")
             Catch ex As Exception
                 Return Nothing
             End Try
         Else
             Try
                 ' Starts a new instance. Failure returns Nothing, which callers must check.
-                Dim oWps2 = CreateObject("ET.Application", "")
-                Return oWps2
+                Return CreateObject("ET.Application", "")
             Catch ex As Exception
                 Return Nothing
             End Try
@@ -27,15 +25,13 @@ Public Class PrintToSheet
     Public Function GetExcelApp(Optional ByVal isNewObject As Boolean = False) As Object
         If isNewObject = False Then
             Try
-                Dim xlApp = GetObject(, "excel.application")
-                Return xlApp
+                Return GetObject(, "excel.application")
             Catch ex As Exception
                 Return Nothing
             End Try
         Else
             Try
-                Dim xlApp2 = CreateObject("excel.application", "")
-                Return xlApp2
+                Return CreateObject("excel.application", "")
             Catch ex As Exception
                 Return Nothing
             End Try
@@ -174,8 +170,8 @@ Public Class PrintToSheet
         xlSheet.Cells(2, 1) = 左上标题
         ' With hidden rows left out, the footer follows the rows written, as Set_Excel sized it.
         If 忽略隐藏行 = True Then iRows = iRow - 1
-        xlSheet.Cells((iRows + 4), 1) = 左下标题1
-        xlSheet.Cells((iRows + 5), 1) = 左下标题2
+        xlSheet.Cells(iRows + 4, 1) = 左下标题1
+        xlSheet.Cells(iRows + 5, 1) = 左下标题2
 
     End Sub
 
@@ -328,8 +324,8 @@ Public Class PrintToSheet
         xlApp.CalculateBeforeSave = True
         xlSheet.Cells(1, 1) = 标题
         xlSheet.Cells(2, 1) = 左上标题
-        xlSheet.Cells((iRows + 4), 1) = 左下标题1
-        xlSheet.Cells((iRows + 5), 1) = 左下标题2
+        xlSheet.Cells(iRows + 4, 1) = 左下标题1
+        xlSheet.Cells(iRows + 5, 1) = 左下标题2
 
     End Sub
 
@@ -349,7 +345,7 @@ Public Class PrintToSheet
             For iCol = 0 To grid.Columns.Count - 1
                 If grid.Columns(iCol).Visible = True Then
                     ' Each header is followed by a tab, so every line ends with a trailing tab.
-                    sRowString += grid.Columns.Item(iCol).HeaderText.ToString() + Convert.ToChar(9)
+                    sRowString += grid.Columns.Item(iCol).HeaderText + vbTab
                 End If
             Next
             sw.WriteLine(sRowString)
@@ -360,25 +356,24 @@ Public Class PrintToSheet
                     If grid.Rows(iRow).Cells(0).Value Is Nothing Then
                         ' An empty cell is written as a single space so the following values keep
                         ' their column positions.
-                        sRowString += Convert.ToString(" ") + Convert.ToChar(9)
+                        sRowString += " " + vbTab
                     Else
-                        sRowString += grid.Rows(iRow).Cells(0).Value.ToString().Replace(Chr(13) & Chr(10), " ").Replace(Chr(9), " ") + Convert.ToChar(9)
+                        sRowString += grid.Rows(iRow).Cells(0).Value.ToString().Replace(vbCrLf, " ").Replace(vbTab, " ") + vbTab
                     End If
                 End If
                 For iCol = 1 To grid.Columns.Count - 1
                     If grid.Columns(iCol).Visible = True Then
                         If grid.Rows(iRow).Cells(iCol).Value Is Nothing Then
-                            sRowString += Convert.ToString(" ") + Convert.ToChar(9)
+                            sRowString += " " + vbTab
                         Else
-                            Dim sCellText As String = ""
-                            sCellText = grid.Rows(iRow).Cells(iCol).Value.ToString
-                            If sCellText.IndexOf(Chr(13) & Chr(10)) >= 0 Then
-                                sCellText = sCellText.Replace(Chr(13) & Chr(10), " ")
+                            Dim sCellText As String = grid.Rows(iRow).Cells(iCol).Value.ToString
+                            If sCellText.IndexOf(vbCrLf) >= 0 Then
+                                sCellText = sCellText.Replace(vbCrLf, " ")
                             End If
-                            If sCellText.IndexOf(Chr(9)) >= 0 Then
-                                sCellText = sCellText.Replace(Chr(9), " ")
+                            If sCellText.IndexOf(vbTab) >= 0 Then
+                                sCellText = sCellText.Replace(vbTab, " ")
                             End If
-                            sRowString += sCellText + Convert.ToChar(9)
+                            sRowString += sCellText + vbTab
                         End If
                     End If
                 Next

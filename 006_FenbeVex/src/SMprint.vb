@@ -90,32 +90,27 @@ End Function
 
 ''获得Excel.Application 单例不new一个 
 Function GetExcelApp(Optional ByVal isNewObject As Boolean = False) As Object
-   Dim tmp As Object
    If Not isNewObject Then
       'kingsoft
       Try
          ' With no path given, GetObject only attaches to an instance that is already running.
          ' It falls back to ET.Application and returns Nothing if neither is found.
-         tmp = GetObject(, "excel.application")
-         GetExcelApp = tmp
+         GetExcelApp = GetObject(, "excel.application")
       Catch ex As Exception
          Debug.Print(ex.ToString)
          Try
-            tmp = GetObject(, "ET.Application")
-            GetExcelApp = tmp
+            GetExcelApp = GetObject(, "ET.Application")
          Catch ex1 As Exception
             GetExcelApp = Nothing
          End Try
       End Try
    Else
       Try
-         tmp = CreateObject("excel.application")
-         GetExcelApp = tmp
+         GetExcelApp = CreateObject("excel.application")
       Catch ex As Exception
          Debug.Print(ex.ToString)
          Try
-            tmp = CreateObject("ET.Application")
-            GetExcelApp = tmp
+            GetExcelApp = CreateObject("ET.Application")
          Catch ex1 As Exception
             GetExcelApp = Nothing
          End Try
