@@ -15,8 +15,6 @@ Public Class YGSub
     ''' </summary>
     Public Property myNow As Date = Now
 
-    Const showMsg As Boolean = True
-
     Private gApp As YGAppSetting
     Private gUser As YGCoUser
     Private ygSSub As WelteTor.ShareSub = New WelteTor.ShareSub
@@ -35,17 +33,15 @@ Public Class YGSub
         ' Needs the columns ID and PID plus the ones named by NodeText and NodeImgID.
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
+            Dim nodeLabel As String
             Dim dt As DataTable
 
-            You = ""
+            nodeLabel = ""
             Dim iRows As Integer = 0
-            Dim iCols As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
             dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             iRows = dt.Rows.Count
-            iCols = dt.Columns.Count
 
             iTreeView.Nodes.Clear()
 
@@ -55,13 +51,13 @@ Public Class YGSub
             ' node.
             For i1 = 0 To iRows - 1
                 iRow = dt.Rows(i1)
-                You = Trim(iRow(NodeText))
+                nodeLabel = Trim(iRow(NodeText))
                 ' Node keys are the ID prefixed with "n"; the same prefix on PID finds the parent.
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("PID"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("ID"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("ID"), You)
+                    node = pNode.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 End If
                 ' The image column must convert to Integer. A null there throws, and the catch
                 ' ends the fill with no message, keeping the nodes added so far.
@@ -79,28 +75,25 @@ Public Class YGSub
         ' gets code, the tooltip gets isapply, and fangxiang true draws blue, false green.
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
-            Dim dst As DataSet = New DataSet
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
-            Dim iCols As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
             Dim dt As DataTable
             dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             iRows = dt.Rows.Count
-            iCols = dt.Columns.Count
 
             iTreeView.Nodes.Clear()
             Dim iRow As DataRow
             For i1 = 0 To iRows - 1
                 iRow = dt.Rows(i1)
-                You = Trim(iRow(NodeText))
+                nodeLabel = Trim(iRow(NodeText))
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("PID"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("ID"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("ID"), You)
+                    node = pNode.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 End If
                 node.Tag = iRow("code")
                 node.ToolTipText = iRow("isapply")
@@ -123,27 +116,25 @@ Public Class YGSub
         ' isapply true draws the node black, false red.
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
-            Dim iCols As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
             Dim dt As DataTable
             dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             iRows = dt.Rows.Count
-            iCols = dt.Columns.Count
 
             iTreeView.Nodes.Clear()
             Dim iRow As DataRow
             For i1 = 0 To iRows - 1
                 iRow = dt.Rows(i1)
-                You = Trim(iRow(NodeText))
+                nodeLabel = Trim(iRow(NodeText))
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("PID"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("ID"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("ID"), You)
+                    node = pNode.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 End If
 
                 If iRow("isapply") Then
@@ -306,8 +297,7 @@ Public Class YGSub
         ' parents come first. 已移交物业 keeps only rows with 移交物业 = 1.
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
-            Dim dst As DataSet = New DataSet
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
             Dim node As TreeNode
@@ -331,15 +321,15 @@ Public Class YGSub
                 iRow = dt.Rows(i1)
                 ' Rows with 群共享 set get the "(已共享)" prefix on their text.
                 If iRow("群共享") Then
-                    You = "(已共享)" & Trim(iRow("name"))
+                    nodeLabel = "(已共享)" & Trim(iRow("name"))
                 Else
-                    You = Trim(iRow("name"))
+                    nodeLabel = Trim(iRow("name"))
                 End If
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("pid"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("id"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("id"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("id"), You)
+                    node = pNode.Nodes.Add("n" & iRow("id"), nodeLabel)
                 End If
 
                 ' isclear overrides the row's own image with index 2.
@@ -379,8 +369,7 @@ Public Class YGSub
     Public Sub FillTreeBySQLofXMandAll(ByVal iTreeView As TreeView, Optional SQL As String = "", Optional 已移交物业 As Boolean = False)
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
-            Dim dst As DataSet = New DataSet
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
             Dim node As TreeNode
@@ -414,13 +403,13 @@ Public Class YGSub
 
             For i1 = 0 To iRows - 1
                 iRow = dt.Rows(i1)
-                You = Trim(iRow("name"))
+                nodeLabel = Trim(iRow("name"))
 
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("pid"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("id"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("id"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("id"), You)
+                    node = pNode.Nodes.Add("n" & iRow("id"), nodeLabel)
                 End If
 
                 If iRow("isclear") Then
@@ -646,8 +635,7 @@ Public Class YGSub
         ' the top.
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
-            Dim dst As DataSet = New DataSet
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
             Dim node As TreeNode
@@ -663,12 +651,12 @@ Public Class YGSub
             Dim iRow As DataRow
             For i1 = 0 To iRows - 1
                 iRow = iDt.Rows(i1)
-                You = Trim(iRow("name"))
+                nodeLabel = Trim(iRow("name"))
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("pid"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("id"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("id"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("id"), You)
+                    node = pNode.Nodes.Add("n" & iRow("id"), nodeLabel)
                 End If
                 If iRow("isclear") Then
                     node.ImageIndex = 2
@@ -700,7 +688,7 @@ Public Class YGSub
         Try
             Dim i1 As Integer = 0 '行
 
-            Dim You As String
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
 
@@ -713,12 +701,12 @@ Public Class YGSub
             Dim iRow As DataRow
             For i1 = 0 To iRows - 1
                 iRow = dtProject.Rows(i1)
-                You = Trim(iRow(NodeText))
+                nodeLabel = Trim(iRow(NodeText))
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("PID"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("ID"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("ID"), You)
+                    node = pNode.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 End If
                 node.ImageIndex = iRow(NodeImgID)
                 node.SelectedImageIndex = iRow(NodeImgID)
@@ -735,27 +723,25 @@ Public Class YGSub
         ' Nodes get no image index, so they show the tree's default image.
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
+            Dim nodeLabel As String
 
             Dim iRows As Integer = 0
-            Dim iCols As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
             Dim dt As DataTable
             dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             iRows = dt.Rows.Count
-            iCols = dt.Columns.Count
 
             iTreeView.Nodes.Clear()
             Dim iRow As DataRow
             For i1 = 0 To iRows - 1
                 iRow = dt.Rows(i1)
-                You = Trim(iRow(NodeText))
+                nodeLabel = Trim(iRow(NodeText))
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow("PID"))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow("ID"), You)
+                    node = iTreeView.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow("ID"), You)
+                    node = pNode.Nodes.Add("n" & iRow("ID"), nodeLabel)
                 End If
             Next i1
         Catch exMsg As Exception
@@ -768,15 +754,13 @@ Public Class YGSub
     Public Sub FillTreeBySQLofXMbyBuMen(ByVal iTreeView As TreeView, Optional SQL As String = "")
         Try
             Dim i1 As Integer = 0 '行
-            Dim You As String
-            Dim dst As DataSet = New DataSet
+            Dim nodeLabel As String
             Dim groupID As String
             Dim iRows As Integer = 0
             Dim node As TreeNode
             Dim pNode As TreeNode
-            You = "select Lid from userx where id = " & gUser.GUserID
             Dim dt As DataTable
-            dt = New YGData.MyData(gApp).GetSqlDataByQuick(You)
+            dt = New YGData.MyData(gApp).GetSqlDataByQuick("select Lid from userx where id = " & gUser.GUserID)
             ' The user's Lid from userx picks the department. If the user has no row there, this
             ' throws and ends in the message box.
             groupID = dt.Rows(0)(0)
@@ -795,12 +779,12 @@ Public Class YGSub
             ' isclear, imgid, Darea, Jarea.
             For i1 = 0 To iRows - 1
                 iRow = dt.Rows(i1)
-                You = Trim(iRow(2))
+                nodeLabel = Trim(iRow(2))
                 pNode = ygSSub.FindNode(iTreeView, "n" & iRow(1))
                 If pNode Is Nothing Then
-                    node = iTreeView.Nodes.Add("n" & iRow(0), You)
+                    node = iTreeView.Nodes.Add("n" & iRow(0), nodeLabel)
                 Else
-                    node = pNode.Nodes.Add("n" & iRow(0), You)
+                    node = pNode.Nodes.Add("n" & iRow(0), nodeLabel)
                 End If
                 If iRow(3) Then
                     node.ImageIndex = 2
@@ -903,7 +887,7 @@ Public Class YGSub
         ' a row with no match becomes a root.
         Try
             Dim i, j As Integer
-            Dim Nodidn As Boolean = False
+            Dim parentFound As Boolean = False
             grid.Rows.Clear()
             Dim iRows, iCols As Integer
             If dt Is Nothing Then Exit Sub
@@ -915,7 +899,7 @@ Public Class YGSub
                 For i = 0 To dt.Rows.Count - 1
                     For j = 0 To .Rows.Count - 1
                         If dt.Rows(i)(pidCol) = .Rows(j).Cells(idCol).Value Then
-                            Nodidn = True
+                            parentFound = True
                             pNode = .GetNodeForRow(j)
                             ' A node that receives a child has its text colour reset.
                             pNode.DefaultCellStyle.ForeColor = Color.Empty
@@ -934,7 +918,7 @@ Public Class YGSub
                             Exit For
                         End If
                     Next
-                    If Not Nodidn Then
+                    If Not parentFound Then
                         Node = .Nodes.Add(New Object() {dt.Rows(i)(idCol)})
                         Node.ImageIndex = 0
                         Node.Height = 32
@@ -943,7 +927,7 @@ Public Class YGSub
                             Node.Cells(c).Value = dt.Rows(i)(c)
                         Next
                     End If
-                    Nodidn = False
+                    parentFound = False
                 Next
             End With
             If isReadonly Then grid.ReadOnly = True
@@ -1077,13 +1061,13 @@ Public Class YGSub
             Dim i As Integer
             Dim pNode As TreeNode
             Dim node As TreeNode
-            Dim iRows As DataTable
-            iRows = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
+            Dim dt As DataTable
+            dt = New YGData.MyData(gApp).GetSqlDataByQuick(SQL)
             Tree.Nodes.Clear()
             Dim iRow As DataRow
             With Tree
-                For i = 0 To iRows.Rows.Count - 1
-                    iRow = iRows.Rows(i)
+                For i = 0 To dt.Rows.Count - 1
+                    iRow = dt.Rows(i)
                     pNode = ygSSub.FindNode(Tree, "n" & iRow(NodePid))
                     If pNode Is Nothing Then
                         ' Node text is the id itself, not a name.
@@ -1175,15 +1159,15 @@ Public Class YGSub
             frm.pgbDownAll.Value = 0
             frm.Show()
             Dim iCount As Integer = 0 '失败的个数
-            Dim strName(0) As String
-            Dim strZd(0) As String
-            strZd(0) = "md5"
+            Dim values(0) As String
+            Dim fields(0) As String
+            fields(0) = "md5"
             With grid
                 For i As Integer = 0 To iRows - 1
                     ' The overall bar moves before the row is handled, so skipped and failed rows
                     ' still advance it and it ends at iRows.
                     frm.pgbDownAll.Value += 1
-                    strName(0) = .Rows(i).Cells(2).Value
+                    values(0) = .Rows(i).Cells(2).Value
 
                     ' Rows already marked "√" are skipped, so running the upload again only
                     ' retries rows that did not finish.
@@ -1215,11 +1199,8 @@ Public Class YGSub
                         .Rows(i).Cells(4).Value = "√"
                         .Rows(i).DefaultCellStyle.BackColor = Color.Empty
                     Else
-                        ' The hash row is written before the file is sent. As in the other
-                        ' DataToSQL calls, the first array holds values and the second holds
-                        ' column names, so strName carries the hash and strZd the column name
-                        ' "md5".
-                        If sqlData.DataToSQL(strName, strZd, "fielsData", 0, True) Then
+                        ' The hash row is written before the file is sent.
+                        If sqlData.DataToSQL(values, fields, "fielsData", 0, True) Then
                             Dim fileSender As YGFiles.Ygfile = New YGFiles.Ygfile(gApp, gUser)
 
                             If fileSender.SendFielToServer(.Rows(i).Cells(4).Value, .Rows(i).Cells(2).Value, frm.pgbDown) Then
@@ -1261,8 +1242,8 @@ Public Class YGSub
         Try
             Dim tbFuJian As String = "tbid fid filename md5 size coid"
 
-            Dim strName() As String = Strings.Split(tbFuJian, " ")
-            Dim strZd(5) As String
+            Dim fields() As String = Strings.Split(tbFuJian, " ")
+            Dim values(5) As String
 
             Dim failure As Boolean = False
 
@@ -1270,13 +1251,13 @@ Public Class YGSub
             ' UBound reads the first dimension. An array with no rows loops zero times and returns
             ' True; Nothing throws and returns False.
             For f As Integer = 0 To UBound(files)
-                strZd(0) = tbType
-                strZd(1) = fID
-                strZd(2) = files(f, 0)
-                strZd(3) = files(f, 1)
-                strZd(4) = files(f, 2)
-                strZd(5) = gUser.GCoID
-                If iYGData.DataToSQL(strZd, strName, "fiels", 0, True) Then
+                values(0) = tbType
+                values(1) = fID
+                values(2) = files(f, 0)
+                values(3) = files(f, 1)
+                values(4) = files(f, 2)
+                values(5) = gUser.GCoID
+                If iYGData.DataToSQL(values, fields, "fiels", 0, True) Then
                 Else
                     ' A failed row does not stop the loop, and rows inserted before or after it
                     ' remain even though the result is False.
@@ -1298,12 +1279,12 @@ Public Class YGSub
         ' Cancel returns defaultText, so the caller cannot tell cancelling from accepting the
         ' default.
         Try
-            Dim iTextBox As TxtDialogOne = New TxtDialogOne
-            iTextBox.tbxText.Text = defaultText
-            iTextBox.lbl.Text = lblTips
+            Dim dlg As TxtDialogOne = New TxtDialogOne
+            dlg.tbxText.Text = defaultText
+            dlg.lbl.Text = lblTips
 
-            If iTextBox.ShowDialog() = DialogResult.OK Then
-                Return iTextBox.tbxText.Text
+            If dlg.ShowDialog() = DialogResult.OK Then
+                Return dlg.tbxText.Text
             Else
                 Return defaultText
             End If
@@ -1314,7 +1295,6 @@ Public Class YGSub
 
     '弹窗提示
     Public Sub iMsgBox(txt As String)
-        Dim IsMsg As Boolean = True
         MsgBox(txt)
     End Sub
 
