@@ -397,7 +397,7 @@ Namespace YGPrint
         Public Sub PrintBaoxiuGuanliBaogao(_wkid As Integer)
             Try
                 wkid = _wkid
-                AddHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+                AddHandler PrintDoc.PrintPage, AddressOf PrintBaoxiuGuanliBaogao_PrintPage
                 Dim ps As Printing.PageSettings = PrintDoc.DefaultPageSettings '纸张信息
                 '配置参数
                 If _PrintSet.PXY Then
@@ -430,7 +430,7 @@ Namespace YGPrint
                 Next
                 pp.ShowDialog()
                 pp.Dispose()
-                RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+                RemoveHandler PrintDoc.PrintPage, AddressOf PrintBaoxiuGuanliBaogao_PrintPage
             Catch ex As Exception
                 MsgBox(ex.ToString(), vbOKOnly, "温馨提示")
             End Try
@@ -438,7 +438,7 @@ Namespace YGPrint
         End Sub
 
         '打印工程保修报告
-        Private Sub PrintDocument2_PrintPage(sender As Object, ev As Printing.PrintPageEventArgs)
+        Private Sub PrintBaoxiuGuanliBaogao_PrintPage(sender As Object, ev As Printing.PrintPageEventArgs)
             Try
 
                 '获取工程保修信息

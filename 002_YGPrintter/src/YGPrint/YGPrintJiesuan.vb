@@ -26,7 +26,7 @@ Public Class YGPrintJiesuan
     ''' </summary>
     Private Const ListRows As Integer = 30
     ''' <summary>
-    ''' Only PrintDocument2_PrintPage reads this field. The other handlers declare a local dtHetong
+    ''' Only PrintJiesuanXieyi_PrintPage reads this field. The other handlers declare a local dtHetong
     ''' that hides it. It keeps the rows of the last agreement page drawn until the next one
     ''' replaces them.
     ''' </summary>
@@ -1520,7 +1520,7 @@ Public Class YGPrintJiesuan
             pageNum = 1
             Me.intJiesuanid = _Jiesuanid
             ' As in the other print method, the handler is removed once the preview is closed.
-            AddHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+            AddHandler PrintDoc.PrintPage, AddressOf PrintJiesuanXieyi_PrintPage
 
             '设定纸张高宽
             With Me.PrintDoc.DefaultPageSettings
@@ -1556,7 +1556,7 @@ Public Class YGPrintJiesuan
             Next
             ptForm.ShowDialog()
             ptForm.Dispose()
-            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintJiesuanXieyi_PrintPage
 
 
         Catch exp As Exception
@@ -1569,7 +1569,7 @@ Public Class YGPrintJiesuan
     ''' Draws the agreement on page 1 and contract lists on later pages. pageNum selects the layout,
     ''' and the class field dtHetong carries the rows from the first page to the rest.
     ''' </summary>
-    Private Sub PrintDocument2_PrintPage(sender As Object, ev As Drawing.Printing.PrintPageEventArgs)
+    Private Sub PrintJiesuanXieyi_PrintPage(sender As Object, ev As Drawing.Printing.PrintPageEventArgs)
         Try
             Dim Y As Integer = Ptop
             Dim sf As StringFormat = New StringFormat()

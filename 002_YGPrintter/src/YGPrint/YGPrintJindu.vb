@@ -1782,7 +1782,7 @@ Public Class YGPrintJindu
         PrintDoc2.PrinterSettings = ppts
         PrintDoc2.DefaultPageSettings = pgss
 
-        AddHandler PrintDoc2.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler PrintDoc2.PrintPage, AddressOf PrintZijinjihua_PrintPage
 
         Dim pages As PageSettings = PrintDoc2.DefaultPageSettings
         If pA4hx.PXY Then
@@ -1820,7 +1820,7 @@ Public Class YGPrintJindu
 
     End Sub
 
-    Private Sub PrintDocument2_PrintPage(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub PrintZijinjihua_PrintPage(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         Try
 
 

@@ -122,10 +122,7 @@ Public Class YGPrintKoukuan
                 End If
             End With
 
-            Dim fmMyPrint As MyPrinter
-
-
-            fmMyPrint = New MyPrinter
+            Dim fmMyPrint As New MyPrinter
             With fmMyPrint
 
                 .AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowOnly

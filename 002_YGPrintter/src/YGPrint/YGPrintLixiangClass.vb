@@ -85,7 +85,7 @@ Public Class YGPrintLixiangClass
     Public Sub PrintLixiiangShenqing(ByVal lxid As Integer)
         Try
             _lxid = lxid
-            AddHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
+            AddHandler PrintDoc.PrintPage, AddressOf PrintLixiangShenqing_PrintPage
             Dim pg = PrintDoc.DefaultPageSettings
             ' Landscape swaps the configured sides so Pwidth is always the horizontal extent. E.g.
             ' width 850 and height 1100 give Pwidth 1100 and Pheigh 850 when PXY is True.
@@ -122,7 +122,7 @@ Public Class YGPrintLixiangClass
             Next
             MyP.ShowDialog()
             MyP.Dispose()
-            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintLixiangShenqing_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try
@@ -132,7 +132,7 @@ Public Class YGPrintLixiangClass
     ''' Runs again for every render of the page, in the preview and on each real print, repeating
     ''' both queries each time. It never sets HasMorePages, so the form is always exactly one page.
     ''' </summary>
-    Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub PrintLixiangShenqing_PrintPage(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         Try
             ' iTemp is the running top edge of the current row. Each row adds its own fixed
             ' height, 963 in all below Ptop through the signature rows, and nothing shrinks to fit

@@ -99,7 +99,7 @@ Public Class YGPrintQianzhengdan
             ' _qzid is read by the PrintPage handler when the page is rendered, not here. It must
             ' therefore be set before the preview is shown.
             _qzid = qzid
-            AddHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
+            AddHandler PrintDoc.PrintPage, AddressOf PrintQianzhengShenqing_PrintPage
             ' PrintDoc is created only by the PrintSet setter. PrintSet must therefore be assigned
             ' before this call. If it is not, the null reference is caught and shown in the
             ' message box.
@@ -155,7 +155,7 @@ Public Class YGPrintQianzhengdan
             Next
             pView.ShowDialog()
             pView.Dispose()
-            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintQianzhengShenqing_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try
@@ -164,7 +164,7 @@ Public Class YGPrintQianzhengdan
     ''' This handler draws the request form. Every database read happens here, at render time, so
     ''' the preview shows the data as it is when the page is drawn.
     ''' </summary>
-    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal ev As Printing.PrintPageEventArgs)
+    Private Sub PrintQianzhengShenqing_PrintPage(ByVal sender As Object, ByVal ev As Printing.PrintPageEventArgs)
         Try
             Dim h As Integer = Ptop
             ' One StringFormat is reused for every cell. Each block therefore resets Alignment and
@@ -727,7 +727,7 @@ Public Class YGPrintQianzhengdan
     Public Sub PrintQianzhengDan(ByVal qzid As Integer)
         Try
             _qzid = qzid
-            AddHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+            AddHandler PrintDoc.PrintPage, AddressOf PrintQianzhengDan_PrintPage
             Dim pgset As PageSettings = PrintDoc.DefaultPageSettings
             Dim pView As MyPrinter
             ''页面宽度，长度
@@ -766,7 +766,7 @@ Public Class YGPrintQianzhengdan
             Next
             pView.ShowDialog()
             pView.Dispose()
-            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintQianzhengDan_PrintPage
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
         End Try
@@ -778,7 +778,7 @@ Public Class YGPrintQianzhengdan
     ''' the signature row heights and the two extra rows for contractor consent and completion
     ''' acceptance.
     ''' </summary>
-    Private Sub PrintDocument2_PrintPage(ByVal sender As Object, ByVal ev As Printing.PrintPageEventArgs)
+    Private Sub PrintQianzhengDan_PrintPage(ByVal sender As Object, ByVal ev As Printing.PrintPageEventArgs)
         Try
             Dim h As Integer = Ptop
             Dim sF As New Drawing.StringFormat()

@@ -29,7 +29,7 @@ Public Class YGPrintShenpiliucheng
         ygSub = New YGSubs.YGSub(gApp, gUser)
         ' The print date comes from the server's clock, not from the local machine.
         myNow = ygSub.GetServerTime
-        SMprint.Geshihua = gUser.GeShiHua '格式化字符串
+        SMprint.Geshihua = YGCoUserClass.YGCoUser.GeShiHua '格式化字符串
     End Sub
 #End Region
 
@@ -102,7 +102,7 @@ Public Class YGPrintShenpiliucheng
             spid = _spid ' 设置全局流程号
             ' PrintSet must be assigned first. Otherwise PrintDoc is Nothing, and this line fails
             ' into the generic message below.
-            AddHandler PrintDoc.PrintPage, New PrintPageEventHandler(AddressOf Me.PrintDocument1_PrintPage) '设置事件
+            AddHandler PrintDoc.PrintPage, New PrintPageEventHandler(AddressOf Me.PrintShenpiBaogao_PrintPage) '设置事件
             ' 获取可打印范围来设置默认边距为5mm以上   
             ' 必须这么写才出现正确的对话框,若用new则警告只读变量
             Dim PageSet As PageSettings = PrintDoc.DefaultPageSettings
@@ -152,7 +152,7 @@ Public Class YGPrintShenpiliucheng
                 .ShowDialog() 'module
             End With
             printerForm.Dispose()
-            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintDocument1_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf Me.PrintShenpiBaogao_PrintPage
         Catch ex As Exception
             ' Any failure while setting up or previewing, including missing settings, ends here
             ' with a single message.
@@ -162,7 +162,7 @@ Public Class YGPrintShenpiliucheng
 
     ' 对document1进行实际的打印.这部分代码不是调试的.;
 
-    Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, _
+    Private Sub PrintShenpiBaogao_PrintPage(ByVal sender As System.Object, _
                                          ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
 
 

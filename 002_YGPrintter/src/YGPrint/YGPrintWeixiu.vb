@@ -125,7 +125,7 @@ Public Class YGPrintWeixiu
             intWxpid = _wxpid '全局赋值
             ' The handler takes the id from intWxpid, not from an argument, so the field is set
             ' before the preview triggers drawing.
-            AddHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
+            AddHandler PrintDoc.PrintPage, AddressOf PrintWeixiuShenqingbiao_PrintPage
             Dim frmPrintView1 As MyPrinter
             With PrintDoc.DefaultPageSettings
                 ' 纸张尺寸
@@ -179,7 +179,7 @@ Public Class YGPrintWeixiu
             ' setup is shown in a message box and is not passed to the caller.
             frmPrintView1.ShowDialog()
             frmPrintView1.Dispose()
-            RemoveHandler PrintDoc.PrintPage, AddressOf PrintDocument1_PrintPage
+            RemoveHandler PrintDoc.PrintPage, AddressOf PrintWeixiuShenqingbiao_PrintPage
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "温馨提示")
@@ -193,7 +193,7 @@ Public Class YGPrintWeixiu
     ''' that, or the lower boxes run off the paper. The left columns take a fixed 300 and the header
     ''' line a fixed 420, so the content width has to be wider than 420.
     ''' </summary>
-    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal ev As PrintPageEventArgs)
+    Private Sub PrintWeixiuShenqingbiao_PrintPage(ByVal sender As Object, ByVal ev As PrintPageEventArgs)
         Try
             Dim top As Integer = Ptop
             ' LineLimit makes DrawString show only whole lines. Text longer than its box is cut at
