@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using System.IO;
 using System.Security.Cryptography;
 using System.Text;
-using System.Runtime.CompilerServices;
 using System.Xml;
 using System.Xml.Serialization;
 using System.Data;
@@ -63,12 +62,9 @@ namespace WelteTor
                     }
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 MyFormat = Conversions.ToString(0);
-                ProjectData.ClearProjectError();
             }
             return MyFormat;
         }
@@ -297,11 +293,8 @@ namespace WelteTor
                     }
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -466,12 +459,9 @@ namespace WelteTor
                 dt.Rows.Remove(dr);
                 TreeToDt = dt;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 TreeToDt = null;
-                ProjectData.ClearProjectError();
             }
             return TreeToDt;
         }
@@ -510,12 +500,9 @@ namespace WelteTor
                     }
                 }
             }
-            catch (Exception localException)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -546,12 +533,9 @@ namespace WelteTor
                     findNode = null;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 findNode = null;
-                ProjectData.ClearProjectError();
             }
             return findNode;
         }
@@ -585,12 +569,9 @@ namespace WelteTor
                     NodesFindNode = tnRet;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 NodesFindNode = null;
-                ProjectData.ClearProjectError();
             }
             return NodesFindNode;
         }
@@ -613,12 +594,9 @@ namespace WelteTor
                         GetAllChildNode(nd, ref NodeList);
                 }
             }
-            catch (Exception localException)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -659,12 +637,9 @@ namespace WelteTor
                     strRet = "";
                 GetTreeCheckNodeKey = strRet;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetTreeCheckNodeKey = "";
-                ProjectData.ClearProjectError();
             }
             return GetTreeCheckNodeKey;
         }
@@ -699,12 +674,9 @@ namespace WelteTor
                     strRet = "";
                 GetTreeNodeKey = strRet;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetTreeNodeKey = "";
-                ProjectData.ClearProjectError();
             }
             return GetTreeNodeKey;
         }
@@ -746,12 +718,9 @@ namespace WelteTor
                     GetTreeNode = null;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetTreeNode = null;
-                ProjectData.ClearProjectError();
             }
             return GetTreeNode;
         }
@@ -773,12 +742,9 @@ namespace WelteTor
                 }
                 GetMD5 = sb.ToString();
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetMD5 = "";
-                ProjectData.ClearProjectError();
             }
             return GetMD5;
         }
@@ -809,12 +775,9 @@ namespace WelteTor
                 byte[] hashValue = md5.ComputeHash(arrayBytes);
                 MD5psw = BitConverter.ToString(hashValue);
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 MD5psw = "";
-                ProjectData.ClearProjectError();
             }
             return MD5psw;
         }
@@ -837,12 +800,9 @@ namespace WelteTor
                 }
                 onlyEnAndNum = ret;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 onlyEnAndNum = "";
-                ProjectData.ClearProjectError();
             }
             return onlyEnAndNum;
         }
@@ -865,12 +825,9 @@ namespace WelteTor
                 }
                 onlyNum = ret;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 onlyNum = "";
-                ProjectData.ClearProjectError();
             }
             return onlyNum;
         }
@@ -885,12 +842,9 @@ namespace WelteTor
                 sr.Close();
                 SaveRichboxToWord = true;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 SaveRichboxToWord = false;
-                ProjectData.ClearProjectError();
             }
             return SaveRichboxToWord;
         }
@@ -903,12 +857,9 @@ namespace WelteTor
                 RichBox.LoadFile(wordPath);
                 ReadWordToRichbox = true;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 ReadWordToRichbox = false;
-                ProjectData.ClearProjectError();
             }
             return ReadWordToRichbox;
         }
@@ -952,12 +903,9 @@ namespace WelteTor
                     FindComboxIndex = ret;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 FindComboxIndex = -1;
-                ProjectData.ClearProjectError();
             }
             return FindComboxIndex;
         }
@@ -969,51 +917,39 @@ namespace WelteTor
             {
                 try
                 {
-                    return RuntimeHelpers.GetObjectValue(Interaction.CreateObject("excel.application", ""));
+                    return Interaction.CreateObject("excel.application", "");
                 }
-                catch (Exception localException)
+                catch (Exception ex)
                 {
-                    ProjectData.SetProjectError(localException);
-                    Exception ex = localException;
                     Debug.Print(ex.ToString());
-                    ProjectData.ClearProjectError();
                 }
                 try
                 {
-                    GetExcelApp = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("ET.Application", ""));
+                    GetExcelApp = Interaction.CreateObject("ET.Application", "");
                 }
-                catch (Exception localException2)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(localException2);
-                    Exception ex2 = localException2;
                     GetExcelApp = null;
-                    ProjectData.ClearProjectError();
                 }
             }
             else
             {
                 try
                 {
-                    return RuntimeHelpers.GetObjectValue(Interaction.GetObject(null, "excel.application"));
+                    return Interaction.GetObject(null, "excel.application");
                 }
-                catch (Exception localException3)
+                catch (Exception ex)
                 {
-                    ProjectData.SetProjectError(localException3);
-                    Exception ex3 = localException3;
-                    Debug.Print(ex3.ToString());
-                    ProjectData.ClearProjectError();
+                    Debug.Print(ex.ToString());
                 }
 
                 try
                 {
-                    GetExcelApp = RuntimeHelpers.GetObjectValue(Interaction.GetObject(null, "ET.Application"));
+                    GetExcelApp = Interaction.GetObject(null, "ET.Application");
                 }
-                catch (Exception localException4)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(localException4);
-                    Exception ex4 = localException4;
                     GetExcelApp = null;
-                    ProjectData.ClearProjectError();
                 }
             }
             return GetExcelApp;
@@ -1071,11 +1007,8 @@ namespace WelteTor
                     }
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -1156,12 +1089,9 @@ namespace WelteTor
                     grid.Rows.Add();
                 }
             }
-            catch (Exception localException)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -1181,12 +1111,9 @@ namespace WelteTor
                     expResult = expression.Evaluate();
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 expResult = null;
-                ProjectData.ClearProjectError();
             }
             return expResult;
         }
@@ -1207,12 +1134,9 @@ namespace WelteTor
                     expResult = expression.Evaluate();
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 expResult = null;
-                ProjectData.ClearProjectError();
             }
             return expResult;
         }
@@ -1239,12 +1163,9 @@ namespace WelteTor
                     }
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 InChinese = false;
-                ProjectData.ClearProjectError();
             }
             return InChinese;
         }
@@ -1258,12 +1179,9 @@ namespace WelteTor
                 FileInfo o_Info = new FileInfo(filePath);
                 GetfileLength = checked((ulong)o_Info.Length);
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetfileLength = 0L;
-                ProjectData.ClearProjectError();
             }
             return GetfileLength;
         }
@@ -1297,12 +1215,9 @@ namespace WelteTor
                 }
                 GetGridColWidths = _GridColWidths.ToArray();
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetGridColWidths = null;
-                ProjectData.ClearProjectError();
             }
             return GetGridColWidths;
         }
@@ -1317,19 +1232,16 @@ namespace WelteTor
                 while (enumerator.MoveNext())
                 {
                     DataGridViewCell dc = (DataGridViewCell)enumerator.Current;
-                    if (Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(dc.Value)))
+                    if (Versioned.IsNumeric(dc.Value))
                     {
                         dblReturn += Conversions.ToDouble(dc.Value);
                     }
                 }
                 SumCellVall = dblReturn;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 SumCellVall = 0.0;
-                ProjectData.ClearProjectError();
             }
             return SumCellVall;
         }
@@ -1349,11 +1261,8 @@ namespace WelteTor
                 }
                 NewLateBinding.LateCall(NewLateBinding.LateGet(xBox, null, "Items", new object[0], null, null, null), null, "Add", new object[] { s }, null, null, null, true);
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -1416,16 +1325,13 @@ namespace WelteTor
                     int num = outCol;
                     for (i = 0; i <= num; i = checked(i + 1))
                     {
-                        grid.Rows[index].Cells[i].Value = RuntimeHelpers.GetObjectValue(dt.Rows[j][i]);
+                        grid.Rows[index].Cells[i].Value = dt.Rows[j][i];
                     }
                 }
             }
-            catch (Exception localException)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -1590,12 +1496,9 @@ namespace WelteTor
                     GetSelectedRows = rows.ToArray();
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetSelectedRows = null;
-                ProjectData.ClearProjectError();
             }
             return GetSelectedRows;
         }
@@ -1658,24 +1561,21 @@ namespace WelteTor
                         object obj = NewLateBinding.LateGet(xlSheet, null, "cells", array, null, null, copyBack);
                         if (copyBack[0])
                         {
-                            num = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(array[0]));
+                            num = Conversions.ToInteger(array[0]);
                         }
                         if (copyBack[1])
                         {
-                            ExclClos[j] = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(array[1]));
+                            ExclClos[j] = Conversions.ToInteger(array[1]);
                         }
-                        cell.Value = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(obj, null, "value", new object[0], null, null, null));
+                        cell.Value = NewLateBinding.LateGet(obj, null, "value", new object[0], null, null, null);
                         j = checked(j + 1);
                     }
                 }
                 dgvTmp = null;
             }
-            catch (Exception localException)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -1691,12 +1591,9 @@ namespace WelteTor
                 writer.Close();
                 SerializeDataTableXml = sb.ToString();
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 SerializeDataTableXml = "";
-                ProjectData.ClearProjectError();
             }
             return SerializeDataTableXml;
         }
@@ -1719,12 +1616,9 @@ namespace WelteTor
                     DeserializeDataTable = _dt;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 DeserializeDataTable = null;
-                ProjectData.ClearProjectError();
             }
             return DeserializeDataTable;
         }
@@ -1779,12 +1673,9 @@ namespace WelteTor
                 }
                 CharAddCrlf = RetStr;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 CharAddCrlf = "";
-                ProjectData.ClearProjectError();
             }
             return CharAddCrlf;
         }
@@ -1814,12 +1705,9 @@ namespace WelteTor
                 else
                     GetZZSshuilv = 100.0;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetZZSshuilv = 100.0;
-                ProjectData.ClearProjectError();
             }
             return GetZZSshuilv;
         }
@@ -1831,12 +1719,9 @@ namespace WelteTor
             {
                 getZZS = 含税总额 / (1.0 + 税率) * 税率;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 getZZS = 0.0;
-                ProjectData.ClearProjectError();
             }
             return getZZS;
         }
@@ -1874,12 +1759,9 @@ namespace WelteTor
                 }
                 GetGridWidths = _GridWidths;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetGridWidths = null;
-                ProjectData.ClearProjectError();
             }
             return GetGridWidths;
         }
@@ -1900,7 +1782,7 @@ namespace WelteTor
                         if (grid.Columns[i].Visible)
                         {
                             _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[checked(j + 1)]);
-                            _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, RuntimeHelpers.GetObjectValue(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0))));
+                            _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0)));
                             j = checked(j + 1);
                         }
                     }
@@ -1911,18 +1793,15 @@ namespace WelteTor
                     for (int i = 0; i <= num; i++)
                     {
                         _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[checked(j + 1)]);
-                        _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, RuntimeHelpers.GetObjectValue(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0))));
+                        _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0)));
                         j = checked(j + 1);
                     }
                 }
                 getCellAlignment = _Alignment;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 getCellAlignment = null;
-                ProjectData.ClearProjectError();
             }
             return getCellAlignment;
         }
@@ -2061,13 +1940,10 @@ namespace WelteTor
                     SetGridToDataTable = null;
                 }
             }
-            catch (Exception localException)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
                 SetGridToDataTable = null;
-                ProjectData.ClearProjectError();
             }
             return SetGridToDataTable;
         }
@@ -2097,7 +1973,7 @@ namespace WelteTor
                     {
                         return this.MyFormat(Conversions.ToDouble(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null)), 2, No0, geshihua);
                     }
-                    return RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null));
+                    return NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null);
                 case "DataGridViewProgressBarColumn":
                     return Operators.ConcatenateObject(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null), "%");
                 case "DataGridViewCheckBoxColumn":
@@ -2109,7 +1985,7 @@ namespace WelteTor
                 case "DataGridViewImageColumn":
                     return "";
                 default:
-                    return RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null));
+                    return NewLateBinding.LateGet(cell, null, "Value", new object[0], null, null, null);
             }
         }
 
@@ -2128,12 +2004,9 @@ namespace WelteTor
                 File.Open(filepath, FileMode.Open).Close();
                 FileIsReady = true;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 FileIsReady = false;
-                ProjectData.ClearProjectError();
             }
             return FileIsReady;
         }
@@ -2153,12 +2026,9 @@ namespace WelteTor
                     MyStringLen = Strings.Right(new string(chr, strLen) + s, strLen);
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 MyStringLen = "";
-                ProjectData.ClearProjectError();
             }
             return MyStringLen;
         }
@@ -2188,12 +2058,9 @@ namespace WelteTor
                     GetAppPath = Application.StartupPath;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetAppPath = "";
-                ProjectData.ClearProjectError();
             }
             return GetAppPath;
         }
@@ -2214,12 +2081,9 @@ namespace WelteTor
                     MyFormatStr = Strings.Left(s, lLen);
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 MyFormatStr = Strings.Space(lLen);
-                ProjectData.ClearProjectError();
             }
             return MyFormatStr;
         }
@@ -2245,12 +2109,9 @@ namespace WelteTor
                 }
                 MsgErrorlog = true;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 MsgErrorlog = false;
-                ProjectData.ClearProjectError();
             }
             return MsgErrorlog;
         }
@@ -2270,12 +2131,9 @@ namespace WelteTor
                     GetAppPath = Application.StartupPath;
                 }
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetAppPath = "";
-                ProjectData.ClearProjectError();
             }
             return GetAppPath;
         }
@@ -2308,18 +2166,15 @@ namespace WelteTor
                     int num = colCount;
                     for (int i = 0; i <= num; i = checked(i + 1))
                     {
-                        if (Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(g.Rows[nd].Cells[cols[i]].Value)))
+                        if (Versioned.IsNumeric(g.Rows[nd].Cells[cols[i]].Value))
                             dblRet += Conversions.ToDouble(g.Rows[nd].Cells[cols[i]].Value);
                     }
                 }
                 SumGrid = dblRet;
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 SumGrid = 0.0;
-                ProjectData.ClearProjectError();
             }
             return SumGrid;
         }
@@ -2342,12 +2197,9 @@ namespace WelteTor
                 }
                 GetOSBit = int.Parse(val);
             }
-            catch (Exception localException)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(localException);
-                Exception ex = localException;
                 GetOSBit = 32;
-                ProjectData.ClearProjectError();
             }
             return GetOSBit;
         }
