@@ -29,7 +29,7 @@ namespace WelteTor
 
         public string MyFormat(double Nameric, short i = 2, bool No0 = true, bool geshihua = true)
         {
-            string MyFormat;
+            string result;
             try
             {
                 if (geshihua)
@@ -38,35 +38,35 @@ namespace WelteTor
                     {
                         if (Math.Abs(Nameric % 1.0) > 0.009)
                         {
-                            MyFormat = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
+                            result = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
                         }
                         else
                         {
-                            MyFormat = Strings.FormatNumber(Nameric, 0, TriState.True, TriState.False, TriState.UseDefault);
+                            result = Strings.FormatNumber(Nameric, 0, TriState.True, TriState.False, TriState.UseDefault);
                         }
                     }
                     else
                     {
-                        MyFormat = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
+                        result = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
                     }
                 }
                 else
                 {
                     if (No0)
                     {
-                        MyFormat = Conversions.ToString(Math.Round(Nameric, (int)i));
+                        result = Conversions.ToString(Math.Round(Nameric, (int)i));
                     }
                     else
                     {
-                        MyFormat = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.False).Replace(",", "");
+                        result = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.False).Replace(",", "");
                     }
                 }
             }
             catch (Exception)
             {
-                MyFormat = Conversions.ToString(0);
+                result = Conversions.ToString(0);
             }
-            return MyFormat;
+            return result;
         }
 
         public void SetTreeGridColumns(TreeGridView treeGrid, string[] strColHeaders, int[] intColWidth = null, int intMarginRight = 3, bool blnIsSort = false, int[] intColIsReadonly = null, byte[] byteColType = null, byte[] byteColAlig = null)
@@ -445,7 +445,7 @@ namespace WelteTor
         // 此方法转换treeview
         public DataTable TreeToDt(TreeView tree, ref DataTable dt, short layer = 2, short pID = 3)
         {
-            DataTable TreeToDt;
+            DataTable result;
             try
             {
                 DataRow dr = dt.Rows.Add(new object[0]);
@@ -457,13 +457,13 @@ namespace WelteTor
                     dr = dt.Rows.Add(new object[0]);
                 }
                 dt.Rows.Remove(dr);
-                TreeToDt = dt;
+                result = dt;
             }
             catch (Exception)
             {
-                TreeToDt = null;
+                result = null;
             }
-            return TreeToDt;
+            return result;
         }
 
         private void ListTreeNode(TreeNode nod, DataRow dr, short layer = 2, short pID = 3)
@@ -542,16 +542,16 @@ namespace WelteTor
 
         public TreeNode NodesFindNode(TreeNode tnParent, string strValue)
         {
-            TreeNode NodesFindNode;
+            TreeNode result;
             try
             {
                 if (tnParent == null)
                 {
-                    NodesFindNode = null;
+                    result = null;
                 }
                 else if (Operators.CompareString(tnParent.Name, strValue, false) == 0)
                 {
-                    NodesFindNode = tnParent;
+                    result = tnParent;
                 }
                 else
                 {
@@ -566,14 +566,14 @@ namespace WelteTor
                             break;
                         }
                     }
-                    NodesFindNode = tnRet;
+                    result = tnRet;
                 }
             }
             catch (Exception)
             {
-                NodesFindNode = null;
+                result = null;
             }
-            return NodesFindNode;
+            return result;
         }
 
         public void GetAllChildNode(TreeNode nod, ref TreeNode[] NodeList)
@@ -603,7 +603,7 @@ namespace WelteTor
 
         public string GetTreeCheckNodeKey(TreeView treeX)
         {
-            string GetTreeCheckNodeKey;
+            string result;
             try
             {
                 TreeNode[] myChildNodes = null;
@@ -635,18 +635,18 @@ namespace WelteTor
                     strRet = Strings.Left(strRet, checked(Strings.Len(strRet) - 1)) + ")";
                 else
                     strRet = "";
-                GetTreeCheckNodeKey = strRet;
+                result = strRet;
             }
             catch (Exception)
             {
-                GetTreeCheckNodeKey = "";
+                result = "";
             }
-            return GetTreeCheckNodeKey;
+            return result;
         }
 
         public string GetTreeNodeKey(TreeView treeX)
         {
-            string GetTreeNodeKey;
+            string result;
             try
             {
                 TreeNode[] myChildNodes = null;
@@ -672,18 +672,18 @@ namespace WelteTor
                     strRet = Strings.Mid(strRet, 1, checked(Strings.Len(strRet) - 1)) + ")";
                 else
                     strRet = "";
-                GetTreeNodeKey = strRet;
+                result = strRet;
             }
             catch (Exception)
             {
-                GetTreeNodeKey = "";
+                result = "";
             }
-            return GetTreeNodeKey;
+            return result;
         }
 
         public TreeNode[] GetTreeNode(TreeView treeX)
         {
-            TreeNode[] GetTreeNode;
+            TreeNode[] result;
             try
             {
                 TreeNode[] myChildNodes = null;
@@ -711,23 +711,23 @@ namespace WelteTor
                 if (Information.UBound(_NodeList, 1) > 0)
                 {
                     _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) - 1) + 1]);
-                    GetTreeNode = _NodeList;
+                    result = _NodeList;
                 }
                 else
                 {
-                    GetTreeNode = null;
+                    result = null;
                 }
             }
             catch (Exception)
             {
-                GetTreeNode = null;
+                result = null;
             }
-            return GetTreeNode;
+            return result;
         }
 
         public string GetMD5(string fileFullName)
         {
-            string GetMD5;
+            string result;
             try
             {
                 FileStream get = new FileStream(fileFullName, FileMode.Open);
@@ -740,51 +740,51 @@ namespace WelteTor
                 {
                     sb.Append(retVal[i].ToString("x2"));
                 }
-                GetMD5 = sb.ToString();
+                result = sb.ToString();
             }
             catch (Exception)
             {
-                GetMD5 = "";
+                result = "";
             }
-            return GetMD5;
+            return result;
         }
 
         public string ConvertArrayToStr(string[] strArray, string splitChar = ",")
         {
-            string ConvertArrayToStr = "";
+            string result = "";
             if ((strArray != null) && (strArray.Count() > 0))
             {
-                ConvertArrayToStr = Convert.ToString(strArray[0]);
+                result = Convert.ToString(strArray[0]);
                 int endindex = strArray.Count() - 1;
                 for (int i = 1; i <= endindex; i++)
                 {
-                    ConvertArrayToStr = ConvertArrayToStr + splitChar + Convert.ToString(strArray[i]);
+                    result = result + splitChar + Convert.ToString(strArray[i]);
                 }
             }
-            return ConvertArrayToStr;
+            return result;
         }
 
         public string MD5psw(string Str)
         {
-            string MD5psw;
+            string result;
             try
             {
                 MD5 md5 = (MD5)CryptoConfig.CreateFromName("MD5");
                 UnicodeEncoding oUtf8Encoding = new UnicodeEncoding();
                 byte[] arrayBytes = oUtf8Encoding.GetBytes(Strings.Trim(Str));
                 byte[] hashValue = md5.ComputeHash(arrayBytes);
-                MD5psw = BitConverter.ToString(hashValue);
+                result = BitConverter.ToString(hashValue);
             }
             catch (Exception)
             {
-                MD5psw = "";
+                result = "";
             }
-            return MD5psw;
+            return result;
         }
 
         public string onlyEnAndNum(string Str)
         {
-            string onlyEnAndNum;
+            string result;
             string ret = "";
             string keyWords = "0123456789_QWERTYUIOPASDFGHJKLZXCVBNMqwertyuiopasdfghjklzxcvbnm.";
             try
@@ -798,18 +798,18 @@ namespace WelteTor
                         ret += Strings.Mid(Str, i, 1);
                     }
                 }
-                onlyEnAndNum = ret;
+                result = ret;
             }
             catch (Exception)
             {
-                onlyEnAndNum = "";
+                result = "";
             }
-            return onlyEnAndNum;
+            return result;
         }
 
         public string onlyNum(string Str)
         {
-            string onlyNum;
+            string result;
             string ret = "";
             string keyWords = "0123456789";
             try
@@ -823,50 +823,50 @@ namespace WelteTor
                         ret += Strings.Mid(Str, i, 1);
                     }
                 }
-                onlyNum = ret;
+                result = ret;
             }
             catch (Exception)
             {
-                onlyNum = "";
+                result = "";
             }
-            return onlyNum;
+            return result;
         }
 
         public bool SaveRichboxToWord(RichTextBox RichBox, string wordPath)
         {
-            bool SaveRichboxToWord;
+            bool result;
             try
             {
                 StreamWriter sr = new StreamWriter(wordPath, false);
                 sr.Write(RichBox.Rtf);
                 sr.Close();
-                SaveRichboxToWord = true;
+                result = true;
             }
             catch (Exception)
             {
-                SaveRichboxToWord = false;
+                result = false;
             }
-            return SaveRichboxToWord;
+            return result;
         }
 
         public bool ReadWordToRichbox(RichTextBox RichBox, string wordPath)
         {
-            bool ReadWordToRichbox;
+            bool result;
             try
             {
                 RichBox.LoadFile(wordPath);
-                ReadWordToRichbox = true;
+                result = true;
             }
             catch (Exception)
             {
-                ReadWordToRichbox = false;
+                result = false;
             }
-            return ReadWordToRichbox;
+            return result;
         }
 
         public int FindComboxIndex(ComboBox Combox, string findStr, bool byAll = true)
         {
-            int FindComboxIndex;
+            int result;
             try
             {
                 if (byAll)
@@ -884,7 +884,7 @@ namespace WelteTor
                         }
                         nd = checked((ushort)unchecked((long)nd + 1L));
                     }
-                    FindComboxIndex = ret;
+                    result = ret;
                 }
                 else
                 {
@@ -900,19 +900,19 @@ namespace WelteTor
                         }
                         nd = checked((ushort)unchecked((long)nd + 1L));
                     }
-                    FindComboxIndex = ret;
+                    result = ret;
                 }
             }
             catch (Exception)
             {
-                FindComboxIndex = -1;
+                result = -1;
             }
-            return FindComboxIndex;
+            return result;
         }
 
         public object GetExcelApp(bool isNewObject = false)
         {
-            object GetExcelApp;
+            object result;
             if (isNewObject)
             {
                 try
@@ -925,11 +925,11 @@ namespace WelteTor
                 }
                 try
                 {
-                    GetExcelApp = Interaction.CreateObject("ET.Application", "");
+                    result = Interaction.CreateObject("ET.Application", "");
                 }
                 catch (Exception)
                 {
-                    GetExcelApp = null;
+                    result = null;
                 }
             }
             else
@@ -945,14 +945,14 @@ namespace WelteTor
 
                 try
                 {
-                    GetExcelApp = Interaction.GetObject(null, "ET.Application");
+                    result = Interaction.GetObject(null, "ET.Application");
                 }
                 catch (Exception)
                 {
-                    GetExcelApp = null;
+                    result = null;
                 }
             }
-            return GetExcelApp;
+            return result;
         }
 
         public void DelGridRows(DataGridView grid)
@@ -1143,53 +1143,53 @@ namespace WelteTor
 
         public bool InChinese(string calString)
         {
-            bool InChinese;
+            bool result;
             try
             {
                 if (Strings.InStr(calString, "..", CompareMethod.Binary) > 0)
                 {
-                    InChinese = true;
+                    result = true;
                 }
                 else
                 {
                     Regex rule = new Regex(@"[\u003a-\ufffd]");
                     if (rule.IsMatch(calString))
                     {
-                        InChinese = true;
+                        result = true;
                     }
                     else
                     {
-                        InChinese = false;
+                        result = false;
                     }
                 }
             }
             catch (Exception)
             {
-                InChinese = false;
+                result = false;
             }
-            return InChinese;
+            return result;
         }
 
         // 获得文件的长度
         public ulong GetfileLength(string filePath)
         {
-            ulong GetfileLength;
+            ulong result;
             try
             {
                 FileInfo o_Info = new FileInfo(filePath);
-                GetfileLength = checked((ulong)o_Info.Length);
+                result = checked((ulong)o_Info.Length);
             }
             catch (Exception)
             {
-                GetfileLength = 0L;
+                result = 0L;
             }
-            return GetfileLength;
+            return result;
         }
 
         // 得到grid各列的宽度
         public double[] GetGridColWidths(DataGridView grid, bool UnVisible = true)
         {
-            double[] GetGridColWidths;
+            double[] result;
             try
             {
                 int size = grid.Columns.Count;
@@ -1213,18 +1213,18 @@ namespace WelteTor
                         _GridColWidths.Add(grid.Columns[i].Width);
                     }
                 }
-                GetGridColWidths = _GridColWidths.ToArray();
+                result = _GridColWidths.ToArray();
             }
             catch (Exception)
             {
-                GetGridColWidths = null;
+                result = null;
             }
-            return GetGridColWidths;
+            return result;
         }
 
         public double SumCellVall(DataGridView Grid)
         {
-            double SumCellVall;
+            double result;
             try
             {
                 double dblReturn = 0.0;
@@ -1237,13 +1237,13 @@ namespace WelteTor
                         dblReturn += Conversions.ToDouble(dc.Value);
                     }
                 }
-                SumCellVall = dblReturn;
+                result = dblReturn;
             }
             catch (Exception)
             {
-                SumCellVall = 0.0;
+                result = 0.0;
             }
-            return SumCellVall;
+            return result;
         }
 
         public void AddItemToCombox(string s, object xBox)
@@ -1463,13 +1463,13 @@ namespace WelteTor
 
         public int[] GetSelectedRows(DataGridView g)
         {
-            int[] GetSelectedRows;
+            int[] result;
             try
             {
                 DataGridViewCell dc = g.CurrentCell;
                 if (dc == null)
                 {
-                    GetSelectedRows = null;
+                    result = null;
                 }
                 else
                 {
@@ -1493,14 +1493,14 @@ namespace WelteTor
                             rows.Add(dc.RowIndex);
                         }
                     }
-                    GetSelectedRows = rows.ToArray();
+                    result = rows.ToArray();
                 }
             }
             catch (Exception)
             {
-                GetSelectedRows = null;
+                result = null;
             }
-            return GetSelectedRows;
+            return result;
         }
 
         public void ExcelToGrid(object xlSheet, DataGridView grid, int starRow = 1, int endRow = 0, string ExcelColList = "")
@@ -1581,7 +1581,7 @@ namespace WelteTor
 
         public string SerializeDataTableXml(DataTable dt)
         {
-            string SerializeDataTableXml;
+            string result;
             try
             {
                 StringBuilder sb = new StringBuilder();
@@ -1589,23 +1589,23 @@ namespace WelteTor
                 XmlSerializer xmlSerializer = new XmlSerializer(typeof(DataTable));
                 xmlSerializer.Serialize(writer, dt);
                 writer.Close();
-                SerializeDataTableXml = sb.ToString();
+                result = sb.ToString();
             }
             catch (Exception)
             {
-                SerializeDataTableXml = "";
+                result = "";
             }
-            return SerializeDataTableXml;
+            return result;
         }
 
         public DataTable DeserializeDataTable(string _Xml)
         {
-            DataTable DeserializeDataTable;
+            DataTable result;
             try
             {
                 if (Operators.CompareString(_Xml, "", false) == 0)
                 {
-                    DeserializeDataTable = null;
+                    result = null;
                 }
                 else
                 {
@@ -1613,14 +1613,14 @@ namespace WelteTor
                     XmlReader writer = XmlReader.Create(sr);
                     XmlSerializer xmlSerializer = new XmlSerializer(typeof(DataTable));
                     DataTable _dt = (DataTable)xmlSerializer.Deserialize(writer);
-                    DeserializeDataTable = _dt;
+                    result = _dt;
                 }
             }
             catch (Exception)
             {
-                DeserializeDataTable = null;
+                result = null;
             }
-            return DeserializeDataTable;
+            return result;
         }
 
         // 去重stringArr
@@ -1650,7 +1650,7 @@ namespace WelteTor
         // 按照字符长度添加回车字符
         public string CharAddCrlf(string Str, int Strlen, string AddStr)
         {
-            string CharAddCrlf;
+            string result;
             try
             {
                 string RetStr = "";
@@ -1671,13 +1671,13 @@ namespace WelteTor
                     else
                         cnt = checked(cnt + 1);
                 }
-                CharAddCrlf = RetStr;
+                result = RetStr;
             }
             catch (Exception)
             {
-                CharAddCrlf = "";
+                result = "";
             }
-            return CharAddCrlf;
+            return result;
         }
 
         public void SetDtCols(ref DataTable dt, string colNames)
@@ -1695,40 +1695,40 @@ namespace WelteTor
 
         public double GetZZSshuilv(double 含税总额, double 税额)
         {
-            double GetZZSshuilv;
+            double result;
             try
             {
                 if (Math.Abs(含税总额) > 0.0001)
                 {
-                    GetZZSshuilv = (税额 / (含税总额 - 税额));
+                    result = (税额 / (含税总额 - 税额));
                 }
                 else
-                    GetZZSshuilv = 100.0;
+                    result = 100.0;
             }
             catch (Exception)
             {
-                GetZZSshuilv = 100.0;
+                result = 100.0;
             }
-            return GetZZSshuilv;
+            return result;
         }
 
         public double getZZS(double 含税总额, double 税率 = 0.09)
         {
-            double getZZS;
+            double result;
             try
             {
-                getZZS = 含税总额 / (1.0 + 税率) * 税率;
+                result = 含税总额 / (1.0 + 税率) * 税率;
             }
             catch (Exception)
             {
-                getZZS = 0.0;
+                result = 0.0;
             }
-            return getZZS;
+            return result;
         }
 
         public double[] GetGridWidths(DataGridView grid, bool UnVisible = true)
         {
-            double[] GetGridWidths;
+            double[] result;
             try
             {
                 int fieldCount = grid.Columns.Count;
@@ -1757,18 +1757,18 @@ namespace WelteTor
                         j = checked(j + 1);
                     }
                 }
-                GetGridWidths = _GridWidths;
+                result = _GridWidths;
             }
             catch (Exception)
             {
-                GetGridWidths = null;
+                result = null;
             }
-            return GetGridWidths;
+            return result;
         }
 
         public byte[] getCellAlignment(DataGridView grid, bool UnVisible = true)
         {
-            byte[] getCellAlignment;
+            byte[] result;
             try
             {
                 int fieldCount = grid.Columns.Count;
@@ -1797,13 +1797,13 @@ namespace WelteTor
                         j = checked(j + 1);
                     }
                 }
-                getCellAlignment = _Alignment;
+                result = _Alignment;
             }
             catch (Exception)
             {
-                getCellAlignment = null;
+                result = null;
             }
-            return getCellAlignment;
+            return result;
         }
 
         public bool IntInArr(int[] Arr, int targetValue)
@@ -1825,7 +1825,7 @@ namespace WelteTor
 
         public DataTable SetGridToDataTable(object g, bool UnVisible = true, bool suojin = false, int[] usedCols = null, int[] NumberCols = null, bool No0 = true, bool geshihua = true, int MaxRow = 0)
         {
-            DataTable SetGridToDataTable;
+            DataTable result;
             try
             {
                 int fieldCount = Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Columns", new object[0], null, null, null), null, "Count", new object[0], null, null, null));
@@ -1933,19 +1933,19 @@ namespace WelteTor
                             }
                         }
                     }
-                    SetGridToDataTable = _DataTable;
+                    result = _DataTable;
                 }
                 else
                 {
-                    SetGridToDataTable = null;
+                    result = null;
                 }
             }
             catch (Exception ex)
             {
                 Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, "温馨提示");
-                SetGridToDataTable = null;
+                result = null;
             }
-            return SetGridToDataTable;
+            return result;
         }
 
         private bool GridItemVisible(object g, string collectionName, int index)
@@ -1998,39 +1998,39 @@ namespace WelteTor
         // 判断文件是否已关闭
         public bool FileIsReady(string filepath)
         {
-            bool FileIsReady;
+            bool result;
             try
             {
                 File.Open(filepath, FileMode.Open).Close();
-                FileIsReady = true;
+                result = true;
             }
             catch (Exception)
             {
-                FileIsReady = false;
+                result = false;
             }
-            return FileIsReady;
+            return result;
         }
 
         // 长度不够给 字符串添加字符 chr
         public string MyStringLen(string s, int strLen = 10, char chr = '0')
         {
-            string MyStringLen;
+            string result;
             try
             {
                 if (Strings.Len(s) >= strLen)
                 {
-                    MyStringLen = s;
+                    result = s;
                 }
                 else
                 {
-                    MyStringLen = Strings.Right(new string(chr, strLen) + s, strLen);
+                    result = Strings.Right(new string(chr, strLen) + s, strLen);
                 }
             }
             catch (Exception)
             {
-                MyStringLen = "";
+                result = "";
             }
-            return MyStringLen;
+            return result;
         }
 
         //　将任何字符串计算成长度为32位的md5串
@@ -2046,52 +2046,52 @@ namespace WelteTor
         // 返回应用程序路径
         public string AppPath(bool youHouZhui = true)
         {
-            string GetAppPath;
+            string result;
             try
             {
                 if (youHouZhui)
                 {
-                    GetAppPath = AppDomain.CurrentDomain.SetupInformation.ApplicationBase;
+                    result = AppDomain.CurrentDomain.SetupInformation.ApplicationBase;
                 }
                 else
                 {
-                    GetAppPath = Application.StartupPath;
+                    result = Application.StartupPath;
                 }
             }
             catch (Exception)
             {
-                GetAppPath = "";
+                result = "";
             }
-            return GetAppPath;
+            return result;
         }
 
         // 格式化前面n个字符
         public string MyFormatStr(string s, int lLen = 4)
         {
-            string MyFormatStr;
+            string result;
             try
             {
                 int getLen = Strings.Len(s);
                 if (getLen < lLen)
                 {
-                    MyFormatStr = s + Strings.Space(checked(lLen - getLen));
+                    result = s + Strings.Space(checked(lLen - getLen));
                 }
                 else
                 {
-                    MyFormatStr = Strings.Left(s, lLen);
+                    result = Strings.Left(s, lLen);
                 }
             }
             catch (Exception)
             {
-                MyFormatStr = Strings.Space(lLen);
+                result = Strings.Space(lLen);
             }
-            return MyFormatStr;
+            return result;
         }
 
         // 记录错误
         public bool MsgErrorlog(string s, bool IsOnlyShow = false)
         {
-            bool MsgErrorlog;
+            bool result;
             try
             {
                 if (IsOnlyShow)
@@ -2107,55 +2107,55 @@ namespace WelteTor
                     }
                     WelteTor.My.MyProject.Computer.FileSystem.WriteAllText(fileName, s, true);
                 }
-                MsgErrorlog = true;
+                result = true;
             }
             catch (Exception)
             {
-                MsgErrorlog = false;
+                result = false;
             }
-            return MsgErrorlog;
+            return result;
         }
 
         // 返回应用程序路径
         public string GetAppPath(bool youHouZhui = true)
         {
-            string GetAppPath;
+            string result;
             try
             {
                 if (youHouZhui)
                 {
-                    GetAppPath = AppDomain.CurrentDomain.SetupInformation.ApplicationBase;
+                    result = AppDomain.CurrentDomain.SetupInformation.ApplicationBase;
                 }
                 else
                 {
-                    GetAppPath = Application.StartupPath;
+                    result = Application.StartupPath;
                 }
             }
             catch (Exception)
             {
-                GetAppPath = "";
+                result = "";
             }
-            return GetAppPath;
+            return result;
         }
 
         public DataTable FindTables(ref List<DataTable> tables, string dtName)
         {
-            DataTable FindTables = null;
+            DataTable result = null;
             int endindex = checked(tables.Count - 1);
             for (int x = 0; x <= endindex; x = checked(x + 1))
             {
                 if (Operators.CompareString(tables[x].TableName, dtName, false) == 0)
                 {
-                    FindTables = tables[x];
+                    result = tables[x];
                     break;
                 }
             }
-            return FindTables;
+            return result;
         }
 
         public double SumGrid(DataGridView g, int[] cols = null)
         {
-            double SumGrid;
+            double result;
             try
             {
                 int colCount = checked(cols.Count() - 1);
@@ -2170,18 +2170,18 @@ namespace WelteTor
                             dblRet += Conversions.ToDouble(g.Rows[nd].Cells[cols[i]].Value);
                     }
                 }
-                SumGrid = dblRet;
+                result = dblRet;
             }
             catch (Exception)
             {
-                SumGrid = 0.0;
+                result = 0.0;
             }
-            return SumGrid;
+            return result;
         }
 
         public int GetOSBit()
         {
-            int GetOSBit;
+            int result;
             try
             {
                 string val = string.Empty;
@@ -2195,13 +2195,13 @@ namespace WelteTor
                     ManagementObject mo = (ManagementObject)enumerator.Current;
                     val = mo["AddressWidth"].ToString();
                 }
-                GetOSBit = int.Parse(val);
+                result = int.Parse(val);
             }
             catch (Exception)
             {
-                GetOSBit = 32;
+                result = 32;
             }
-            return GetOSBit;
+            return result;
         }
 
         public void SetCellValue(DataGridView g, int idColIndex, int idvalue, int valueColIndex, int SetValue)
