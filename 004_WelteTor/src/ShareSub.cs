@@ -1,7 +1,6 @@
 using Microsoft.VisualBasic;
 using System;
 using System.Linq;
-using System.Collections;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using System.IO;
@@ -15,8 +14,6 @@ using AdvancedDataGridView;
 using NCalc;
 using System.Text.RegularExpressions;
 using System.Diagnostics;
-using DataGridViewNewColumn;
-using System.ComponentModel;
 using System.Management;
 
 namespace WelteTor
@@ -38,7 +35,7 @@ namespace WelteTor
                     {
                         if (Math.Abs(Nameric % 1.0) > 0.009)
                         {
-                            result = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
+                            result = Strings.FormatNumber(Nameric, i, TriState.True, TriState.False, TriState.UseDefault);
                         }
                         else
                         {
@@ -47,24 +44,24 @@ namespace WelteTor
                     }
                     else
                     {
-                        result = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.UseDefault);
+                        result = Strings.FormatNumber(Nameric, i, TriState.True, TriState.False, TriState.UseDefault);
                     }
                 }
                 else
                 {
                     if (No0)
                     {
-                        result = Conversions.ToString(Math.Round(Nameric, (int)i));
+                        result = Conversions.ToString(Math.Round(Nameric, i));
                     }
                     else
                     {
-                        result = Strings.FormatNumber(Nameric, (int)i, TriState.True, TriState.False, TriState.False).Replace(",", "");
+                        result = Strings.FormatNumber(Nameric, i, TriState.True, TriState.False, TriState.False).Replace(",", "");
                     }
                 }
             }
             catch (Exception)
             {
-                result = Conversions.ToString(0);
+                result = "0";
             }
             return result;
         }
@@ -82,15 +79,12 @@ namespace WelteTor
                 oneTreeGridColumn.Name = "n0";
                 oneTreeGridColumn.HeaderText = strColHeaders[0];
                 treeGrid.Columns.Add(oneTreeGridColumn);
-                int i = intColCount;
-                num = 1;
-                while (num <= i)
+                for (num = 1; num <= intColCount; num++)
                 {
                     newDataGridColumn = new DataGridViewTextBoxColumn();
-                    newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                    newDataGridColumn.Name = "n" + num;
                     newDataGridColumn.HeaderText = strColHeaders[num];
                     treeGrid.Columns.Add(newDataGridColumn);
-                    num = checked(num + 1);
                 }
             }
             else
@@ -99,50 +93,49 @@ namespace WelteTor
                 oneTreeGridColumn.Name = "n0";
                 oneTreeGridColumn.HeaderText = strColHeaders[0];
                 treeGrid.Columns.Add(oneTreeGridColumn);
-                int j = intColCount;
-                for (num = 1; num <= j; num++)
+                for (num = 1; num <= intColCount; num++)
                 {
-                    switch ((int)byteColType[num])
+                    switch (byteColType[num])
                     {
                         case 0:
                             newDataGridColumn = new DataGridViewTextBoxColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
                         case 1:
                             newDataGridColumn = new DataGridViewNewColumn.DataGridViewPrassBar.DataGridViewProgressBarColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
                         case 2:
                             newDataGridColumn = new DataGridViewCheckBoxColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
                         case 3:
                             newDataGridColumn = new DataGridViewComboBoxColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
                         case 4:
                             newDataGridColumn = new DataGridViewLinkColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
                         case 5:
                             newDataGridColumn = new DataGridViewButtonColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
                         case 6:
                             newDataGridColumn = new DataGridViewImageColumn();
-                            newDataGridColumn.Name = "n" + Conversions.ToString(num);
+                            newDataGridColumn.Name = "n" + num;
                             newDataGridColumn.HeaderText = strColHeaders[num];
                             treeGrid.Columns.Add(newDataGridColumn);
                             break;
@@ -153,25 +146,22 @@ namespace WelteTor
             int totalWidth = 0;
             if (intColWidth == null)
             {
-                intColWidth = new int[checked(intColCount + 1)];
-                int k = intColCount;
-                for (num = 0; num <= k; num++)
+                intColWidth = new int[intColCount + 1];
+                for (num = 0; num <= intColCount; num++)
                 {
                     intColWidth[num] = 150;
                 }
             }
-            int l = intColCount;
-            for (num = 0; num <= l; num++)
+            for (num = 0; num <= intColCount; num++)
             {
-                totalWidth = checked(totalWidth + intColWidth[num]);
+                totalWidth += intColWidth[num];
             }
-            double rate = (double)(checked((treeGrid.Width - treeGrid.RowHeadersWidth - intMarginRight) - 15)) / (double)totalWidth;
-            int m = intColCount;
-            for (num = 0; num <= m; num++)
+            double rate = (double)(treeGrid.Width - treeGrid.RowHeadersWidth - intMarginRight - 15) / totalWidth;
+            for (num = 0; num <= intColCount; num++)
             {
-                if (rate * (double)intColWidth[num] > 5.0)
+                if (rate * intColWidth[num] > 5.0)
                 {
-                    treeGrid.Columns[num].Width = checked((int)Math.Round(Math.Round(rate * (double)intColWidth[num])));
+                    treeGrid.Columns[num].Width = checked((int)Math.Round(rate * intColWidth[num]));
                     treeGrid.Columns[num].Visible = true;
                 }
                 else
@@ -181,8 +171,7 @@ namespace WelteTor
             }
             if (!blnIsSort)
             {
-                int j = intColCount;
-                for (num = 0; num <= j; num++)
+                for (num = 0; num <= intColCount; num++)
                 {
                     treeGrid.Columns[num].SortMode = DataGridViewColumnSortMode.NotSortable;
                 }
@@ -190,7 +179,7 @@ namespace WelteTor
             int endindex;
             if (intColIsReadonly != null)
             {
-                endindex = checked(intColIsReadonly.Count() - 1);
+                endindex = intColIsReadonly.Count() - 1;
                 for (num = 0; num <= endindex; num++)
                 {
                     treeGrid.Columns[intColIsReadonly[num]].ReadOnly = true;
@@ -199,10 +188,10 @@ namespace WelteTor
             }
             if (byteColAlig != null)
             {
-                endindex = checked(byteColAlig.Count() - 1);
+                endindex = byteColAlig.Count() - 1;
                 for (num = 0; num <= endindex; num++)
                 {
-                    switch ((int)byteColAlig[num])
+                    switch (byteColAlig[num])
                     {
                         case 0:
                             treeGrid.Columns[num].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
@@ -232,7 +221,7 @@ namespace WelteTor
                 double rate;
                 if (intColsWidth != null && intColsWidth.Count() == dgvGrid.Columns.Count)
                 {
-                    int endindex = checked(intColsWidth.Count() - 1);
+                    int endindex = intColsWidth.Count() - 1;
                     for (i = 0; i <= endindex; i++)
                     {
                         dgvGrid.Columns[i].Visible = true;
@@ -246,43 +235,43 @@ namespace WelteTor
                         }
                     }
                 }
-                int colEnd = checked(dgvGrid.Columns.Count - 1);
+                int colEnd = dgvGrid.Columns.Count - 1;
                 for (i = 0; i <= colEnd; i++)
                 {
                     if (dgvGrid.Columns[i].Visible)
                     {
-                        totalWidth = checked(totalWidth + dgvGrid.Columns[i].Width);
+                        totalWidth += dgvGrid.Columns[i].Width;
                     }
                 }
-                totalWidth = checked(totalWidth + 2);
-                int rowEnd = checked(dgvGrid.Rows.Count - 1);
+                totalWidth += 2;
+                int rowEnd = dgvGrid.Rows.Count - 1;
                 for (i = 0; i <= rowEnd; i++)
                 {
                     if (dgvGrid.Rows[i].Visible)
                     {
-                        visibleRows = checked(visibleRows + 1);
+                        visibleRows++;
                     }
                 }
                 if (dgvGrid.RowHeadersVisible)
                 {
                     if (dgvGrid.DisplayedRowCount(false) < visibleRows)
                     {
-                        rate = (double)checked(dgvGrid.Width - dgvGrid.RowHeadersWidth - SystemInformation.VerticalScrollBarWidth - intMarginRight) / (double)totalWidth;
+                        rate = (double)(dgvGrid.Width - dgvGrid.RowHeadersWidth - SystemInformation.VerticalScrollBarWidth - intMarginRight) / totalWidth;
                     }
                     else
                     {
-                        rate = (double)checked(dgvGrid.Width - dgvGrid.RowHeadersWidth - intMarginRight) / (double)totalWidth;
+                        rate = (double)(dgvGrid.Width - dgvGrid.RowHeadersWidth - intMarginRight) / totalWidth;
                     }
                 }
                 else
                 {
                     if (dgvGrid.DisplayedRowCount(false) < visibleRows)
                     {
-                        rate = (double)checked(dgvGrid.Width - SystemInformation.VerticalScrollBarWidth - intMarginRight) / (double)totalWidth;
+                        rate = (double)(dgvGrid.Width - SystemInformation.VerticalScrollBarWidth - intMarginRight) / totalWidth;
                     }
                     else
                     {
-                        rate = (double)checked(dgvGrid.Width - intMarginRight) / (double)totalWidth;
+                        rate = (double)(dgvGrid.Width - intMarginRight) / totalWidth;
                     }
                 }
                 for (i = 0; i <= colEnd; i++)
@@ -306,68 +295,64 @@ namespace WelteTor
             if (byteColType == null)
             {
                 dgvGrid.ColumnCount = intColCount + 1;
-                int endindex = intColCount;
-                i = 0;
-                while (i <= endindex)
+                for (i = 0; i <= intColCount; i++)
                 {
                     dgvGrid.Columns[i].HeaderText = strColHeaders[i];
-                    i++;
                 }
             }
             else
             {
-                int j = intColCount;
-                for (i = 0; i <= j; i++)
+                for (i = 0; i <= intColCount; i++)
                 {
-                    switch ((int)byteColType[i])
+                    switch (byteColType[i])
                     {
                         case 0:
                             {
-                                DataGridViewColumn get3 = new DataGridViewTextBoxColumn();
-                                get3.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get3);
+                                DataGridViewColumn column = new DataGridViewTextBoxColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                         case 1:
                             {
-                                DataGridViewColumn get4 = new DataGridViewNewColumn.DataGridViewPrassBar.DataGridViewProgressBarColumn();
-                                get4.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get4);
+                                DataGridViewColumn column = new DataGridViewNewColumn.DataGridViewPrassBar.DataGridViewProgressBarColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                         case 2:
                             {
-                                DataGridViewColumn get5 = new DataGridViewCheckBoxColumn();
-                                get5.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get5);
+                                DataGridViewColumn column = new DataGridViewCheckBoxColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                         case 3:
                             {
-                                DataGridViewColumn get6 = new DataGridViewComboBoxColumn();
-                                get6.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get6);
+                                DataGridViewColumn column = new DataGridViewComboBoxColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                         case 4:
                             {
-                                DataGridViewColumn get7 = new DataGridViewLinkColumn();
-                                get7.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get7);
+                                DataGridViewColumn column = new DataGridViewLinkColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                         case 5:
                             {
-                                DataGridViewColumn get8 = new DataGridViewButtonColumn();
-                                get8.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get8);
+                                DataGridViewColumn column = new DataGridViewButtonColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                         case 6:
                             {
-                                DataGridViewColumn get9 = new DataGridViewImageColumn();
-                                get9.HeaderText = strColHeaders[i];
-                                dgvGrid.Columns.Add(get9);
+                                DataGridViewColumn column = new DataGridViewImageColumn();
+                                column.HeaderText = strColHeaders[i];
+                                dgvGrid.Columns.Add(column);
                                 break;
                             }
                     }
@@ -376,26 +361,24 @@ namespace WelteTor
             dgvGrid.RowHeadersWidth = intRowHeadersWidth;
             if (intColWidth == null)
             {
-                intColWidth = new int[checked(intColCount + 1)];
-                int k = intColCount;
-                for (i = 0; i <= k; i++)
+                intColWidth = new int[intColCount + 1];
+                for (i = 0; i <= intColCount; i++)
                 {
                     intColWidth[i] = 150;
                 }
             }
-            int m = Math.Min(intColCount, intColWidth.Count() - 1);
-            for (i = 0; i <= m; i++)
+            int lastCol = Math.Min(intColCount, intColWidth.Count() - 1);
+            for (i = 0; i <= lastCol; i++)
             {
                 totalWidth += intColWidth[i];
             }
 
-            double rate = (double)(dgvGrid.Width - dgvGrid.RowHeadersWidth - intMarginRight) / (double)totalWidth;
-            int n = Math.Min(intColCount, intColWidth.Count() - 1);
-            for (i = 0; i <= n; i++)
+            double rate = (double)(dgvGrid.Width - dgvGrid.RowHeadersWidth - intMarginRight) / totalWidth;
+            for (i = 0; i <= lastCol; i++)
             {
-                if (rate * (double)intColWidth[i] > 5.0)
+                if (rate * intColWidth[i] > 5.0)
                 {
-                    dgvGrid.Columns[i].Width = (int)Math.Round(Math.Round(rate * (double)intColWidth[i]));
+                    dgvGrid.Columns[i].Width = (int)Math.Round(rate * intColWidth[i]);
                     dgvGrid.Columns[i].Visible = true;
                 }
                 else
@@ -405,8 +388,7 @@ namespace WelteTor
             }
             if (!blnIsSort)
             {
-                int q = intColCount;
-                for (i = 0; i <= q; i++)
+                for (i = 0; i <= intColCount; i++)
                 {
                     dgvGrid.Columns[i].SortMode = DataGridViewColumnSortMode.NotSortable;
                 }
@@ -422,10 +404,10 @@ namespace WelteTor
             }
             if (byteColAlig != null)
             {
-                int s = Math.Min(intColCount, byteColAlig.Count() - 1);
-                for (i = 0; i <= s; i++)
+                int lastAligned = Math.Min(intColCount, byteColAlig.Count() - 1);
+                for (i = 0; i <= lastAligned; i++)
                 {
-                    switch ((int)byteColAlig[i])
+                    switch (byteColAlig[i])
                     {
                         case 0:
                             dgvGrid.Columns[i].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
@@ -448,13 +430,11 @@ namespace WelteTor
             DataTable result;
             try
             {
-                DataRow dr = dt.Rows.Add(new object[0]);
-                IEnumerator enumerator = tree.Nodes.GetEnumerator();
-                while (enumerator.MoveNext())
+                DataRow dr = dt.Rows.Add();
+                foreach (TreeNode tn in tree.Nodes)
                 {
-                    TreeNode tn = (TreeNode)enumerator.Current;
                     ListTreeNode(tn, dr, layer, pID);
-                    dr = dt.Rows.Add(new object[0]);
+                    dr = dt.Rows.Add();
                 }
                 dt.Rows.Remove(dr);
                 result = dt;
@@ -474,29 +454,29 @@ namespace WelteTor
                 dr[1] = nod.Text;
                 if (nod.Level > 0)
                 {
-                    dr[(int)layer] = nod.Level;
-                    dr[(int)pID] = Conversions.ToInteger(Strings.Mid(nod.Parent.Name, 2));
+                    dr[layer] = nod.Level;
+                    dr[pID] = Conversions.ToInteger(Strings.Mid(nod.Parent.Name, 2));
                 }
                 else
                 {
-                    dr[(int)layer] = 0;
-                    dr[(int)pID] = -1;
+                    dr[layer] = 0;
+                    dr[pID] = -1;
                 }
                 int endindex = nod.Nodes.Count - 1;
                 for (int i = 0; i <= endindex; i++)
                 {
                     if (nod.Nodes[i].Nodes.Count > 0)
                     {
-                        DataRow tmpRow = dr.Table.Rows.Add(new object[0]);
+                        DataRow tmpRow = dr.Table.Rows.Add();
                         ListTreeNode(nod.Nodes[i], tmpRow, layer, pID);
                     }
                     else
                     {
-                        DataRow tmpRow = dr.Table.Rows.Add(new object[0]);
+                        DataRow tmpRow = dr.Table.Rows.Add();
                         tmpRow[0] = Conversions.ToInteger(Strings.Mid(nod.Nodes[i].Name, 2));
                         tmpRow[1] = nod.Nodes[i].Text;
-                        tmpRow[(int)layer] = nod.Nodes[i].Level;
-                        tmpRow[(int)pID] = Conversions.ToInteger(Strings.Mid(nod.Name, 2));
+                        tmpRow[layer] = nod.Nodes[i].Level;
+                        tmpRow[pID] = Conversions.ToInteger(Strings.Mid(nod.Name, 2));
                     }
                 }
             }
@@ -513,10 +493,8 @@ namespace WelteTor
             {
                 TreeNode rtnNode = null;
                 bool blnFind = false;
-                IEnumerator enumerator = iTree.Nodes.GetEnumerator();
-                while (enumerator.MoveNext())
+                foreach (TreeNode tnNode in iTree.Nodes)
                 {
-                    TreeNode tnNode = (TreeNode)enumerator.Current;
                     rtnNode = NodesFindNode(tnNode, NodName);
                     if (rtnNode != null)
                     {
@@ -556,10 +534,8 @@ namespace WelteTor
                 else
                 {
                     TreeNode tnRet = null;
-                    IEnumerator enumerator = tnParent.Nodes.GetEnumerator();
-                    while (enumerator.MoveNext())
+                    foreach (TreeNode tn in tnParent.Nodes)
                     {
-                        TreeNode tn = (TreeNode)enumerator.Current;
                         tnRet = this.NodesFindNode(tn, strValue);
                         if (tnRet != null)
                         {
@@ -580,16 +556,13 @@ namespace WelteTor
         {
             try
             {
-                IEnumerator enumerator = nod.Nodes.GetEnumerator();
-
-                while (enumerator.MoveNext())
+                foreach (TreeNode nd in nod.Nodes)
                 {
-                    TreeNode nd = (TreeNode)enumerator.Current;
                     if (NodeList == null)
                         NodeList = new TreeNode[1];
                     else
-                        NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(NodeList, 1) + 1) + 1]);
-                    NodeList[Microsoft.VisualBasic.Information.UBound(NodeList, 1)] = nd;
+                        NodeList = (TreeNode[])Utils.CopyArray(NodeList, new TreeNode[Information.UBound(NodeList, 1) + 2]);
+                    NodeList[Information.UBound(NodeList, 1)] = nd;
                     if (nd.Nodes.Count != 0)
                         GetAllChildNode(nd, ref NodeList);
                 }
@@ -620,8 +593,7 @@ namespace WelteTor
                     GetAllChildNode(SNode, ref myChildNodes);
                     if (myChildNodes != null)
                     {
-                        int num1 = Information.UBound(myChildNodes, 1);
-                        for (int nodv = 0; nodv <= num1; nodv++)
+                        for (int nodv = 0; nodv <= Information.UBound(myChildNodes, 1); nodv++)
                         {
                             if (myChildNodes[nodv].Checked)
                             {
@@ -632,7 +604,7 @@ namespace WelteTor
                     myChildNodes = null;
                 }
                 if (Strings.Len(strRet) > 1)
-                    strRet = Strings.Left(strRet, checked(Strings.Len(strRet) - 1)) + ")";
+                    strRet = Strings.Left(strRet, Strings.Len(strRet) - 1) + ")";
                 else
                     strRet = "";
                 result = strRet;
@@ -660,8 +632,7 @@ namespace WelteTor
                     GetAllChildNode(SNode, ref myChildNodes);
                     if (myChildNodes != null)
                     {
-                        int num = Information.UBound(myChildNodes, 1);
-                        for (int i = 0; i <= num; i++)
+                        for (int i = 0; i <= Information.UBound(myChildNodes, 1); i++)
                         {
                             strRet = strRet + Strings.Mid(myChildNodes[i].Name, 2) + ",";
                         }
@@ -669,7 +640,7 @@ namespace WelteTor
                     myChildNodes = null;
                 }
                 if (Strings.Len(strRet) > 1)
-                    strRet = Strings.Mid(strRet, 1, checked(Strings.Len(strRet) - 1)) + ")";
+                    strRet = Strings.Mid(strRet, 1, Strings.Len(strRet) - 1) + ")";
                 else
                     strRet = "";
                 result = strRet;
@@ -697,20 +668,19 @@ namespace WelteTor
                     GetAllChildNode(SNode, ref myChildNodes);
                     if (myChildNodes != null)
                     {
-                        int num = Information.UBound(myChildNodes, 1);
-                        for (int i = 0; i <= num; i++)
+                        for (int i = 0; i <= Information.UBound(myChildNodes, 1); i++)
                         {
-                            _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) + 1) + 1]);
-                            _NodeList[Microsoft.VisualBasic.Information.UBound(_NodeList, 1)] = myChildNodes[i];
+                            _NodeList = (TreeNode[])Utils.CopyArray(_NodeList, new TreeNode[Information.UBound(_NodeList, 1) + 2]);
+                            _NodeList[Information.UBound(_NodeList, 1)] = myChildNodes[i];
                         }
                     }
                     // 留一个空位给下一个根节点,循环后去掉
-                    _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) + 1) + 1]);
+                    _NodeList = (TreeNode[])Utils.CopyArray(_NodeList, new TreeNode[Information.UBound(_NodeList, 1) + 2]);
                     myChildNodes = null;
                 }
                 if (Information.UBound(_NodeList, 1) > 0)
                 {
-                    _NodeList = (TreeNode[])Microsoft.VisualBasic.CompilerServices.Utils.CopyArray(_NodeList, new TreeNode[checked(Microsoft.VisualBasic.Information.UBound(_NodeList, 1) - 1) + 1]);
+                    _NodeList = (TreeNode[])Utils.CopyArray(_NodeList, new TreeNode[Information.UBound(_NodeList, 1)]);
                     result = _NodeList;
                 }
                 else
@@ -730,10 +700,10 @@ namespace WelteTor
             string result;
             try
             {
-                FileStream get = new FileStream(fileFullName, FileMode.Open);
+                FileStream stream = new FileStream(fileFullName, FileMode.Open);
                 MD5 md5 = new MD5CryptoServiceProvider();
-                byte[] retVal = md5.ComputeHash(get);
-                get.Close();
+                byte[] retVal = md5.ComputeHash(stream);
+                stream.Close();
                 StringBuilder sb = new StringBuilder();
                 int endindex = retVal.Length - 1;
                 for (int i = 0; i <= endindex; i++)
@@ -754,11 +724,11 @@ namespace WelteTor
             string result = "";
             if ((strArray != null) && (strArray.Count() > 0))
             {
-                result = Convert.ToString(strArray[0]);
+                result = strArray[0];
                 int endindex = strArray.Count() - 1;
                 for (int i = 1; i <= endindex; i++)
                 {
-                    result = result + splitChar + Convert.ToString(strArray[i]);
+                    result = result + splitChar + strArray[i];
                 }
             }
             return result;
@@ -770,8 +740,8 @@ namespace WelteTor
             try
             {
                 MD5 md5 = (MD5)CryptoConfig.CreateFromName("MD5");
-                UnicodeEncoding oUtf8Encoding = new UnicodeEncoding();
-                byte[] arrayBytes = oUtf8Encoding.GetBytes(Strings.Trim(Str));
+                UnicodeEncoding unicode = new UnicodeEncoding();
+                byte[] arrayBytes = unicode.GetBytes(Strings.Trim(Str));
                 byte[] hashValue = md5.ComputeHash(arrayBytes);
                 result = BitConverter.ToString(hashValue);
             }
@@ -873,16 +843,13 @@ namespace WelteTor
                 {
                     int ret = -1;
                     ushort endindex = checked((ushort)(Combox.Items.Count - 1));
-                    ushort nd = 0;
-                    while ((uint)nd <= (uint)endindex)
+                    for (ushort nd = 0; nd <= endindex; nd = checked((ushort)(nd + 1)))
                     {
-                        string k = Conversions.ToString(Strings.InStr(Conversions.ToString(Combox.Items[(int)nd]), findStr, CompareMethod.Binary));
-                        if (Conversions.ToDouble(k) > 0.0)
+                        if (Strings.InStr(Conversions.ToString(Combox.Items[nd]), findStr, CompareMethod.Binary) > 0)
                         {
-                            ret = (int)nd;
+                            ret = nd;
                             break;
                         }
-                        nd = checked((ushort)unchecked((long)nd + 1L));
                     }
                     result = ret;
                 }
@@ -890,15 +857,13 @@ namespace WelteTor
                 {
                     int ret = -1;
                     ushort endindex = checked((ushort)(Combox.Items.Count - 1));
-                    ushort nd = 0;
-                    while ((uint)nd <= (uint)endindex)
+                    for (ushort nd = 0; nd <= endindex; nd = checked((ushort)(nd + 1)))
                     {
-                        if (Operators.ConditionalCompareObjectEqual(Combox.Items[(int)nd], findStr, false))
+                        if (Operators.ConditionalCompareObjectEqual(Combox.Items[nd], findStr, false))
                         {
-                            ret = (int)nd;
+                            ret = nd;
                             break;
                         }
-                        nd = checked((ushort)unchecked((long)nd + 1L));
                     }
                     result = ret;
                 }
@@ -964,10 +929,8 @@ namespace WelteTor
                     if (grid.SelectedCells != null)
                     {
                         List<DataGridViewRow> rows = new List<DataGridViewRow>();
-                        IEnumerator enumerator = grid.SelectedCells.GetEnumerator();
-                        while (enumerator.MoveNext())
+                        foreach (DataGridViewCell cell in grid.SelectedCells)
                         {
-                            DataGridViewCell cell = (DataGridViewCell)enumerator.Current;
                             bool blnAdd = true;
                             int endindex = rows.Count - 1;
                             for (int i = 0; i <= endindex; i++)
@@ -984,25 +947,19 @@ namespace WelteTor
                             }
                         }
 
-                        using (List<DataGridViewRow>.Enumerator enumerator2 = rows.GetEnumerator())
+                        foreach (DataGridViewRow row in rows)
                         {
-                            while (enumerator2.MoveNext())
-                            {
-                                DataGridViewRow row = enumerator2.Current;
-                                grid.Rows.Remove(row);
-                            }
+                            grid.Rows.Remove(row);
                         }
                     }
                 }
                 else if (grid.SelectedRows != null)
                 {
-                    IEnumerator enumerator3 = grid.SelectedRows.GetEnumerator();
-                    while (enumerator3.MoveNext())
+                    foreach (DataGridViewRow row in grid.SelectedRows)
                     {
-                        DataGridViewRow row2 = (DataGridViewRow)enumerator3.Current;
-                        if (!row2.IsNewRow)
+                        if (!row.IsNewRow)
                         {
-                            grid.Rows.Remove(row2);
+                            grid.Rows.Remove(row);
                         }
                     }
                 }
@@ -1023,10 +980,8 @@ namespace WelteTor
                         if (grid.SelectedCells != null)
                         {
                             List<DataGridViewRow> rows = new List<DataGridViewRow>();
-                            IEnumerator enumerator = grid.SelectedCells.GetEnumerator();
-                            while (enumerator.MoveNext())
+                            foreach (DataGridViewCell cell in grid.SelectedCells)
                             {
-                                DataGridViewCell cell = (DataGridViewCell)enumerator.Current;
                                 bool blnAdd = true;
                                 int endIndex = rows.Count - 1;
                                 for (int k = 0; k <= endIndex; k++)
@@ -1043,9 +998,8 @@ namespace WelteTor
                                 }
                             }
                             int rowIndex = 100000000;
-                            int num = checked(rows.Count - 1);
                             int i;
-                            for (i = 0; i <= num; i++)
+                            for (i = 0; i < rows.Count; i++)
                             {
                                 if (rows[i].Index < rowIndex)
                                 {
@@ -1053,34 +1007,30 @@ namespace WelteTor
                                 }
                             }
                             grid.Rows.Insert(rowIndex, rows.Count);
-                            int loopTo = rowIndex;
-                            int num2 = checked(rowIndex + rows.Count);
-                            for (i = loopTo; i <= num2; i = checked(i + 1))
+                            int lastRow = rowIndex + rows.Count;
+                            for (i = rowIndex; i <= lastRow; i++)
                             {
-                                grid.Rows[i].Height = grid.Rows[checked(rowIndex + rows.Count)].Height;
-                                grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + rows.Count)].DefaultCellStyle;
+                                grid.Rows[i].Height = grid.Rows[rowIndex + rows.Count].Height;
+                                grid.Rows[i].DefaultCellStyle = grid.Rows[rowIndex + rows.Count].DefaultCellStyle;
                             }
                         }
                     }
                     else if (grid.SelectedRows != null)
                     {
                         int rowIndex = 1000000000;
-                        IEnumerator enumerator2 = grid.SelectedRows.GetEnumerator();
-                        while (enumerator2.MoveNext())
+                        foreach (DataGridViewRow row in grid.SelectedRows)
                         {
-                            DataGridViewRow row = (DataGridViewRow)enumerator2.Current;
                             if (row.Index < rowIndex)
                             {
                                 rowIndex = row.Index;
                             }
                         }
                         grid.Rows.Insert(rowIndex, grid.SelectedRows.Count);
-                        int loopTo = rowIndex;
-                        int num2 = checked(rowIndex + grid.SelectedRows.Count);
-                        for (int i = loopTo; i <= num2; i = checked(i + 1))
+                        int lastRow = rowIndex + grid.SelectedRows.Count;
+                        for (int i = rowIndex; i <= lastRow; i++)
                         {
-                            grid.Rows[i].Height = grid.Rows[checked(rowIndex + grid.SelectedRows.Count)].Height;
-                            grid.Rows[i].DefaultCellStyle = grid.Rows[checked(rowIndex + grid.SelectedRows.Count)].DefaultCellStyle;
+                            grid.Rows[i].Height = grid.Rows[rowIndex + grid.SelectedRows.Count].Height;
+                            grid.Rows[i].DefaultCellStyle = grid.Rows[rowIndex + grid.SelectedRows.Count].DefaultCellStyle;
                         }
                     }
                 }
@@ -1177,7 +1127,7 @@ namespace WelteTor
             try
             {
                 FileInfo o_Info = new FileInfo(filePath);
-                result = checked((ulong)o_Info.Length);
+                result = (ulong)o_Info.Length;
             }
             catch (Exception)
             {
@@ -1196,7 +1146,7 @@ namespace WelteTor
                 List<double> _GridColWidths = new List<double>();
                 if (UnVisible)
                 {
-                    int endIndex = checked(size - 1);
+                    int endIndex = size - 1;
                     for (int i = 0; i <= endIndex; i++)
                     {
                         if (grid.Columns[i].Visible)
@@ -1207,7 +1157,7 @@ namespace WelteTor
                 }
                 else
                 {
-                    int endIndex = checked(size - 1);
+                    int endIndex = size - 1;
                     for (int i = 0; i <= endIndex; i++)
                     {
                         _GridColWidths.Add(grid.Columns[i].Width);
@@ -1228,10 +1178,8 @@ namespace WelteTor
             try
             {
                 double dblReturn = 0.0;
-                IEnumerator enumerator = Grid.SelectedCells.GetEnumerator();
-                while (enumerator.MoveNext())
+                foreach (DataGridViewCell dc in Grid.SelectedCells)
                 {
-                    DataGridViewCell dc = (DataGridViewCell)enumerator.Current;
                     if (Versioned.IsNumeric(dc.Value))
                     {
                         dblReturn += Conversions.ToDouble(dc.Value);
@@ -1251,8 +1199,8 @@ namespace WelteTor
             try
             {
                 object items = NewLateBinding.LateGet(xBox, null, "Items", new object[0], null, null, null);
-                int endindex = checked(Conversions.ToInteger(NewLateBinding.LateGet(items, null, "Count", new object[0], null, null, null)) - 1);
-                for (int index = 0; index <= endindex; index = checked(index + 1))
+                int endindex = Conversions.ToInteger(NewLateBinding.LateGet(items, null, "Count", new object[0], null, null, null)) - 1;
+                for (int index = 0; index <= endindex; index++)
                 {
                     if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(xBox, null, "Items", new object[] { index }, null, null, null), s, false))
                     {
@@ -1296,7 +1244,7 @@ namespace WelteTor
 
         public void Execute(string exePath)
         {
-            Process process = Process.Start(exePath);
+            Process.Start(exePath);
         }
 
         public void ShowDtToGrid(DataTable dt, DataGridView grid)
@@ -1307,23 +1255,22 @@ namespace WelteTor
 
                 if (grid.Columns.Count > 0)
                 {
-                    outCol = checked(Math.Min(dt.Columns.Count - 1, grid.Columns.Count - 1));
+                    outCol = Math.Min(dt.Columns.Count - 1, grid.Columns.Count - 1);
                 }
                 else
                 {
-                    outCol = checked(dt.Columns.Count - 1);
+                    outCol = dt.Columns.Count - 1;
                     for (int c = 0; c <= outCol; c++)
                         grid.Columns.Add(dt.Columns[c].ColumnName, dt.Columns[c].ColumnName);
                 }
 
                 int i;
 
-                int endIndex2 = checked(dt.Rows.Count - 1);
-                for (int j = 0; j <= endIndex2; j = checked(j + 1))
+                int lastRow = dt.Rows.Count - 1;
+                for (int j = 0; j <= lastRow; j++)
                 {
                     int index = grid.Rows.Add();
-                    int num = outCol;
-                    for (i = 0; i <= num; i = checked(i + 1))
+                    for (i = 0; i <= outCol; i++)
                     {
                         grid.Rows[index].Cells[i].Value = dt.Rows[j][i];
                     }
@@ -1378,11 +1325,9 @@ namespace WelteTor
             cent[0] = "元";
             cent[1] = "角";
             cent[2] = "分";
-            string s = null;
-            string d = null;
+            string s = "";
+            string d = "";
             string zero = "整";
-            s = "";
-            d = "";
             string calString = Math.Round(number, 2, MidpointRounding.AwayFromZero).ToString();
             int pos = calString.IndexOf(".");
             if (pos == -1)
@@ -1391,36 +1336,34 @@ namespace WelteTor
             }
             else
             {
-                string str = Strings.Trim(calString.Substring(checked(pos + 1)));
+                string str = Strings.Trim(calString.Substring(pos + 1));
                 int num = 1;
-                string text = str;
-                for (int i = 0; i < text.Length; i = checked(i + 1))
+                for (int i = 0; i < str.Length; i++)
                 {
-                    string ch = Conversions.ToString(text[i]);
+                    string ch = Conversions.ToString(str[i]);
                     d = d + cls[Conversions.ToInteger(ch)] + cent[num];
-                    num = checked(num + 1);
+                    num++;
                 }
                 d = d.Replace("零分", "整");
                 d = d.Replace("零角", "零");
                 d = d.Replace("零零", "");
                 d = d.Replace("零整", "整");
-                if (d.Length == 0 | d.Length == 2)
+                if (d.Length == 0 || d.Length == 2)
                 {
                     d += "整";
                 }
             }
-            string str2 = Strings.Trim(calString).Substring(0, Conversions.ToInteger(Interaction.IIf(pos == -1, calString.Length, pos)));
+            string str2 = Strings.Trim(calString).Substring(0, pos == -1 ? calString.Length : pos);
             if (str2.Length > 13)
             {
                 return "数字太大，本程序无法转换" + calString;
             }
-            int num2 = checked(str2.Length - 1);
-            string text2 = str2;
-            for (int j = 0; j < text2.Length; j = checked(j + 1))
+            int num2 = str2.Length - 1;
+            for (int j = 0; j < str2.Length; j++)
             {
-                string ch = Conversions.ToString(text2[j]);
+                string ch = Conversions.ToString(str2[j]);
                 s = s + cls[Conversions.ToInteger(ch)] + unit[num2];
-                num2 = checked(num2 - 1);
+                num2--;
             }
             s = s.Replace("零拾", "零");
             s = s.Replace("零佰", "零");
@@ -1429,11 +1372,10 @@ namespace WelteTor
             bool flag = false;
             d = "";
             string ch2 = "";
-            string text3 = str3;
-            for (int k = 0; k < text3.Length; k = checked(k + 1))
+            for (int k = 0; k < str3.Length; k++)
             {
-                str2 = Conversions.ToString(text3[k]);
-                if (Operators.CompareString(str2, "零", false) == 0)
+                str2 = Conversions.ToString(str3[k]);
+                if (str2 == "零")
                 {
                     flag = true;
                     ch2 = "";
@@ -1474,15 +1416,13 @@ namespace WelteTor
                 else
                 {
                     List<int> rows = new List<int>();
-                    IEnumerator enumerator = g.SelectedCells.GetEnumerator();
-                    while (enumerator.MoveNext())
+                    foreach (DataGridViewCell cell in g.SelectedCells)
                     {
-                        dc = (DataGridViewCell)enumerator.Current;
                         bool blnAdd = true;
                         int endindex = rows.Count - 1;
                         for (int i = 0; i <= endindex; i++)
                         {
-                            if (dc.RowIndex == rows[i])
+                            if (cell.RowIndex == rows[i])
                             {
                                 blnAdd = false;
                                 break;
@@ -1490,7 +1430,7 @@ namespace WelteTor
                         }
                         if (blnAdd)
                         {
-                            rows.Add(dc.RowIndex);
+                            rows.Add(cell.RowIndex);
                         }
                     }
                     result = rows.ToArray();
@@ -1507,52 +1447,41 @@ namespace WelteTor
         {
             try
             {
-                int dgvTmpCol = grid.Columns.Count;
+                int gridColCount = grid.Columns.Count;
                 bool blnAllCol = Operators.CompareString(ExcelColList, "", false) == 0;
-                int[] ExclClos;
-                int cloCount;
+                int[] excelCols;
+                int colCount;
                 if (blnAllCol)
                 {
-                    cloCount = dgvTmpCol;
-                    ExclClos = new int[checked((cloCount - 1) + 1)];
-                    int endIndex1 = checked(dgvTmpCol - 1);
-                    int j = 0;
-                    while (j <= endIndex1)
+                    colCount = gridColCount;
+                    excelCols = new int[colCount];
+                    for (int j = 0; j < gridColCount; j++)
                     {
-                        ExclClos[j] = checked(j + 1);
-                        j = checked(j + 1);
+                        excelCols[j] = j + 1;
                     }
                 }
                 else
                 {
-                    string[] arrCols = ExcelColList.Split(new char[]
+                    string[] arrCols = ExcelColList.Split(',');
+                    colCount = Math.Min(arrCols.Length, grid.Columns.Count);
+                    excelCols = new int[colCount];
+                    for (int i = 0; i < colCount; i++)
                     {
-                        ','
-                    });
-                    cloCount = Math.Min(arrCols.Count<string>(), grid.Columns.Count);
-                    ExclClos = new int[checked((cloCount - 1) + 1)];
-                    int j = checked(cloCount - 1);
-                    for (int i = 0; i <= j; i = checked(i + 1))
-                    {
-                        ExclClos[i] = Conversions.ToInteger(arrCols[i]);
+                        excelCols[i] = Conversions.ToInteger(arrCols[i]);
                     }
                 }
-                DataGridView dgvTmp = grid;
                 if (endRow <= 0)
                 {
                     object lastCell = NewLateBinding.LateGet(NewLateBinding.LateGet(xlSheet, null, "Cells", new object[0], null, null, null), null, "Find", new object[] { 1, -4123, 2, "*" }, new string[] { "SearchOrder", "LookIn", "SearchDirection" }, null, null);
                     endRow = Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(lastCell, null, "EntireRow", new object[0], null, null, null), null, "Row", new object[0], null, null, null));
                 }
-                int endIndex = endRow;
-                for (int num = starRow; num <= endIndex; num = checked(num + 1))
+                for (int num = starRow; num <= endRow; num++)
                 {
-                    int rowIndex = dgvTmp.Rows.Add();
-                    int num2 = checked(cloCount - 1);
-                    int j = 0;
-                    while (j <= num2)
+                    int rowIndex = grid.Rows.Add();
+                    for (int j = 0; j < colCount; j++)
                     {
-                        DataGridViewCell cell = dgvTmp.Rows[rowIndex].Cells[j];
-                        object[] array = new object[] { num, ExclClos[j] };
+                        DataGridViewCell cell = grid.Rows[rowIndex].Cells[j];
+                        object[] array = new object[] { num, excelCols[j] };
                         bool[] copyBack = new bool[]
 						{
 							true,
@@ -1565,13 +1494,11 @@ namespace WelteTor
                         }
                         if (copyBack[1])
                         {
-                            ExclClos[j] = Conversions.ToInteger(array[1]);
+                            excelCols[j] = Conversions.ToInteger(array[1]);
                         }
                         cell.Value = NewLateBinding.LateGet(obj, null, "value", new object[0], null, null, null);
-                        j = checked(j + 1);
                     }
                 }
-                dgvTmp = null;
             }
             catch (Exception ex)
             {
@@ -1666,10 +1593,10 @@ namespace WelteTor
                         continue;
                     }
                     RetStr += chr;
-                    if ((Strings.AscW(chr) > -40870 & Strings.AscW(chr) < -19967) | (Strings.AscW(chr) < 40870 & Strings.AscW(chr) > 19967))
-                        cnt = checked(cnt + 2);
+                    if ((Strings.AscW(chr) > -40870 && Strings.AscW(chr) < -19967) || (Strings.AscW(chr) < 40870 && Strings.AscW(chr) > 19967))
+                        cnt += 2;
                     else
-                        cnt = checked(cnt + 1);
+                        cnt++;
                 }
                 result = RetStr;
             }
@@ -1682,12 +1609,8 @@ namespace WelteTor
 
         public void SetDtCols(ref DataTable dt, string colNames)
         {
-            string[] cols = colNames.Replace(" ", "").Replace("，", ",").Split(new char[]
-	   {
-		    ','
-	   });
-            int num = checked(cols.Count<string>() - 1);
-            for (int i = 0; i <= num; i = checked(i + 1))
+            string[] cols = colNames.Replace(" ", "").Replace("，", ",").Split(',');
+            for (int i = 0; i < cols.Length; i++)
             {
                 dt.Columns.Add(cols[i]);
             }
@@ -1736,25 +1659,23 @@ namespace WelteTor
                 int j = 0;
                 if (UnVisible)
                 {
-                    int num = checked(fieldCount - 1);
-                    for (int i = 0; i <= num; i++)
+                    for (int i = 0; i < fieldCount; i++)
                     {
                         if (grid.Columns[i].Visible)
                         {
-                            _GridWidths = (double[])Utils.CopyArray(_GridWidths, new double[checked(j + 1)]);
+                            _GridWidths = (double[])Utils.CopyArray(_GridWidths, new double[j + 1]);
                             _GridWidths[j] = grid.Columns[i].Width;
-                            j = checked(j + 1);
+                            j++;
                         }
                     }
                 }
                 else
                 {
-                    int num = checked(fieldCount - 1);
-                    for (int i = 0; i <= num; i++)
+                    for (int i = 0; i < fieldCount; i++)
                     {
-                        _GridWidths = (double[])Utils.CopyArray(_GridWidths, new double[checked(j + 1)]);
+                        _GridWidths = (double[])Utils.CopyArray(_GridWidths, new double[j + 1]);
                         _GridWidths[j] = grid.Columns[i].Width;
-                        j = checked(j + 1);
+                        j++;
                     }
                 }
                 result = _GridWidths;
@@ -1776,25 +1697,23 @@ namespace WelteTor
                 int j = 0;
                 if (UnVisible)
                 {
-                    int num = checked(fieldCount - 1);
-                    for (int i = 0; i <= num; i++)
+                    for (int i = 0; i < fieldCount; i++)
                     {
                         if (grid.Columns[i].Visible)
                         {
-                            _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[checked(j + 1)]);
-                            _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0)));
-                            j = checked(j + 1);
+                            _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[j + 1]);
+                            _Alignment[j] = (byte)(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter ? 1 : grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight ? 2 : 0);
+                            j++;
                         }
                     }
                 }
                 else
                 {
-                    int num = checked(fieldCount - 1);
-                    for (int i = 0; i <= num; i++)
+                    for (int i = 0; i < fieldCount; i++)
                     {
-                        _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[checked(j + 1)]);
-                        _Alignment[j] = Conversions.ToByte(Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter, 1, Interaction.IIf(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight, 2, 0)));
-                        j = checked(j + 1);
+                        _Alignment = (byte[])Utils.CopyArray(_Alignment, new byte[j + 1]);
+                        _Alignment[j] = (byte)(grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter ? 1 : grid.Columns[i].DefaultCellStyle.Alignment == DataGridViewContentAlignment.MiddleRight ? 2 : 0);
+                        j++;
                     }
                 }
                 result = _Alignment;
@@ -1810,11 +1729,9 @@ namespace WelteTor
         {
             if (Arr != null)
             {
-                int[] array = Arr;
-                for (int i = 0; i < array.Length; i = checked(i + 1))
+                foreach (int n in Arr)
                 {
-                    string n = Conversions.ToString(array[i]);
-                    if (Conversions.ToDouble(n) == (double)((long)targetValue))
+                    if (n == targetValue)
                     {
                         return true;
                     }
@@ -1829,7 +1746,7 @@ namespace WelteTor
             try
             {
                 int fieldCount = Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Columns", new object[0], null, null, null), null, "Count", new object[0], null, null, null));
-                bool TmpByte;
+                bool isNumber;
                 int rowCount;
                 if (MaxRow == 0)
                 {
@@ -1837,7 +1754,7 @@ namespace WelteTor
                 }
                 else
                 {
-                    rowCount = Math.Min(Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Rows", new object[0], null, null, null), null, "Count", new object[0], null, null, null)), checked(MaxRow + 1));
+                    rowCount = Math.Min(Conversions.ToInteger(NewLateBinding.LateGet(NewLateBinding.LateGet(g, null, "Rows", new object[0], null, null, null), null, "Count", new object[0], null, null, null)), MaxRow + 1);
                 }
                 if (fieldCount > 0)
                 {
@@ -1848,29 +1765,28 @@ namespace WelteTor
                     {
                         if (UnVisible)
                         {
-                            int endindex = checked(fieldCount - 1);
-                            for (int i = 0; i <= endindex; i = checked(i + 1))
+                            int endindex = fieldCount - 1;
+                            for (int i = 0; i <= endindex; i++)
                             {
                                 if (this.GridItemVisible(g, "Columns", i))
                                 {
                                     this.AddGridHeaderToTable(g, _DataTable, i);
                                 }
                             }
-                            int endIndex2 = checked(rowCount - 1);
-                            for (int i = 0; i <= endIndex2; i = checked(i + 1))
+                            int lastRow = rowCount - 1;
+                            for (int i = 0; i <= lastRow; i++)
                             {
                                 if (this.GridItemVisible(g, "Rows", i))
                                 {
-                                    _DataRow = _DataTable.Rows.Add(new object[0]);
+                                    _DataRow = _DataTable.Rows.Add();
                                     j = 0;
-                                    int cnt = checked(fieldCount - 1);
-                                    for (int num = 0; num <= cnt; num = checked(num + 1))
+                                    for (int num = 0; num <= endindex; num++)
                                     {
-                                        TmpByte = this.IntInArr(NumberCols, num);
+                                        isNumber = this.IntInArr(NumberCols, num);
                                         if (this.GridItemVisible(g, "Columns", num))
                                         {
-                                            _DataRow[j] = this.GetGridCellValue(g, i, num, TmpByte, No0, geshihua);
-                                            j = checked(j + 1);
+                                            _DataRow[j] = this.GetGridCellValue(g, i, num, isNumber, No0, geshihua);
+                                            j++;
                                         }
                                     }
                                     if (suojin)
@@ -1882,22 +1798,21 @@ namespace WelteTor
                         }
                         else
                         {
-                            int endindex = checked(fieldCount - 1);
-                            for (int i = 0; i <= endindex; i = checked(i + 1))
+                            int endindex = fieldCount - 1;
+                            for (int i = 0; i <= endindex; i++)
                             {
                                 this.AddGridHeaderToTable(g, _DataTable, i);
                             }
-                            int endIndex3 = checked(rowCount - 1);
-                            for (int i = 0; i <= endIndex3; i = checked(i + 1))
+                            int lastRow = rowCount - 1;
+                            for (int i = 0; i <= lastRow; i++)
                             {
-                                _DataRow = _DataTable.Rows.Add(new object[0]);
+                                _DataRow = _DataTable.Rows.Add();
                                 j = 0;
-                                int cnt = checked(fieldCount - 1);
-                                for (int num = 0; num <= cnt; num = checked(num + 1))
+                                for (int num = 0; num <= endindex; num++)
                                 {
-                                    TmpByte = this.IntInArr(NumberCols, num);
-                                    _DataRow[j] = this.GetGridCellValue(g, i, num, TmpByte, No0, geshihua);
-                                    j = checked(j + 1);
+                                    isNumber = this.IntInArr(NumberCols, num);
+                                    _DataRow[j] = this.GetGridCellValue(g, i, num, isNumber, No0, geshihua);
+                                    j++;
                                 }
                                 if (suojin)
                                 {
@@ -1908,24 +1823,23 @@ namespace WelteTor
                     }
                     else
                     {
-                        int endIndex = checked(usedCols.Count() - 1);
-                        for (int i = 0; i <= endIndex; i = checked(i + 1))
+                        int endIndex = usedCols.Count() - 1;
+                        for (int i = 0; i <= endIndex; i++)
                         {
                             this.AddGridHeaderToTable(g, _DataTable, usedCols[i]);
                         }
-                        int endIndex4 = checked(rowCount - 1);
-                        for (int i = 0; i <= endIndex4; i = checked(i + 1))
+                        int lastRow = rowCount - 1;
+                        for (int i = 0; i <= lastRow; i++)
                         {
                             if (UnVisible && !this.GridItemVisible(g, "Rows", i))
                             {
                                 continue;
                             }
-                            _DataRow = _DataTable.Rows.Add(new object[0]);
-                            int endIndex5 = checked(usedCols.Count() - 1);
-                            for (int num = 0; num <= endIndex5; num = checked(num + 1))
+                            _DataRow = _DataTable.Rows.Add();
+                            for (int num = 0; num <= endIndex; num++)
                             {
-                                TmpByte = this.IntInArr(NumberCols, num);
-                                _DataRow[num] = this.GetGridCellValue(g, i, usedCols[num], TmpByte, No0, geshihua);
+                                isNumber = this.IntInArr(NumberCols, num);
+                                _DataRow[num] = this.GetGridCellValue(g, i, usedCols[num], isNumber, No0, geshihua);
                             }
                             if (suojin)
                             {
@@ -2037,8 +1951,8 @@ namespace WelteTor
         public string GetStrMD5(string str)
         {
             MD5 md5 = (MD5)CryptoConfig.CreateFromName("MD5");
-            UnicodeEncoding oUtf8Encoding = new UnicodeEncoding();
-            byte[] arrayBytes = oUtf8Encoding.GetBytes(Strings.Trim(str));
+            UnicodeEncoding unicode = new UnicodeEncoding();
+            byte[] arrayBytes = unicode.GetBytes(Strings.Trim(str));
             byte[] hashValue = md5.ComputeHash(arrayBytes);
             return BitConverter.ToString(hashValue).Replace("-", "");
         }
@@ -2074,7 +1988,7 @@ namespace WelteTor
                 int getLen = Strings.Len(s);
                 if (getLen < lLen)
                 {
-                    result = s + Strings.Space(checked(lLen - getLen));
+                    result = s + Strings.Space(lLen - getLen);
                 }
                 else
                 {
@@ -2141,8 +2055,8 @@ namespace WelteTor
         public DataTable FindTables(ref List<DataTable> tables, string dtName)
         {
             DataTable result = null;
-            int endindex = checked(tables.Count - 1);
-            for (int x = 0; x <= endindex; x = checked(x + 1))
+            int endindex = tables.Count - 1;
+            for (int x = 0; x <= endindex; x++)
             {
                 if (Operators.CompareString(tables[x].TableName, dtName, false) == 0)
                 {
@@ -2158,13 +2072,12 @@ namespace WelteTor
             double result;
             try
             {
-                int colCount = checked(cols.Count() - 1);
+                int colCount = cols.Count() - 1;
                 double dblRet = 0.0;
-                int endindex = checked(g.Rows.Count - 1);
-                for (int nd = 0; nd <= endindex; nd = checked(nd + 1))
+                int endindex = g.Rows.Count - 1;
+                for (int nd = 0; nd <= endindex; nd++)
                 {
-                    int num = colCount;
-                    for (int i = 0; i <= num; i = checked(i + 1))
+                    for (int i = 0; i <= colCount; i++)
                     {
                         if (Versioned.IsNumeric(g.Rows[nd].Cells[cols[i]].Value))
                             dblRet += Conversions.ToDouble(g.Rows[nd].Cells[cols[i]].Value);
@@ -2189,10 +2102,8 @@ namespace WelteTor
                 ManagementScope mscope = new ManagementScope("\\\\localhost", connOption);
                 ObjectQuery oQuery = new ObjectQuery("select AddressWidth from Win32_Processor");
                 ManagementObjectSearcher mos = new ManagementObjectSearcher(mscope, oQuery);
-                IEnumerator enumerator = mos.Get().GetEnumerator();
-                while (enumerator.MoveNext())
+                foreach (ManagementObject mo in mos.Get())
                 {
-                    ManagementObject mo = (ManagementObject)enumerator.Current;
                     val = mo["AddressWidth"].ToString();
                 }
                 result = int.Parse(val);
@@ -2206,9 +2117,8 @@ namespace WelteTor
 
         public void SetCellValue(DataGridView g, int idColIndex, int idvalue, int valueColIndex, int SetValue)
         {
-            DataGridView objDGV = g;
-            int endIndex = checked(objDGV.Rows.Count - 1);
-            for (int row = 0; row <= endIndex; row = checked(row + 1))
+            int endIndex = g.Rows.Count - 1;
+            for (int row = 0; row <= endIndex; row++)
             {
                 if (Operators.ConditionalCompareObjectEqual(g.Rows[row].Cells[idColIndex].Value, idvalue, false))
                 {
@@ -2216,7 +2126,6 @@ namespace WelteTor
                     break;
                 }
             }
-            objDGV = null;
         }
     }
 }
