@@ -372,8 +372,8 @@ Public Class YGPrintJindu
             Dim r3 As New Rectangle
 
 
-            Dim print1 As New Pen(Brushes.Black, 1)
-            Dim print2 As New Pen(Brushes.Black, 2)
+            Dim pen1 As New Pen(Brushes.Black, 1)
+            Dim pen2 As New Pen(Brushes.Black, 2)
             Dim strText As String
 
             Dim dtDanweiku As DataTable = New MyData(gApp).GetSqlDataByQuick("select name,甲方ID from project where id = " & dtWkjindu.Rows(0)("pjid"))
@@ -461,20 +461,20 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("合同编号:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             ev.Graphics.DrawString(dtWork.Rows(0)("code"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             r1.Width = 90
             r1.X = Pleft + 90 + 130
             r1.Y = Ptopnow
             ev.Graphics.DrawString("所属项目:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             ' 310 is the width of the three cells to the left (90 + 130 + 90). The project name
             ' cell fills the remainder.
@@ -482,7 +482,7 @@ Public Class YGPrintJindu
             r1.X = Pleft + 90 + 130 + 90
             r1.Y = Ptopnow
             ev.Graphics.DrawString(dtProject.Rows(0)("name"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -492,7 +492,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("工程名称:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
             r1.Width = -90 + Pwidth - Pleft - Pright
             r1.X = Pleft + 90
             r1.Y = Ptopnow
@@ -502,7 +502,7 @@ Public Class YGPrintJindu
             Ptopnow = Ptopnow + 50
 
             ev.Graphics.DrawString(dtWork.Rows(0)("name"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -511,7 +511,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("承 包 方:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Dim dt2 As DataTable = New MyData(gApp).GetSqlDataByQuick("select name from danweiku where id = " & dtWork.Rows(0)("yfid"))
 
@@ -536,7 +536,7 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString(dt2.Rows(0)(0), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -546,7 +546,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("合同总额:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
@@ -560,7 +560,7 @@ Public Class YGPrintJindu
 
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("￥" & SMprint.MyFormat(dblHeTongEr, 2), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = -220 + Pwidth - Pleft - Pright
             r1.X = Pleft + 90 + 130
@@ -568,7 +568,7 @@ Public Class YGPrintJindu
 
             sf.Alignment = StringAlignment.Near
             ev.Graphics.DrawString("大写:" & SMprint.DxNumber((SMprint.MyFormat(dblHeTongEr, 2))), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -579,14 +579,14 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("累    计" & vbCrLf & "完工产值:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("￥" & SMprint.MyFormat(GcValue.WangGongChanZhi, 2), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -596,7 +596,7 @@ Public Class YGPrintJindu
             r1.X = Pleft + 90 + 130
             r1.Y = Ptopnow
             ev.Graphics.DrawString("大写:" & SMprint.DxNumber((SMprint.MyFormat(GcValue.WangGongChanZhi, 2))), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 140
             r1.X = Pleft + 90 + 130 + (-220 + Pwidth - Pleft - Pright - 140)
@@ -621,7 +621,7 @@ Public Class YGPrintJindu
 
             End If
 
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             Ptopnow = Ptopnow + 50
@@ -633,14 +633,14 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("累    计" & vbCrLf & "已批款额:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("￥" & SMprint.MyFormat(GcValue.YiPiZongE, 2), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -649,7 +649,7 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
             ev.Graphics.DrawString("大写:" & SMprint.DxNumber((SMprint.MyFormat(GcValue.YiPiZongE, 2))), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             sf.Alignment = StringAlignment.Far
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -661,7 +661,7 @@ Public Class YGPrintJindu
             ' This row is 60 high and uses the 2-width pen to set the requested amount apart.
             ' Ptopnow advances by 60 to match.
             ev.Graphics.DrawString("本期申请" & vbCrLf & "批款金额:", New Font("微软雅黑", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print2, r1)
+            ev.Graphics.DrawRectangle(pen2, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
@@ -681,7 +681,7 @@ Public Class YGPrintJindu
                 ftStr = New Font("微软雅黑", 13.6, FontStyle.Bold)
             End If
             ev.Graphics.DrawString("￥" & SMprint.MyFormat(GcValue.BenQiPikuan, 2), ftStr, Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print2, r1)
+            ev.Graphics.DrawRectangle(pen2, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -690,7 +690,7 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
             ev.Graphics.DrawString("大写:" & SMprint.DxNumber((SMprint.MyFormat(GcValue.BenQiPikuan, 2))), New Font("微软雅黑", 11, FontStyle.Bold), Brushes.Black, r1, sf)
             sf.Alignment = StringAlignment.Far
-            ev.Graphics.DrawRectangle(print2, r1)
+            ev.Graphics.DrawRectangle(pen2, r1)
 
 
             Ptopnow = Ptopnow + 60
@@ -701,14 +701,14 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("累计批款:" & vbCrLf & "(含本期)", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("￥" & SMprint.MyFormat(GcValue.BenQiPikuan + GcValue.YiPiZongE, 2), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -716,7 +716,7 @@ Public Class YGPrintJindu
             r1.X = Pleft + 90 + 130
             r1.Y = Ptopnow
             ev.Graphics.DrawString("大写:" & SMprint.DxNumber((SMprint.MyFormat(GcValue.BenQiPikuan + GcValue.YiPiZongE, 2))), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 140
             r1.X = Pleft + 90 + 130 + (-220 + Pwidth - Pleft - Pright - 140)
@@ -730,7 +730,7 @@ Public Class YGPrintJindu
                 ev.Graphics.DrawString("占完工产值(100%)", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
 
             End If
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -750,7 +750,7 @@ Public Class YGPrintJindu
             ev.Graphics.DrawString(GcValue.strTag, New Font("微软雅黑", 12, FontStyle.Bold), Brushes.Black, r1, sf)
             r1.Height = 240
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 240
 
@@ -772,7 +772,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString(IIf(Len(ry(0)) > 0, ry(0) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             r1.Width = widthSJ
@@ -780,21 +780,21 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(1)) > 0, ry(1) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = widthSJ
             r1.X = Pleft + widthSJ + widthSJ
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(2)) > 0, ry(2) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - (widthSJ * 3)
             r1.X = Pleft + (widthSJ * 3)
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(3)) > 0, ry(3) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             ' The second row has three signers, and its fourth quarter gets no box.
             Ptopnow = Ptopnow + 100
@@ -807,7 +807,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString(IIf(Len(ry(4)) > 0, ry(4) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             r1.Width = widthSJ
@@ -815,14 +815,14 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(5)) > 0, ry(5) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = widthSJ
             r1.X = Pleft + widthSJ + widthSJ
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(6)) > 0, ry(6) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
             Ptopnow = Ptopnow + 100
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Center
@@ -869,8 +869,8 @@ Public Class YGPrintJindu
             Dim r3 As New Rectangle
 
 
-            Dim print1 As New Pen(Brushes.Black, 1)
-            Dim print2 As New Pen(Brushes.Black, 2)
+            Dim pen1 As New Pen(Brushes.Black, 1)
+            Dim pen2 As New Pen(Brushes.Black, 2)
             Dim strText As String
 
             Dim dtDanweiku As DataTable = New MyData(gApp).GetSqlDataByQuick("select name,甲方ID from project where id = " & dtWkjindu.Rows(0)("pjid"))
@@ -948,19 +948,19 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("合同编号:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             ev.Graphics.DrawString(dtWork.Rows(0)("code"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 90
             r1.X = Pleft + 90 + 130
             r1.Y = Ptopnow
             ev.Graphics.DrawString("所属项目:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = -310 + Pwidth - Pleft - Pright
             r1.X = Pleft + 90 + 130 + 90
@@ -970,7 +970,7 @@ Public Class YGPrintJindu
             Ptopnow = Ptopnow + 50
 
             ev.Graphics.DrawString(dtProject.Rows(0)("name"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -979,7 +979,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("工程名称:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
             r1.Width = -90 + Pwidth - Pleft - Pright
             r1.X = Pleft + 90
             r1.Y = Ptopnow
@@ -987,7 +987,7 @@ Public Class YGPrintJindu
             Ptopnow = Ptopnow + 50
 
             ev.Graphics.DrawString(dtWork.Rows(0)("name"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -996,7 +996,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("承 包 方:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Dim dt2 As DataTable = New MyData(gApp).GetSqlDataByQuick("select name from danweiku where id = " & dtWork.Rows(0)("yfid"))
 
@@ -1022,7 +1022,7 @@ Public Class YGPrintJindu
             Ptopnow = Ptopnow + 50
 
             ev.Graphics.DrawString(dt2.Rows(0)(0), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
 
@@ -1032,7 +1032,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("合同总额:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
@@ -1046,7 +1046,7 @@ Public Class YGPrintJindu
 
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = -220 + Pwidth - Pleft - Pright
             r1.X = Pleft + 90 + 130
@@ -1057,7 +1057,7 @@ Public Class YGPrintJindu
 
             sf.Alignment = StringAlignment.Near
             ev.Graphics.DrawString("大写:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1067,14 +1067,14 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("累    计" & vbCrLf & "完工产值:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1088,7 +1088,7 @@ Public Class YGPrintJindu
             ' The 大写 label and the percentage placeholder share one rectangle: one is near-aligned
             ' and the other far-aligned.
             ev.Graphics.DrawString("占合同总额(      %)", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             sf.Alignment = StringAlignment.Near
             r1.Height = 50
@@ -1097,14 +1097,14 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("累    计" & vbCrLf & "已批款额:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1115,7 +1115,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString("大写:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             sf.Alignment = StringAlignment.Far
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1124,14 +1124,14 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("本期申请" & vbCrLf & "批款金额:", New Font("微软雅黑", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print2, r1)
+            ev.Graphics.DrawRectangle(pen2, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("", New Font("微软雅黑", 14, FontStyle.Bold), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print2, r1)
+            ev.Graphics.DrawRectangle(pen2, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1142,7 +1142,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString("大写:", New Font("微软雅黑", 11, FontStyle.Bold), Brushes.Black, r1, sf)
             sf.Alignment = StringAlignment.Far
-            ev.Graphics.DrawRectangle(print2, r1)
+            ev.Graphics.DrawRectangle(pen2, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1151,14 +1151,14 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("累计批款:" & vbCrLf & "(含本期)", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 130
             r1.X = Pleft + 90
             r1.Y = Ptopnow
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1170,7 +1170,7 @@ Public Class YGPrintJindu
             ev.Graphics.DrawString("大写:", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             sf.Alignment = StringAlignment.Far
             ev.Graphics.DrawString("占完工产值(       %)", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1186,7 +1186,7 @@ Public Class YGPrintJindu
             ev.Graphics.DrawString(GcValue.strTag, New Font("微软雅黑", 12, FontStyle.Bold), Brushes.Black, r1, sf)
             r1.Height = 240
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 240
 
@@ -1203,7 +1203,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString(IIf(Len(ry(0)) > 0, ry(0) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             r1.Width = widthSJ
@@ -1211,21 +1211,21 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(1)) > 0, ry(1) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = widthSJ
             r1.X = Pleft + widthSJ + widthSJ
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(2)) > 0, ry(2) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - (widthSJ * 3)
             r1.X = Pleft + (widthSJ * 3)
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(3)) > 0, ry(3) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 100
             sf.Alignment = StringAlignment.Near
@@ -1237,7 +1237,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString(IIf(Len(ry(4)) > 0, ry(4) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             r1.Width = widthSJ
@@ -1245,14 +1245,14 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(5)) > 0, ry(5) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = widthSJ
             r1.X = Pleft + widthSJ + widthSJ
             r1.Y = Ptopnow + 8
             ev.Graphics.DrawString(IIf(Len(ry(6)) > 0, ry(6) & vbCrLf & vbCrLf & vbCrLf & "日期", ""), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 100
             sf.Alignment = StringAlignment.Near
@@ -1434,7 +1434,7 @@ Public Class YGPrintJindu
             sf.FormatFlags = StringFormatFlags.LineLimit
             Dim r1 As New Rectangle
 
-            Dim print1 = New Pen(Brushes.Black, 1)
+            Dim pen1 = New Pen(Brushes.Black, 1)
             Dim strText As String
             If _ShowErWeiMa Then
 
@@ -1540,13 +1540,13 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("所属项目  " & dtProject.Rows(0)("name"), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             ' Redrawing the first 75 units of the row draws the divider between the label column
             ' and the value.
             r1.Width = 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -1556,10 +1556,10 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("工程名称  " & Strings.Trim(dtWork.Rows(0)("name")), New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             Ptopnow = Ptopnow + 50
@@ -1574,9 +1574,9 @@ Public Class YGPrintJindu
             strText = "合同编号  " & Strings.Trim(dtWork.Rows(0)("code")) & "                 联系人 " & Strings.Trim(dtDanweiku.Rows(0)("text")) & " " & Strings.Trim(dtDanweiku.Rows(0)("tel")) & vbCrLf & vbCrLf & "供 应 商  " & Strings.Trim(dtDanweiku.Rows(0)("name"))
 
             ev.Graphics.DrawString(strText, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
             r1.Width = 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Center
@@ -1587,7 +1587,7 @@ Public Class YGPrintJindu
 
             ' One character per line makes the label read vertically in the 75-wide column.
             ev.Graphics.DrawString("成" & vbCrLf & "本" & vbCrLf & "控" & vbCrLf & "制" & vbCrLf & "中" & vbCrLf & "心", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -1609,7 +1609,7 @@ Public Class YGPrintJindu
             strText = strText & "成本管理员:                              成本部经理:     "
 
             ev.Graphics.DrawString(strText, New Font("宋体", 12, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             ' Ptopnow advances by the same 215 used for both cells of this section, so the label
             ' column and the content column stay aligned.
@@ -1622,7 +1622,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("财" & vbCrLf & "务" & vbCrLf & "中" & vbCrLf & "心", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
@@ -1656,7 +1656,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString(strText, New Font("宋体", 12, FontStyle.Regular), Brushes.Black, r1, sf)
 
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 198
             sf.Alignment = StringAlignment.Center
@@ -1667,13 +1667,13 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("成本" & vbCrLf & "总监", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - 75
             r1.X = Pleft + 75
 
 
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             Ptopnow = Ptopnow + 65
@@ -1685,11 +1685,11 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("总" & vbCrLf & "经" & vbCrLf & "理", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - 75
             r1.X = Pleft + 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 65
 
@@ -1700,12 +1700,12 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("备" & vbCrLf & "注", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - 75
             r1.X = Pleft + 75
 
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 55
 
@@ -1831,7 +1831,7 @@ Public Class YGPrintJindu
             sf.FormatFlags = StringFormatFlags.LineLimit
             Dim r1 As New Rectangle
 
-            Dim print1 = New Pen(Brushes.Black, 1)
+            Dim pen1 = New Pen(Brushes.Black, 1)
 
             sf.Alignment = StringAlignment.Center
             r1.Width = Pwidth - Pleft - Pright
@@ -1844,7 +1844,7 @@ Public Class YGPrintJindu
 
             r1.Height = 500
             r1.Y = Ptopnow
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
             ' The chart paints itself into the same 500-high rectangle whose border was just
             ' drawn.
             Chart1.Printing.PrintPaint(ev.Graphics, r1)
@@ -1951,7 +1951,7 @@ Public Class YGPrintJindu
             sf.FormatFlags = StringFormatFlags.LineLimit
             Dim r1 As New Rectangle
 
-            Dim print1 = New Pen(Brushes.Black, 1)
+            Dim pen1 = New Pen(Brushes.Black, 1)
             Dim strText As String
             If _WithErweima Then
 
@@ -2039,11 +2039,11 @@ Public Class YGPrintJindu
             ' _pjid and _wkid are printed verbatim after the project and work labels, so callers
             ' pass the text to show.
             ev.Graphics.DrawString("所属项目  " & _pjid, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             r1.Width = 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 50
 
@@ -2053,10 +2053,10 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("工程名称  " & _wkid, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             Ptopnow = Ptopnow + 50
@@ -2069,9 +2069,9 @@ Public Class YGPrintJindu
             strText = "合同编号  " & _hetongCode & "                 联系人 " & _lianxiren & vbCrLf & vbCrLf & "供 应 商  " & _yifang
 
             ev.Graphics.DrawString(strText, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
             r1.Width = 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Center
@@ -2081,7 +2081,7 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("成" & vbCrLf & "本" & vbCrLf & "控" & vbCrLf & "制" & vbCrLf & "中" & vbCrLf & "心", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             sf.Alignment = StringAlignment.Near
@@ -2101,7 +2101,7 @@ Public Class YGPrintJindu
             strText = strText & "成本管理员:                              成本部经理:     "
 
             ev.Graphics.DrawString(strText, New Font("宋体", 12, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 215
 
@@ -2112,7 +2112,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("财" & vbCrLf & "务" & vbCrLf & "中" & vbCrLf & "心", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
@@ -2143,7 +2143,7 @@ Public Class YGPrintJindu
 
             ev.Graphics.DrawString(strText, New Font("宋体", 12, FontStyle.Regular), Brushes.Black, r1, sf)
 
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 198
             sf.Alignment = StringAlignment.Center
@@ -2154,13 +2154,13 @@ Public Class YGPrintJindu
             r1.Y = Ptopnow
 
             ev.Graphics.DrawString("成本" & vbCrLf & "总监", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - 75
             r1.X = Pleft + 75
 
 
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
 
             Ptopnow = Ptopnow + 65
@@ -2172,11 +2172,11 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("总" & vbCrLf & "经" & vbCrLf & "理", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             r1.Width = Pwidth - Pleft - Pright - 75
             r1.X = Pleft + 75
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 65
 
@@ -2187,7 +2187,7 @@ Public Class YGPrintJindu
             r1.X = Pleft
             r1.Y = Ptopnow
             ev.Graphics.DrawString("备" & vbCrLf & "注", New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             sf.Alignment = StringAlignment.Near
 
@@ -2196,7 +2196,7 @@ Public Class YGPrintJindu
             ' Unlike the stored-record form, this one fills the remarks row with the supplied
             ' text.
             ev.Graphics.DrawString(_beizhu, New Font("宋体", 11, FontStyle.Regular), Brushes.Black, r1, sf)
-            ev.Graphics.DrawRectangle(print1, r1)
+            ev.Graphics.DrawRectangle(pen1, r1)
 
             Ptopnow = Ptopnow + 55
 
