@@ -7,6 +7,8 @@ Public Class PageSettingsTests
     <SetUp>
     Public Sub NoSavedSettings()
         File.Delete(PrintSetXml())
+        ' 如程序启动时一样,补上 Mono 所缺的打印成员;这里的对话框不经主窗口打开
+        MonoPrinting.Patches.Apply()
     End Sub
 
     Private Shared Function Layout(width As Integer, xy As Boolean) As PrintSettings

@@ -146,8 +146,7 @@ Public Class pSetDialog
         printer.PrinterName = pPrinters.Text
 
         Dim pkSize(printer.PaperSizes.Count - 1) As PaperSize
-        ' Mono 只实现了 ICollection 的 CopyTo
-        CType(printer.PaperSizes, ICollection).CopyTo(pkSize, 0)
+        printer.PaperSizes.CopyTo(pkSize, 0)
 
         Dim dt As New DataTable
         dt.Columns.Add("id")

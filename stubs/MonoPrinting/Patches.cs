@@ -5,7 +5,8 @@
 // (text drawn into a layout rectangle is then clipped away): the pages of a StandardPrintController are
 // drawn on a bitmap of the page instead, placed on the printer's page at the page's end; and a landscape
 // job, which goes to CUPS as pages of their landscape size, not as upright pages with the option landscape:
-// CUPS turns the pages after the first when they are already drawn landscape.
+// CUPS turns the pages after the first when they are already drawn landscape. Also the copy of a printer's
+// paper sizes into an array of them, which Mono leaves unimplemented beside the untyped ICollection.CopyTo.
 using System;
 using System.Collections;
 using System.Drawing;
@@ -34,6 +35,8 @@ namespace MonoPrinting
                 prefix: new HarmonyMethod(typeof(Patches), nameof(OnEndPrintedPage)), postfix: new HarmonyMethod(typeof(Patches), nameof(ReleasePage)));
             harmony.Patch(AccessTools.Method(typeof(PageSettings).Assembly.GetType("System.Drawing.Printing.PrintingServicesUnix"), "GetCupsOptions"),
                 prefix: new HarmonyMethod(typeof(Patches), nameof(CupsOptions)));
+            harmony.Patch(AccessTools.Method(typeof(PrinterSettings.PaperSizeCollection), nameof(PrinterSettings.PaperSizeCollection.CopyTo), new[] { typeof(PaperSize[]), typeof(int) }),
+                prefix: new HarmonyMethod(typeof(Patches), nameof(CopyPaperSizes)));
             applied = true;
         }
 
@@ -91,6 +94,13 @@ namespace MonoPrinting
             page_settings = (PageSettings)page_settings.Clone();
             page_settings.PaperSize = new PaperSize(page_settings.PaperSize.PaperName, size.Width, size.Height);
             page_settings.Landscape = false;
+        }
+
+        /// <summary>The paper sizes copied through the collection's untyped CopyTo, which Mono implements.</summary>
+        static bool CopyPaperSizes(PrinterSettings.PaperSizeCollection __instance, PaperSize[] paperSizes, int index)
+        {
+            ((ICollection)__instance).CopyTo(paperSizes, index);
+            return false;
         }
 
         /// <summary>The bitmap is released only once the printer has ended its page.</summary>

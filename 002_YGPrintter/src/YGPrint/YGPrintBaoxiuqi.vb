@@ -62,7 +62,7 @@ Namespace YGPrint
                 ' If the printer reports no paper sizes, the array is empty, the loop does not run
                 ' and a custom size is built from PWidth and PHeight.
                 ReDim AllPaperSize(qPrintSet.PaperSizes.Count - 1)
-                CType(qPrintSet.PaperSizes, ICollection).CopyTo(AllPaperSize, 0)
+                qPrintSet.PaperSizes.CopyTo(AllPaperSize, 0)
                 ' ps points to the same object as qPrintSet, so Copies lands on the settings given
                 ' to the document. Setting ps to Nothing afterwards only clears this alias.
                 Dim ps As Printing.PrinterSettings = qPrintSet

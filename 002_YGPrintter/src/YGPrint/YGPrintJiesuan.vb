@@ -69,7 +69,7 @@ Public Class YGPrintJiesuan
             Dim pz As PaperSize
             '' 设置纸张
             Dim pps(pst.PaperSizes.Count - 1) As PaperSize
-            CType(pst.PaperSizes, ICollection).CopyTo(pps, 0)
+            pst.PaperSizes.CopyTo(pps, 0)
             With pst
                 For i As Integer = 0 To pps.Count - 1
                     pz = pps(i)

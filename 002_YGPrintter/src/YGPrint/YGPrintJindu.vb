@@ -103,7 +103,7 @@ Public Class YGPrintJindu
             Dim indx As Integer = 0
             Dim pazize As System.Drawing.Printing.PaperSize
             Dim pzs(ppts.PaperSizes.Count - 1) As Drawing.Printing.PaperSize
-            CType(ppts.PaperSizes, ICollection).CopyTo(pzs, 0)
+            ppts.PaperSizes.CopyTo(pzs, 0)
             With ppts
                 For i As Integer = 0 To pzs.Count - 1
                     pazize = pzs(i)
@@ -1752,7 +1752,7 @@ Public Class YGPrintJindu
         Dim indx As Integer = 0
         Dim pazize As System.Drawing.Printing.PaperSize
         Dim pzs(ppts.PaperSizes.Count - 1) As Drawing.Printing.PaperSize
-        CType(ppts.PaperSizes, ICollection).CopyTo(pzs, 0)
+        ppts.PaperSizes.CopyTo(pzs, 0)
         With ppts
             For i As Integer = 0 To pzs.Count - 1
                 pazize = pzs(i)

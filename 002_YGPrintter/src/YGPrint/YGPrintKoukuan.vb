@@ -43,7 +43,7 @@ Public Class YGPrintKoukuan
             Dim ifound As Integer = 0
             Dim ps As System.Drawing.Printing.PaperSize
             Dim myPs(ptSetP.PaperSizes.Count - 1) As PaperSize
-            CType(ptSetP.PaperSizes, ICollection).CopyTo(myPs, 0)
+            ptSetP.PaperSizes.CopyTo(myPs, 0)
             With ptSetP
                 For i = 0 To myPs.Count - 1
                     ps = myPs(i)

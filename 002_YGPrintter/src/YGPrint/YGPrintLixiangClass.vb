@@ -43,7 +43,7 @@ Public Class YGPrintLixiangClass
             Dim i As Integer = 0
             Dim mySize As Printing.PaperSize
             Dim MyPapetSizes(ps.PaperSizes.Count - 1) As Printing.PaperSize
-            CType(ps.PaperSizes, ICollection).CopyTo(MyPapetSizes, 0)
+            ps.PaperSizes.CopyTo(MyPapetSizes, 0)
             With ps
                 ' Exit For leaves i on the match, and the array holds the collection in the same
                 ' order, so PaperSizes(i) picks that entry. If nothing matches, or the printer

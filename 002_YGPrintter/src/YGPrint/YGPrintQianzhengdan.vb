@@ -57,7 +57,7 @@ Public Class YGPrintQianzhengdan
             ' A printer that reports no paper sizes gives an empty array. The loop below then does
             ' not run, and the custom size branch is taken.
             Dim PZArr(pts.PaperSizes.Count - 1) As PaperSize
-            CType(pts.PaperSizes, ICollection).CopyTo(PZArr, 0)
+            pts.PaperSizes.CopyTo(PZArr, 0)
             With pts
                 ' After Exit For, iX holds the index of the matching paper name. Without a match
                 ' the loop leaves iX at Count, which is out of range, but it is used only when dy

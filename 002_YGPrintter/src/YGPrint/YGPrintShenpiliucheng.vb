@@ -57,7 +57,7 @@ Public Class YGPrintShenpiliucheng
             ' An array sized Count - 1 is empty when the printer reports no paper sizes, so the
             ' loop is skipped and the custom size is used.
             Dim _PaperSize(PrinterSet.PaperSizes.Count - 1) As PaperSize
-            CType(PrinterSet.PaperSizes, ICollection).CopyTo(_PaperSize, 0) 'copy判定的参数
+            PrinterSet.PaperSizes.CopyTo(_PaperSize, 0) 'copy判定的参数
             With PrinterSet '日常命令
                 For i As Integer = 0 To _PaperSize.Count - 1 '赋予集合里面所有打印纸类型
                     fPaperS = _PaperSize(i)

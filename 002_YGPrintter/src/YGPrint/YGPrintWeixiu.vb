@@ -80,7 +80,7 @@ Public Class YGPrintWeixiu
             ' The sizes are copied to an array only for the search. findindex is then used on
             ' ps.PaperSizes, which works because the array keeps the collection's order.
             Dim sizes(ps.PaperSizes.Count - 1) As System.Drawing.Printing.PaperSize
-            CType(ps.PaperSizes, ICollection).CopyTo(sizes, 0)
+            ps.PaperSizes.CopyTo(sizes, 0)
             With ps
                 For i As Integer = 0 To sizes.Count - 1                 ' 所有的纸
                     aSize = sizes(i)

@@ -72,7 +72,7 @@ Public Class YGPrintYusuan
             Dim count As Integer
 
             '把所有纸张类型对象添加到paperSize数组中去
-            CType(printS.PaperSizes, ICollection).CopyTo(paperSize, 0)
+            printS.PaperSizes.CopyTo(paperSize, 0)
 
             With printS
                 For count = 0 To paperSize.Count - 1
