@@ -7,7 +7,7 @@ Public Class MyPrinter
     Dim m_SetPositionMethod As System.Reflection.MethodInfo
 
     Dim isMouseDown As Boolean
-    Dim startPosition As System.Drawing.Point
+    Dim dragStart As System.Drawing.Point
     Dim endPosition As System.Drawing.Point
     Dim curPos As System.Drawing.Point
 
@@ -179,7 +179,7 @@ Public Class MyPrinter
 
     Private Sub PrintPreviewControl1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PrintPreviewControl1.MouseDown
         isMouseDown = True
-        startPosition = New Point(e.X, e.Y)
+        dragStart = New Point(e.X, e.Y)
         ' The start position is captured once, and every move is measured from it, not from the
         ' previous move.
         curPos = PreviewPosition()
@@ -191,13 +191,13 @@ Public Class MyPrinter
         ' The new position is the start position plus how far the mouse moved, reversed, so the
         ' page follows the mouse. Example: position (100,50) with the mouse moving from (300,200)
         ' to (260,170) gives (140,80).
-        SetPreviewPosition(New Point(curPos.X + (startPosition.X - endPosition.X), curPos.Y + (startPosition.Y - endPosition.Y)))
+        SetPreviewPosition(New Point(curPos.X + (dragStart.X - endPosition.X), curPos.Y + (dragStart.Y - endPosition.Y)))
     End Sub
 
     Private Sub PrintPreviewControl1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
         If isMouseDown Then
             endPosition = New Point(e.X, e.Y)
-            SetPreviewPosition(New Point(curPos.X + (startPosition.X - endPosition.X), curPos.Y + (startPosition.Y - endPosition.Y)))
+            SetPreviewPosition(New Point(curPos.X + (dragStart.X - endPosition.X), curPos.Y + (dragStart.Y - endPosition.Y)))
         End If
     End Sub
 
