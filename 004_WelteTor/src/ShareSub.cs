@@ -1010,8 +1010,8 @@ namespace WelteTor
                             int lastRow = rowIndex + rows.Count;
                             for (i = rowIndex; i <= lastRow; i++)
                             {
-                                grid.Rows[i].Height = grid.Rows[rowIndex + rows.Count].Height;
-                                grid.Rows[i].DefaultCellStyle = grid.Rows[rowIndex + rows.Count].DefaultCellStyle;
+                                grid.Rows[i].Height = grid.Rows[lastRow].Height;
+                                grid.Rows[i].DefaultCellStyle = grid.Rows[lastRow].DefaultCellStyle;
                             }
                         }
                     }
@@ -1029,8 +1029,8 @@ namespace WelteTor
                         int lastRow = rowIndex + grid.SelectedRows.Count;
                         for (int i = rowIndex; i <= lastRow; i++)
                         {
-                            grid.Rows[i].Height = grid.Rows[rowIndex + grid.SelectedRows.Count].Height;
-                            grid.Rows[i].DefaultCellStyle = grid.Rows[rowIndex + grid.SelectedRows.Count].DefaultCellStyle;
+                            grid.Rows[i].Height = grid.Rows[lastRow].Height;
+                            grid.Rows[i].DefaultCellStyle = grid.Rows[lastRow].DefaultCellStyle;
                         }
                     }
                 }
@@ -1463,7 +1463,7 @@ namespace WelteTor
                 else
                 {
                     string[] arrCols = ExcelColList.Split(',');
-                    colCount = Math.Min(arrCols.Length, grid.Columns.Count);
+                    colCount = Math.Min(arrCols.Length, gridColCount);
                     excelCols = new int[colCount];
                     for (int i = 0; i < colCount; i++)
                     {
